@@ -1,0 +1,13 @@
+''' <summary>
+''' Common contract for each engine: create, delete and compact the database, reporting success as a
+''' Boolean.
+''' </summary>
+Public MustInherit Class DatabaseProvider
+
+    MustOverride Function Create() As Boolean
+
+    MustOverride Function Delete() As Boolean
+
+    MustOverride Function Compact() As Boolean
+
+End Class

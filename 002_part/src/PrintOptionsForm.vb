@@ -1,0 +1,471 @@
+Imports System.ComponentModel
+Imports System.Runtime.InteropServices
+Imports System.Drawing.Printing
+
+Public NotInheritable Class PrintOptionsForm
+    Inherits System.Windows.Forms.Form
+
+#Region "PInvokeStructures"
+    ''' <summary>
+    ''' Fields are read in order from the level 2 buffer that GetPrinter returns, so their order and
+    ''' types must follow that layout. Reordering or removing a field shifts every field after it.
+    ''' </summary>
+    Private Structure PrinterInfo
+        Public ServerName As String
+        Public PrinterName As String
+        Public ShareName As String
+        Public Comment As String
+        Public Location As String
+        Public DriverName As String
+        Public PortName As String
+        Public DevModeHandle As IntPtr
+        Public SeparatorFile As String
+        Public PrintProcessor As String
+        Public DataType As String
+        Public Parameters As String
+        Public SecurityDescriptorHandle As IntPtr
+        Public Attributes As Int32
+        Public Priority As Int32
+        Public DefaultPriority As Int32
+        Public StartTime As Int32
+        Public UntilTime As Int32
+        Public Status As Int32
+        Public JobCount As Int32
+        Public AveragePagesPerMinute As Int32
+    End Structure
+#End Region
+
+    <DllImport("winspool.drv", EntryPoint:="OpenPrinter", CharSet:=CharSet.Auto)> _
+    Private Shared Function OpenPrinter( _
+           ByVal pPrinterName As String, ByRef phPrinter As IntPtr, _
+           ByVal pDefault As IntPtr) As Int32
+    End Function
+    <DllImport("winspool.drv", EntryPoint:="ClosePrinter")> _
+    Private Shared Function ClosePrinter( _
+           ByVal hPrinter As IntPtr) As Int32
+    End Function
+    <DllImport("winspool.drv", EntryPoint:="GetPrinter")> _
+    Private Shared Function GetPrinter( _
+           ByVal hPrinter As IntPtr, ByVal dwLevel As Int32, _
+           ByVal pPrinter As IntPtr, ByVal dwBuf As Int32, ByRef dwNeeded As Int32) As Int32
+    End Function
+    <DllImport("winspool.drv", EntryPoint:="GetDefaultPrinter", CharSet:=CharSet.Auto)> _
+    Private Shared Function GetDefaultPrinter( _
+           ByVal pBuffer As System.Text.StringBuilder, ByRef pcchBuffer As Integer) As Int32
+    End Function
+
+    ''' <summary>
+    ''' This instance is replaced by the constructor argument.
+    ''' </summary>
+    Private printSettings As New PrinterSettings
+
+    '開始ページ
+    Private firstPage As Integer
+    '終了ページ
+    Private lastPage As Integer
+
+    Private sysTeam As IniFile = New IniFile
+
+    ''' <summary>
+    ''' 印刷設定画面を構築する
+    ''' </summary>
+    ''' <param name="setting"></param>
+    ''' <param name="startPage"></param>
+    ''' <param name="endPage"></param>
+    ''' <remarks></remarks>
+    Public Sub New(ByVal setting As PrinterSettings, ByVal startPage As Integer, ByVal endPage As Integer)
+        MyBase.New()
+        InitializeComponent()
+
+        ' The caller's settings object is changed in place. Choosing a printer in the combo sets
+        ' PrinterName at once, even if the dialog is later cancelled.
+        Me.printSettings = setting
+        Me.firstPage = startPage
+        Me.lastPage = endPage
+
+        'コントロールを初期化する
+        textFromPage.Text = "1"
+        textToPage.Text = startPage.ToString()
+
+    End Sub
+
+    ''' <summary>
+    ''' プリンタのステータスを取得する
+    ''' </summary>
+    ''' <param name="printerName"></param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Private Function GetPrinterInfo(ByVal printerName As String) As PrinterInfo
+        Dim hPrinter As New IntPtr(0)
+        Dim pPrinter As New IntPtr(0)
+
+        Dim pi2 As New PrinterInfo
+
+        If OpenPrinter(printerName, hPrinter, IntPtr.Zero) = 0 Then
+            Throw New Win32Exception(Marshal.GetLastWin32Error())
+        End If
+
+        Try
+            Dim cbNeeded As Integer = 0
+            ' This call passes no buffer and only asks for the required byte count in cbNeeded.
+            ' Its return value is ignored because it fails by design.
+            GetPrinter(hPrinter, 2, IntPtr.Zero, 0, cbNeeded)
+            If cbNeeded <= 0 Then
+                Throw New Exception()
+            End If
+
+            pPrinter = Marshal.AllocHGlobal(cbNeeded)
+
+            Dim cbReturn As Integer = 0
+
+            If GetPrinter(hPrinter, 2, pPrinter, cbNeeded, cbReturn) = 0 Then
+                Throw New Win32Exception(Marshal.GetLastWin32Error())
+            End If
+
+            ' PtrToStructure copies the strings into managed strings, so the buffer can be freed
+            ' in Finally while pi2 is still used.
+            pi2 = CType(Marshal.PtrToStructure(pPrinter, GetType(PrinterInfo)), PrinterInfo)
+        Finally
+            ClosePrinter(hPrinter)
+            Marshal.FreeHGlobal(pPrinter)
+        End Try
+        Return pi2
+    End Function
+    ''' <summary>
+    ''' プリンタのステータスを文字列に変換する
+    ''' </summary>
+    ''' <param name="PrinterState"></param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Private Function PrinterStateToString(ByVal PrinterState As Integer) As String
+        Dim result As String = String.Empty
+
+        Dim stateValue As Integer = PrinterState
+
+        ' Status is matched as a single bit value only. When two or more status bits are set at
+        ' once, no case matches and the result is an empty string.
+        Select Case stateValue
+            Case 0
+                result = "準備完了"
+
+            Case 1
+                result = "一時停止中"
+
+            Case 2
+                result = "一時停止することができません"
+
+            Case 4
+                result = "エラー"
+
+            Case 8
+                result = "一時停止されました"
+
+            Case 16
+                result = "指定されたドライバは印刷のための準備ができています"
+
+            Case 32
+                result = "印刷の準備中です"
+
+            Case 64
+                result = "サーバー不明のエラー"
+            Case 128
+                result = "プリントスピーカーはユーザーの手で運ばれます"
+            Case 256
+                result = "プリントスピーカーがカバーを開けて設定に影響を与えました"
+            Case 512
+                result = "例外ヘルパー"
+            Case 1024
+                result = "プリントスピーカーは自動でトレイを切り替えます"
+            Case 2048
+                result = "排出スペースがいっぱいです"
+            Case 4096
+                result = "紙不足"
+            Case 8192
+                result = "まだユーザーがオンにしていません"
+            Case 16384
+                result = "我们的打印机没有粉"
+            Case 32768
+                result = "スペース不足のため印刷できない"
+            Case 65536
+                result = "プリンタは処理中です"
+            Case 131072
+                result = "プリントスピーカーが手動で両面印刷します"
+            Case 262144
+                result = "出力トレイに満杯のメッセージを入力"
+            Case 524288
+                result = "出力トレイがほぼいっぱいになっています"
+            Case 1048576
+                result = "印刷スピーカーは印刷時に解像度を下げます"
+            Case 2097152
+                result = "プリンターは毛包です"
+            Case 4194304
+                result = "プリンタは要求された長さの印刷用紙を供給できません。"
+            Case 8388608
+                result = "プリンタは印刷用紙サイズ要件を満たしていません。"
+            Case 16777216
+                result = "プリンタでこの状態が返されますORプリンタ，内部印刷キュー内のすべての印刷ジョブが一時停止します、プリンタによって解決されます"
+
+        End Select
+
+        Return result
+    End Function
+    ''' <summary>
+    ''' ダイアログの初期化
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub form_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        If Not Me.Owner Is Nothing Then
+            Me.Icon = Me.Owner.Icon
+        End If
+
+        'インストールされているプリンタを列挙する
+        Dim fPrinters As New ArrayList
+        Dim defaultIndex As Integer = 0
+        Dim needed As Integer = 0
+        ' The first call only returns the needed length in characters. If no name matches,
+        ' defaultIndex stays 0.
+        GetDefaultPrinter(Nothing, needed)
+
+        Dim defaultPrinter As New System.Text.StringBuilder(needed)
+        GetDefaultPrinter(defaultPrinter, needed)
+
+        For Each printer As String In PrinterSettings.InstalledPrinters
+            fPrinters.Add(printer)
+        Next
+        ' Sorting happens before the combo is filled, so combo positions, defaultIndex and the
+        ' saved printerIndex all refer to the same order.
+        fPrinters.Sort()
+
+        Dim i As Integer
+        For i = 0 To fPrinters.Count - 1
+            Dim printer As String = fPrinters(i).ToString()
+            comboPrinterName.Items.Add(printer)
+            If printer = defaultPrinter.ToString() Then
+                defaultIndex = i
+            End If
+        Next
+
+        If fPrinters.Count = 0 Then
+            buttonProperty.Enabled = False
+            buttonOK.Enabled = False
+        End If
+
+        labelFrom.Visible = False
+        labelTo.Visible = False
+
+        Try
+            ' The saved value is a position in the sorted list, not a printer name. If printers
+            ' are added or removed, it can select a different printer. A non-numeric or
+            ' out-of-range value throws and is ignored, leaving no selection.
+            comboPrinterName.SelectedIndex = Int32.Parse(sysTeam.ReadValue(Application.ProductName, "printerIndex", defaultIndex.ToString()))
+        Catch
+        End Try
+
+
+    End Sub
+
+    ''' <summary>
+    ''' 印刷を開始する
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub form_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+
+        Dim pageFrom As Integer = 1
+        Dim pageTo As Integer = Me.firstPage
+        Dim copies As Int16 = 1
+        Dim invalid As Boolean = False
+
+        ' On Cancel, no validation is done and nothing is saved.
+        If DialogResult = DialogResult.Cancel Then
+            Return
+        End If
+
+        '始点から終点まで
+        Try
+            pageFrom = Int32.Parse(Me.textFromPage.Text)
+            pageTo = Int32.Parse(Me.textToPage.Text)
+            ' Fix truncates the decimal value. numericCopies allows at most 1000, which fits in
+            ' Int16.
+            copies = CType(Fix(Me.numericCopies.Value), Int16)
+            If pageFrom < 1 Then invalid = True
+            If pageTo < 1 Then invalid = True
+            ' A reversed range, for example 3 to 2, is rejected.
+            If pageTo < pageFrom Then invalid = True
+            If copies < 1 Then invalid = True
+        Catch
+            invalid = True
+        End Try
+
+        If invalid = True Then
+            Dim msg As String = My.Resources.PrintDialogInvalid
+            MessageBox.Show(msg, My.Resources.PrintDialogTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ' Cancelling the close keeps the dialog open so the user can correct the values.
+            e.Cancel = True
+            Return
+        End If
+
+        '部単位で印刷
+        printSettings.Collate = Me.checkCollate.Checked
+        'プリンタのコピー数を変更する
+        printSettings.Copies = copies
+        '始点を変える
+        printSettings.FromPage = pageFrom
+        '終点を変える
+        printSettings.ToPage = pageTo
+        ' 印刷ダイアログで指定されたプリンタを選択する
+        printSettings.PrinterName = Me.comboPrinterName.Text
+        'ファイルへ出力する
+        printSettings.PrintToFile = Me.checkPrintToFile.Checked
+
+        ' The current page is also reported as SomePages, with FromPage equal to ToPage.
+        If radioAllPages.Checked = True Then
+            Me.printSettings.PrintRange = PrintRange.AllPages
+        Else
+            Me.printSettings.PrintRange = PrintRange.SomePages
+        End If
+
+        ' The printer position is saved only when the values are accepted.
+        sysTeam.WriteValue(Application.ProductName, "printerIndex", Me.comboPrinterName.SelectedIndex.ToString())
+
+    End Sub
+
+    ''' <summary>
+    ''' プリンタのステータス
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub cbPrinterChanged(ByVal sender As Object, ByVal e As EventArgs) Handles comboPrinterName.SelectedIndexChanged
+
+        Me.printSettings.PrinterName = Me.comboPrinterName.Text
+        ' The combo is redrawn before the spooler call, which can take time.
+        comboPrinterName.Update()
+
+        ' 選択されたプリンタの状態を更新する
+        Try
+            Dim pi2 As PrinterInfo = Me.GetPrinterInfo(Me.printSettings.PrinterName)
+            Me.labelPrinterbState.Text = Me.PrinterStateToString(pi2.Status)
+            Me.labelPaperKind.Text = pi2.Location
+            Me.labelPaperSize.Text = pi2.Comment
+            Me.labelPaperSource.Text = pi2.DriverName
+        Catch
+            ' The labels are cleared so they do not keep the previous printer's values.
+            Me.labelPrinterbState.Text = ""
+            Me.labelPaperKind.Text = ""
+            Me.labelPaperSize.Text = ""
+            Me.labelPaperSource.Text = ""
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' プロパティーの設定ボタンをクリックする
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub propertyButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles buttonProperty.Click
+        'プリントプロパティ
+        Me.Cursor = Windows.Forms.Cursors.WaitCursor
+        Dim _process As System.Diagnostics.Process
+        Dim _ProcessStartInfo As New System.Diagnostics.ProcessStartInfo
+        Dim oBaseFolder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.System)
+        _ProcessStartInfo.FileName = oBaseFolder + "\Printing.CPL"
+        ' Double quotes are removed so the name cannot end the quoted /n argument early.
+        _ProcessStartInfo.Arguments = "/p /n """ + Me.printSettings.PrinterName.Replace("""", String.Empty) + """"
+        _process = New System.Diagnostics.Process
+        _process.StartInfo = _ProcessStartInfo
+        _process.Start()
+        ' The cursor is reset right after Start, without waiting for the properties window.
+        Me.Cursor = Windows.Forms.Cursors.Default
+    End Sub
+
+    ''' <summary>
+    ''' 印刷範囲の設定
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub radioAllPages_checked(ByVal sender As Object, ByVal e As EventArgs) Handles radioAllPages.CheckedChanged
+        If Me.radioAllPages.Checked = True Then
+            Me.textFromPage.Text = "1"
+            ' The range shown is 1 to the startPage value given to the constructor.
+            Me.textToPage.Text = Me.firstPage.ToString()
+        End If
+    End Sub
+    ''' <summary>
+    ''' 印刷範囲の設定
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub seleccion_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles radioCurrentPage.CheckedChanged
+        If Me.radioCurrentPage.Checked = True Then
+            ' The current page uses the endPage value for both ends of the range.
+            Me.textFromPage.Text = Me.lastPage.ToString()
+            Me.textToPage.Text = Me.lastPage.ToString()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 印刷範囲の設定
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub textFromPage_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles textFromPage.TextChanged
+        ' Only the user's typing switches to the page range. The radio handlers change the text
+        ' while the box has no focus, so they do not select radioSomePages again.
+        If Me.textFromPage.Focused = True Then
+            Me.radioSomePages.Checked = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 印刷範囲の設定
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub textToPage_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles textToPage.TextChanged
+        If Me.textToPage.Focused = True Then
+            Me.radioSomePages.Checked = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 部単位で印刷
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub numericCopies_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles numericCopies.ValueChanged
+        ' Collation is offered only for more than one copy. The checked state is kept while the
+        ' box is disabled and is still copied to Collate.
+        If 1 < Me.numericCopies.Value Then
+            Me.checkCollate.Enabled = True
+        Else
+            Me.checkCollate.Enabled = False
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 部単位で印刷にチェックボックスを入れた時の処理
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub checkCollate_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles checkCollate.CheckedChanged
+        ' Both pictures are at the same position, so only one is shown at a time.
+        If Me.checkCollate.Checked Then
+            Me.pictureBox2.Visible = True
+            Me.pictureBox4.Visible = False
+        Else
+            Me.pictureBox2.Visible = False
+            Me.pictureBox4.Visible = True
+        End If
+    End Sub
+End Class

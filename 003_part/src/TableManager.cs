@@ -1,0 +1,1230 @@
+public sealed class TableManager
+{
+	/// <summary>
+	/// Column layout read from the schema. Ordinal is the column's position in the query result.
+	/// Size stays 0 when the schema gives no readable size.
+	/// </summary>
+	private struct ColumnInfo
+	{
+		public string ColumnName;
+		public int Ordinal;
+		public int Size;
+		public System.Type ClrType;
+		public System.Data.DbType DbType;
+		public bool IsUpdatable;
+		public bool IsKey;
+	}
+
+	private System.Data.Common.DbConnection connection;
+
+	private System.Data.Common.DbDataAdapter adapter;
+
+	private System.Data.Common.DbCommand selectCommand;
+
+	private System.Data.Common.DbCommand updateCommand;
+
+	private System.Data.Common.DbCommand insertCommand;
+
+	private System.Data.Common.DbCommand deleteCommand;
+
+	private System.Data.Common.DbDataAdapter schemaAdapter;
+
+	private System.Data.Common.DbCommand queryCommand;
+
+	private System.Data.DataTable table = new System.Data.DataTable();
+
+	private System.Data.DataView view = new System.Data.DataView();
+
+	private DataContainer container;
+
+	private string connectionString = string.Empty;
+
+	private string tableName;
+
+	/// <summary>
+	/// Filled by ReadSchema from the schema's key flags. Key lookups and the key-length checks
+	/// below depend on it.
+	/// </summary>
+	private string[] keyColumns;
+
+	private string[] updatableColumns;
+
+	private TableManager.ColumnInfo[] columns;
+
+	/// <summary>
+	/// Every command is bound to the one connection, and that connection is opened and closed
+	/// around each operation. A call should not run while another on this instance holds the
+	/// connection open.
+	/// </summary>
+	public TableManager(DataContainer container, string connectionString, string tableName)
+	{
+		this.container = container;
+		this.connection = DbFactory.gm(container);
+		this.adapter = DbFactory.wh(container);
+		this.selectCommand = DbFactory.wi(container);
+		this.updateCommand = DbFactory.wi(container);
+		this.insertCommand = DbFactory.wi(container);
+		this.deleteCommand = DbFactory.wi(container);
+		this.schemaAdapter = DbFactory.wh(container);
+		this.queryCommand = DbFactory.wi(container);
+		this.connectionString = connectionString;
+		this.tableName = tableName;
+		this.connection.ConnectionString = this.connectionString;
+		this.selectCommand.Connection = this.connection;
+		this.updateCommand.Connection = this.connection;
+		this.insertCommand.Connection = this.connection;
+		this.deleteCommand.Connection = this.connection;
+		this.adapter.SelectCommand = this.selectCommand;
+		this.adapter.UpdateCommand = this.updateCommand;
+		this.adapter.InsertCommand = this.insertCommand;
+		this.adapter.DeleteCommand = this.deleteCommand;
+		this.queryCommand.Connection = this.connection;
+	}
+
+	public string GetDatabaseName()
+	{
+		return this.connection.Database;
+	}
+
+	public string GetServerName()
+	{
+		return this.connection.DataSource;
+	}
+
+	public string GetTableName()
+	{
+		return this.tableName;
+	}
+
+	public string[] GetKeyColumns()
+	{
+		return this.keyColumns;
+	}
+
+	public string[] GetUpdatableColumns()
+	{
+		return this.updatableColumns;
+	}
+
+	public void SetUpdatableColumns(string[] columnNames)
+	{
+		this.updatableColumns = columnNames;
+	}
+
+	public System.Data.DataTable GetTable()
+	{
+		return this.table;
+	}
+
+	public System.Data.DataView GetDefaultView()
+	{
+		return this.table.DefaultView;
+	}
+
+	/// <summary>
+	/// ReadSchema must run before the three builders, because they read columns and the IsKey and
+	/// IsUpdatable flags it fills. Parameters are appended to the commands, so each further call
+	/// adds another set.
+	/// </summary>
+	public bool LoadData(string selectText)
+	{
+		this.selectCommand.CommandText = selectText;
+		this.ReadSchema();
+		this.BuildUpdateCommand();
+		this.BuildInsertCommand();
+		this.BuildDeleteCommand();
+		bool result;
+		try
+		{
+			this.connection.Open();
+			// FillSchema can mark columns read-only and may set a primary key that differs from
+			// the schema flags. Both are adjusted below.
+			this.adapter.FillSchema(this.table, System.Data.SchemaType.Mapped);
+			this.adapter.Fill(this.table);
+			// Rows.Find needs a primary key, so the key is forced to the columns ReadSchema
+			// flagged whenever the counts differ.
+			if (this.table.PrimaryKey.Length != this.keyColumns.Length)
+			{
+				System.Data.DataColumn[] array = new System.Data.DataColumn[this.keyColumns.Length];
+				for (int i = 0; i < this.keyColumns.Length; i++)
+				{
+					array[i] = this.table.Columns[this.keyColumns[i]];
+				}
+				this.table.PrimaryKey = array;
+			}
+			for (int i = 0; i < this.updatableColumns.Length; i++)
+			{
+				// Clearing ReadOnly lets the updatable columns be edited in the grid even when
+				// FillSchema locked them.
+				this.table.Columns[this.updatableColumns[i]].ReadOnly = false;
+			}
+			this.connection.Close();
+		}
+		catch
+		{
+			if (this.connection.State == System.Data.ConnectionState.Open)
+			{
+				this.connection.Close();
+			}
+			result = false;
+			return result;
+		}
+		// The view is only replaced on success, so index-based calls keep using the earlier view
+		// after a failure.
+		this.view = this.table.DefaultView;
+		result = true;
+		return result;
+	}
+
+	/// <summary>
+	/// Fill merges rows into the existing table by primary key. Rows missing from the source are
+	/// not removed, and pending local edits are overwritten.
+	/// </summary>
+	public bool Refresh()
+	{
+		bool result;
+		try
+		{
+			this.connection.Open();
+			this.adapter.Fill(this.table);
+			this.connection.Close();
+			result = true;
+		}
+		catch
+		{
+			if (this.connection.State == System.Data.ConnectionState.Open)
+			{
+				this.connection.Close();
+			}
+			result = false;
+		}
+		return result;
+	}
+
+	public bool Clear()
+	{
+		bool result;
+		try
+		{
+			this.table.Clear();
+			result = true;
+		}
+		catch
+		{
+			result = false;
+		}
+		return result;
+	}
+
+	/// <summary>
+	/// On SQLite all pending changes go through one transaction. Other providers apply each row on
+	/// its own. Every failure is reported only as false.
+	/// </summary>
+	public bool SaveAll()
+	{
+		bool result;
+		try
+		{
+			this.connection.Open();
+			if (this.container == DataContainer.DataConnectSqLite)
+			{
+				System.Data.Common.DbTransaction dbTransaction = this.connection.BeginTransaction();
+				this.adapter.Update(this.table);
+				dbTransaction.Commit();
+			}
+			else
+			{
+				this.adapter.Update(this.table);
+			}
+			this.connection.Close();
+			result = true;
+		}
+		catch
+		{
+			if (this.connection.State == System.Data.ConnectionState.Open)
+			{
+				this.connection.Close();
+			}
+			result = false;
+		}
+		return result;
+	}
+
+	/// <summary>
+	/// Sends only the rows marked deleted.
+	/// </summary>
+	public bool SaveDeleted()
+	{
+		bool result;
+		try
+		{
+			this.connection.Open();
+			if (this.container == DataContainer.DataConnectSqLite)
+			{
+				System.Data.Common.DbTransaction dbTransaction = this.connection.BeginTransaction();
+				this.adapter.Update(this.table.Select(null, null, System.Data.DataViewRowState.Deleted));
+				dbTransaction.Commit();
+			}
+			else
+			{
+				this.adapter.Update(this.table.Select(null, null, System.Data.DataViewRowState.Deleted));
+			}
+			this.connection.Close();
+			result = true;
+		}
+		catch
+		{
+			if (this.connection.State == System.Data.ConnectionState.Open)
+			{
+				this.connection.Close();
+			}
+			result = false;
+		}
+		return result;
+	}
+
+	/// <summary>
+	/// Sends every modified row in the table, not one row in particular.
+	/// </summary>
+	public bool SaveModified()
+	{
+		bool result;
+		try
+		{
+			this.connection.Open();
+			if (this.container == DataContainer.DataConnectSqLite)
+			{
+				System.Data.Common.DbTransaction dbTransaction = this.connection.BeginTransaction();
+				this.adapter.Update(this.table.Select(null, null, System.Data.DataViewRowState.ModifiedCurrent));
+				dbTransaction.Commit();
+			}
+			else
+			{
+				this.adapter.Update(this.table.Select(null, null, System.Data.DataViewRowState.ModifiedCurrent));
+			}
+			this.connection.Close();
+			result = true;
+		}
+		catch
+		{
+			if (this.connection.State == System.Data.ConnectionState.Open)
+			{
+				this.connection.Close();
+			}
+			result = false;
+		}
+		return result;
+	}
+
+	/// <summary>
+	/// Sends only the rows added since the last accept.
+	/// </summary>
+	public bool SaveAdded()
+	{
+		bool result;
+		try
+		{
+			this.connection.Open();
+			if (this.container == DataContainer.DataConnectSqLite)
+			{
+				System.Data.Common.DbTransaction dbTransaction = this.connection.BeginTransaction();
+				this.adapter.Update(this.table.Select(null, null, System.Data.DataViewRowState.Added));
+				dbTransaction.Commit();
+			}
+			else
+			{
+				this.adapter.Update(this.table.Select(null, null, System.Data.DataViewRowState.Added));
+			}
+			this.connection.Close();
+			result = true;
+		}
+		catch
+		{
+			if (this.connection.State == System.Data.ConnectionState.Open)
+			{
+				this.connection.Close();
+			}
+			result = false;
+		}
+		return result;
+	}
+
+	/// <summary>
+	/// Maps a position in the view to the table row through its key values, so sorting or filtering
+	/// the view changes which row an index means.
+	/// </summary>
+	public System.Data.DataRow GetRow(int index)
+	{
+		return this.FindRow(this.GetKeyValues(index));
+	}
+
+	public System.Data.DataRow FindRow(object[] keyValues)
+	{
+		return this.table.Rows.Find(keyValues);
+	}
+
+	public RowStatus GetRowStatus(int index)
+	{
+		return this.GetRowStatus(this.GetKeyValues(index));
+	}
+
+	/// <summary>
+	/// Translates the ADO.NET row state into RowStatus. A key that matches no row gives
+	/// DataRowMissing.
+	/// </summary>
+	public RowStatus GetRowStatus(object[] keyValues)
+	{
+		RowStatus result;
+		if (keyValues.Length != this.keyColumns.Length)
+		{
+			string error = StringResolver.tm(-1511821362);
+			throw new System.Exception(error);
+		}
+		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
+		if (dataRow == null)
+		{
+			result = RowStatus.DataRowMissing;
+			return result;
+		}
+		System.Data.DataRowState rowState = dataRow.RowState;
+		switch (rowState)
+		{
+		case System.Data.DataRowState.Detached:
+			result = RowStatus.DataRowDetached;
+			return result;
+		case System.Data.DataRowState.Unchanged:
+			result = RowStatus.DataRowUnchanged;
+			return result;
+		case System.Data.DataRowState.Added:
+			result = RowStatus.DataRowAdded;
+			return result;
+		case System.Data.DataRowState.Deleted:
+			result = RowStatus.DataRowDeleted;
+			return result;
+		case System.Data.DataRowState.Modified:
+			result = RowStatus.DataRowModified;
+			return result;
+		default:
+			result = RowStatus.DataRowMissing;
+			return result;
+		}
+	}
+
+	public ChangeCheckResult CompareWithDatabase(int index)
+	{
+		return this.CompareWithDatabase(this.GetKeyValues(index));
+	}
+
+	/// <summary>
+	/// Optimistic check for one row. The row's original values are compared with what the database
+	/// holds now. Added rows are never queried, since they cannot exist in the database yet.
+	/// </summary>
+	public ChangeCheckResult CompareWithDatabase(object[] keyValues)
+	{
+		if (keyValues.Length != this.keyColumns.Length)
+		{
+			string error = StringResolver.tm(-1511821362);
+			throw new System.Exception(error);
+		}
+		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
+		if (dataRow == null)
+		{
+			return ChangeCheckResult.DataAccessExecuteFailRowMissing;
+		}
+		if (dataRow.RowState == System.Data.DataRowState.Added)
+		{
+			return ChangeCheckResult.DataAccessExecuteSuccRowMissing;
+		}
+		// These scratch rows are created but never added to the table. They hold one value per
+		// updatable, non-key column.
+		System.Data.DataRow originalRow = this.view.Table.NewRow();
+		System.Data.DataRow currentRow = this.view.Table.NewRow();
+		TableManager.ColumnInfo[] array = this.columns;
+		for (int i = 0; i < array.Length; i++)
+		{
+			TableManager.ColumnInfo column = array[i];
+			if (!column.IsKey)
+			{
+				if (column.IsUpdatable)
+				{
+					currentRow[column.ColumnName] = dataRow[column.ColumnName];
+				}
+			}
+		}
+		// RejectChanges brings back the original values so they can be read. The edits saved in
+		// currentRow are then applied again, which leaves the row modified with the user's values.
+		dataRow.RejectChanges();
+		TableManager.ColumnInfo[] array2 = this.columns;
+		for (int i = 0; i < array2.Length; i++)
+		{
+			TableManager.ColumnInfo column = array2[i];
+			if (!column.IsKey)
+			{
+				if (column.IsUpdatable)
+				{
+					originalRow[column.ColumnName] = dataRow[column.ColumnName];
+					// Writing back only the differing values keeps unedited columns from being
+					// marked as changed.
+					if (!dataRow[column.ColumnName].Equals(currentRow[column.ColumnName]))
+					{
+						dataRow[column.ColumnName] = currentRow[column.ColumnName];
+					}
+				}
+			}
+		}
+		dataRow.EndEdit();
+		// The state codes are 0 when values are unchanged, 1 when the database differs from the
+		// original, 2 when the row is gone, and 3 when a column could not be read or compared.
+		int state = 0;
+		System.Data.DataRow databaseRow = this.view.Table.NewRow();
+		string text = string.Empty;
+		this.queryCommand.Parameters.Clear();
+		TableManager.ColumnInfo[] array3 = this.columns;
+		for (int i = 0; i < array3.Length; i++)
+		{
+			TableManager.ColumnInfo column = array3[i];
+			if (column.IsKey)
+			{
+				System.Data.Common.DbParameter keyParameter = DbFactory.wj(this.container);
+				keyParameter.ParameterName = StringResolver.tm(-1511822198) + column.ColumnName;
+				keyParameter.DbType = column.DbType;
+				keyParameter.Value = dataRow[column.ColumnName];
+				this.queryCommand.Parameters.Add(keyParameter);
+				string placeholder = keyParameter.ParameterName;
+				// OleDb and ODBC bind parameters by position, so a positional placeholder replaces
+				// the name, and parameters must be added in the same order as the key columns
+				// appear in the text.
+				if (this.container == DataContainer.DataConnectOleDb || this.container == DataContainer.DataConnectOdbc)
+				{
+					placeholder = StringResolver.tm(-1511822121);
+				}
+				if (text != string.Empty)
+				{
+					text += StringResolver.tm(-1511822217);
+				}
+				text = text + column.ColumnName + StringResolver.tm(-1511822213) + placeholder;
+			}
+		}
+		string text4 = StringResolver.tm(-1511822227) + this.tableName + StringResolver.tm(-1511822246);
+		text4 = text4 + StringResolver.tm(-1511822270) + text;
+		this.queryCommand.CommandText = text4;
+		System.Data.Common.DbDataReader dbDataReader;
+		try
+		{
+			this.connection.Open();
+			dbDataReader = this.queryCommand.ExecuteReader();
+		}
+		catch
+		{
+			if (this.connection.State == System.Data.ConnectionState.Open)
+			{
+				this.connection.Close();
+			}
+			return ChangeCheckResult.DataAccessExecuteFailRowMissing;
+		}
+		if (dbDataReader.Read())
+		{
+			try
+			{
+				TableManager.ColumnInfo[] array4 = this.columns;
+				for (int i = 0; i < array4.Length; i++)
+				{
+					TableManager.ColumnInfo column = array4[i];
+					if (!column.IsKey)
+					{
+						if (column.IsUpdatable)
+						{
+							databaseRow[column.ColumnName] = dbDataReader[column.ColumnName];
+							// The comparison uses the original values, not the edited ones. A row
+							// edited only locally therefore still counts as unchanged, as long as
+							// nobody else changed it in the database.
+							if (!originalRow[column.ColumnName].Equals(dbDataReader[column.ColumnName]))
+							{
+								state = 1;
+							}
+						}
+					}
+				}
+			}
+			catch
+			{
+				state = 3;
+			}
+		}
+		else
+		{
+			state = 2;
+		}
+		dbDataReader.Close();
+		this.connection.Close();
+		switch (state)
+		{
+		case 0:
+			return ChangeCheckResult.DataAccessExecuteSuccValuesUnchanged;
+		case 1:
+			return ChangeCheckResult.DataAccessExecuteFailValuesChanged;
+		case 2:
+			return ChangeCheckResult.DataAccessExecuteSuccRowDeleted;
+		default:
+			return ChangeCheckResult.DataAccessExecuteFailRowMissing;
+		}
+	}
+
+	public bool AddRow(string[] columnNames, object[] values, bool save)
+	{
+		if (columnNames.Length != values.Length)
+		{
+			string error = StringResolver.tm(-1511821362);
+			throw new System.Exception(error);
+		}
+		bool result;
+		try
+		{
+			System.Data.DataRow dataRow = this.view.Table.NewRow();
+			for (int i = 0; i < columnNames.Length; i++)
+			{
+				dataRow[columnNames[i]] = values[i];
+			}
+			dataRow.EndEdit();
+			this.view.Table.Rows.Add(dataRow);
+			if (save)
+			{
+				result = this.SaveAdded();
+			}
+			else
+			{
+				result = true;
+			}
+		}
+		catch
+		{
+			result = false;
+		}
+		return result;
+	}
+
+	public DeleteResult DeleteRow(int index, bool save)
+	{
+		return this.DeleteRow(this.GetKeyValues(index), save);
+	}
+
+	/// <summary>
+	/// The database copy is checked before anything is deleted. A row changed elsewhere is left
+	/// alone and reported as changed.
+	/// </summary>
+	public DeleteResult DeleteRow(object[] keyValues, bool save)
+	{
+		if (keyValues.Length != this.keyColumns.Length)
+		{
+			string error = StringResolver.tm(-1511821362);
+			throw new System.Exception(error);
+		}
+		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
+		if (dataRow == null)
+		{
+			return DeleteResult.DataSourceAccessRemoveFailEntryMissing;
+		}
+		ChangeCheckResult checkResult = this.CompareWithDatabase(keyValues);
+		switch (checkResult)
+		{
+		case ChangeCheckResult.DataAccessExecuteSuccValuesUnchanged:
+			dataRow.Delete();
+			if (save)
+			{
+				bool flag = this.SaveDeleted();
+				if (flag)
+				{
+					return DeleteResult.DataSourceAccessRemoveSucc;
+				}
+				return DeleteResult.DataSourceAccessRemoveFailEntryMissing;
+			}
+			return DeleteResult.DataSourceAccessRemoveSucc;
+		case ChangeCheckResult.DataAccessExecuteSuccRowMissing:
+			// The row exists only locally, so rejecting its changes detaches it and no database
+			// command is needed.
+			dataRow.RejectChanges();
+			return DeleteResult.DataSourceAccessRemoveSucc;
+		case ChangeCheckResult.DataAccessExecuteSuccRowDeleted:
+			// The row is already gone from the database, so accepting the delete drops it locally
+			// without sending a DELETE.
+			dataRow.Delete();
+			dataRow.AcceptChanges();
+			return DeleteResult.DataSourceAccessRemoveSucc;
+		case ChangeCheckResult.DataAccessExecuteFailValuesChanged:
+			return DeleteResult.DataSourceAccessRemoveFailChanged;
+		}
+		return DeleteResult.DataSourceAccessRemoveFailEntryMissing;
+	}
+
+	public SaveResult SaveRow(int index)
+	{
+		return this.SaveRow(this.GetKeyValues(index));
+	}
+
+	public SaveResult SaveRow(object[] keyValues)
+	{
+		if (keyValues.Length != this.keyColumns.Length)
+		{
+			string error = StringResolver.tm(-1511821362);
+			throw new System.Exception(error);
+		}
+		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
+		if (dataRow == null)
+		{
+			return SaveResult.DataSourceAccessUpdateFailEntryMissing;
+		}
+		// Unchanged rows return at once, without any database round trip.
+		if (dataRow.RowState == System.Data.DataRowState.Unchanged)
+		{
+			return SaveResult.DataSourceAccessUpdateSuccNoUpdate;
+		}
+		ChangeCheckResult checkResult = this.CompareWithDatabase(keyValues);
+		switch (checkResult)
+		{
+		case ChangeCheckResult.DataAccessExecuteSuccValuesUnchanged:
+			if (this.SaveModified())
+			{
+				return SaveResult.DataSourceAccessUpdateSuccDirected;
+			}
+			return SaveResult.DataSourceAccessUpdateFailEntryMissing;
+		case ChangeCheckResult.DataAccessExecuteFailValuesChanged:
+			return SaveResult.DataSourceAccessUpdateFailValuesChanged;
+		case ChangeCheckResult.DataAccessExecuteSuccRowDeleted:
+			return SaveResult.DataSourceAccessUpdateFailEntryDeleted;
+		}
+		return SaveResult.DataSourceAccessUpdateFailEntryMissing;
+	}
+
+	public ConflictChoice RefreshRow(int index)
+	{
+		return this.RefreshRow(this.GetKeyValues(index));
+	}
+
+	/// <summary>
+	/// Overwrites the updatable columns with the database values and accepts them, which discards
+	/// local edits to those columns. When no row matches, the local row is left as it is.
+	/// </summary>
+	public ConflictChoice RefreshRow(object[] keyValues)
+	{
+		ConflictChoice result;
+		if (keyValues.Length != this.keyColumns.Length)
+		{
+			string error = StringResolver.tm(-1511821362);
+			throw new System.Exception(error);
+		}
+		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
+		if (dataRow == null)
+		{
+			result = ConflictChoice.DataSourceAccessSynchronizeFailEntryMissing;
+			return result;
+		}
+		string text = string.Empty;
+		string text2 = string.Empty;
+		this.queryCommand.Parameters.Clear();
+		TableManager.ColumnInfo[] array = this.columns;
+		for (int i = 0; i < array.Length; i++)
+		{
+			TableManager.ColumnInfo column = array[i];
+			if (column.IsKey)
+			{
+				System.Data.Common.DbParameter keyParameter = DbFactory.wj(this.container);
+				keyParameter.ParameterName = StringResolver.tm(-1511822198) + column.ColumnName;
+				keyParameter.DbType = column.DbType;
+				keyParameter.Value = dataRow[column.ColumnName];
+				this.queryCommand.Parameters.Add(keyParameter);
+				string placeholder = keyParameter.ParameterName;
+				if (this.container == DataContainer.DataConnectOleDb || this.container == DataContainer.DataConnectOdbc)
+				{
+					placeholder = StringResolver.tm(-1511822121);
+				}
+				if (text2 != string.Empty)
+				{
+					text2 += StringResolver.tm(-1511822217);
+				}
+				text2 = text2 + column.ColumnName + StringResolver.tm(-1511822213) + placeholder;
+			}
+		}
+		text = text + StringResolver.tm(-1511822227) + this.tableName + StringResolver.tm(-1511822246);
+		text = text + StringResolver.tm(-1511822270) + text2;
+		this.queryCommand.CommandText = text;
+		ConflictChoice result2;
+		try
+		{
+			this.connection.Open();
+			System.Data.Common.DbDataReader dbDataReader = this.queryCommand.ExecuteReader();
+			if (dbDataReader.Read())
+			{
+				try
+				{
+					TableManager.ColumnInfo[] array2 = this.columns;
+					for (int i = 0; i < array2.Length; i++)
+					{
+						TableManager.ColumnInfo column = array2[i];
+						if (!column.IsKey)
+						{
+							if (column.IsUpdatable)
+							{
+								dataRow[column.ColumnName] = dbDataReader[column.ColumnName];
+							}
+						}
+					}
+					dataRow.EndEdit();
+					dataRow.AcceptChanges();
+					dbDataReader.Close();
+					this.connection.Close();
+					result2 = ConflictChoice.DataSourceAccessSynchronizeSucc;
+				}
+				catch
+				{
+					dbDataReader.Close();
+					if (this.connection.State == System.Data.ConnectionState.Open)
+					{
+						this.connection.Close();
+					}
+					result2 = ConflictChoice.DataSourceAccessSynchronizeFailEntryMissing;
+				}
+			}
+			else
+			{
+				dbDataReader.Close();
+				this.connection.Close();
+				result2 = ConflictChoice.DataSourceAccessSynchronizeSuccNoUpdate;
+			}
+		}
+		catch
+		{
+			if (this.connection.State == System.Data.ConnectionState.Open)
+			{
+				this.connection.Close();
+			}
+			result2 = ConflictChoice.DataSourceAccessSynchronizeFailEntryMissing;
+		}
+		return result2;
+	}
+
+	/// <summary>
+	/// Key values come back in keyColumns order, which is the order Find and the other key-based
+	/// calls expect.
+	/// </summary>
+	public object[] GetKeyValues(int index)
+	{
+		int num = this.keyColumns.Length;
+		object[] array = new object[num];
+		if (this.view[index] == null)
+		{
+			return null;
+		}
+		for (int i = 0; i < num; i++)
+		{
+			array[i] = this.view[index][this.keyColumns[i]];
+		}
+		return array;
+	}
+
+	/// <summary>
+	/// Returns the view position of the first row whose key columns all equal the given values, or
+	/// -1 when no row matches. Equals is used, so the key values must be of the same CLR types as
+	/// the column values.
+	/// </summary>
+	public int IndexOfKey(object[] keyValues)
+	{
+		if (keyValues.Length != this.keyColumns.Length)
+		{
+			string error = StringResolver.tm(-1511821362);
+			throw new System.Exception(error);
+		}
+		int result = -1;
+		for (int i = 0; i < this.view.Count; i++)
+		{
+			int num = 0;
+			for (int j = 0; j < this.keyColumns.Length; j++)
+			{
+				if (this.view[i][this.keyColumns[j]].Equals(keyValues[j]))
+				{
+					num++;
+				}
+			}
+			if (num == this.keyColumns.Length)
+			{
+				result = i;
+				break;
+			}
+		}
+		return result;
+	}
+
+	/// <summary>
+	/// Reads only the schema of the whole table, with key info. On failure it returns without
+	/// changing columns, keyColumns or updatableColumns.
+	/// </summary>
+	private void ReadSchema()
+	{
+		string text = StringResolver.tm(-1511822227) + this.tableName;
+		this.queryCommand.Parameters.Clear();
+		this.queryCommand.CommandText = text;
+		this.schemaAdapter.SelectCommand = this.queryCommand;
+		System.Data.Common.DbDataReader dbDataReader;
+		System.Data.DataTable schemaTable;
+		int fieldCount;
+		try
+		{
+			this.connection.Open();
+			dbDataReader = this.queryCommand.ExecuteReader(System.Data.CommandBehavior.KeyInfo);
+			schemaTable = dbDataReader.GetSchemaTable();
+			fieldCount = dbDataReader.FieldCount;
+			dbDataReader.Close();
+			this.connection.Close();
+		}
+		catch
+		{
+			if (this.connection.State == System.Data.ConnectionState.Open)
+			{
+				this.connection.Close();
+			}
+			return;
+		}
+		this.columns = new TableManager.ColumnInfo[fieldCount];
+		for (int i = 0; i < fieldCount; i++)
+		{
+			this.columns[i].ColumnName = schemaTable.Rows[i][StringResolver.tm(-1511822281)].ToString();
+			this.columns[i].Ordinal = i;
+			try
+			{
+				this.columns[i].Size = int.Parse(schemaTable.Rows[i][StringResolver.tm(-1511822304)].ToString());
+			}
+			catch
+			{
+			}
+			try
+			{
+				this.columns[i].ClrType = System.Type.GetType(schemaTable.Rows[i][StringResolver.tm(-1511822319)].ToString(), true, true);
+			}
+			catch
+			{
+				this.columns[i].ClrType = typeof(object);
+			}
+			this.columns[i].DbType = this.GetDbType(this.columns[i].ClrType);
+			// A non-empty list from SetUpdatableColumns overrides the provider's read-only flags.
+			// Only the columns named in it become updatable.
+			if (this.updatableColumns != null && this.updatableColumns.Length != 0)
+			{
+				this.columns[i].IsUpdatable = false;
+				string[] array = this.updatableColumns;
+				for (int j = 0; j < array.Length; j++)
+				{
+					string text2 = array[j];
+					if (text2 == this.columns[i].ColumnName)
+					{
+						this.columns[i].IsUpdatable = true;
+						break;
+					}
+				}
+			}
+			else
+			{
+				bool flag;
+				try
+				{
+					flag = bool.Parse(schemaTable.Rows[i][StringResolver.tm(-1511822336)].ToString());
+				}
+				catch
+				{
+					// A read-only flag that cannot be parsed counts as read-only, so such a column
+					// is never written.
+					flag = true;
+				}
+				this.columns[i].IsUpdatable = !flag;
+			}
+			try
+			{
+				// A key flag that cannot be parsed leaves IsKey false.
+				this.columns[i].IsKey = bool.Parse(schemaTable.Rows[i][StringResolver.tm(-1511822095)].ToString());
+			}
+			catch
+			{
+			}
+		}
+		System.Collections.ArrayList arrayList = new System.Collections.ArrayList();
+		System.Collections.ArrayList arrayList2 = new System.Collections.ArrayList();
+		TableManager.ColumnInfo[] array2 = this.columns;
+		for (int i = 0; i < array2.Length; i++)
+		{
+			TableManager.ColumnInfo column = array2[i];
+			if (column.IsKey)
+			{
+				arrayList.Add(column.ColumnName);
+			}
+			if (column.IsUpdatable)
+			{
+				arrayList2.Add(column.ColumnName);
+			}
+		}
+		this.keyColumns = (string[])arrayList.ToArray(typeof(string));
+		// This replaces any list set by SetUpdatableColumns with the names actually matched in the
+		// result. Names that match no column are dropped.
+		this.updatableColumns = (string[])arrayList2.ToArray(typeof(string));
+	}
+
+	/// <summary>
+	/// Maps a CLR type to a DbType through the enum's type converter by name. For example, Int32
+	/// gives DbType.Int32 and String gives DbType.String. A name that is not a DbType member falls
+	/// back to DbType.Object.
+	/// </summary>
+	private System.Data.DbType GetDbType(System.Type type)
+	{
+		System.Data.DbType result = System.Data.DbType.AnsiString;
+		System.ComponentModel.TypeConverter converter = System.ComponentModel.TypeDescriptor.GetConverter(result);
+		if (converter.CanConvertFrom(type))
+		{
+			result = (System.Data.DbType)converter.ConvertFrom(type.Name);
+		}
+		else
+		{
+			try
+			{
+				result = (System.Data.DbType)converter.ConvertFrom(type.Name);
+			}
+			catch
+			{
+				result = System.Data.DbType.Object;
+			}
+		}
+		return result;
+	}
+
+	/// <summary>
+	/// Parameters are added with all updatable columns first, then all key columns. This must match
+	/// the order of placeholders in the SET and WHERE parts, because OleDb and ODBC bind by
+	/// position. Keys are bound to their original version, so rows whose key was edited are still
+	/// found.
+	/// </summary>
+	private void BuildUpdateCommand()
+	{
+		TableManager.ColumnInfo[] array = this.columns;
+		for (int i = 0; i < array.Length; i++)
+		{
+			TableManager.ColumnInfo column = array[i];
+			System.Data.Common.DbParameter dbParameter = DbFactory.wj(this.container);
+			if (column.IsUpdatable)
+			{
+				dbParameter.ParameterName = StringResolver.tm(-1511822107) + column.ColumnName;
+				dbParameter.SourceColumn = column.ColumnName;
+				dbParameter.DbType = column.DbType;
+				dbParameter.Size = column.Size;
+				this.adapter.UpdateCommand.Parameters.Add(dbParameter);
+			}
+		}
+		array = this.columns;
+		for (int i = 0; i < array.Length; i++)
+		{
+			TableManager.ColumnInfo column = array[i];
+			System.Data.Common.DbParameter dbParameter2 = DbFactory.wj(this.container);
+			if (column.IsKey)
+			{
+				dbParameter2.ParameterName = StringResolver.tm(-1511822098) + column.ColumnName;
+				dbParameter2.SourceColumn = column.ColumnName;
+				dbParameter2.DbType = column.DbType;
+				dbParameter2.Size = column.Size;
+				dbParameter2.SourceVersion = System.Data.DataRowVersion.Original;
+				this.adapter.UpdateCommand.Parameters.Add(dbParameter2);
+			}
+		}
+		string text = string.Empty;
+		string text2 = string.Empty;
+		array = this.columns;
+		for (int i = 0; i < array.Length; i++)
+		{
+			TableManager.ColumnInfo column = array[i];
+			string text3 = string.Empty;
+			string text4 = string.Empty;
+			switch (this.container)
+			{
+			case DataContainer.DataConnectSqLite:
+			case DataContainer.DataConnectSqlServer:
+			case DataContainer.DataConnectOracleDb:
+				text3 = StringResolver.tm(-1511822107) + column.ColumnName;
+				text4 = StringResolver.tm(-1511822098) + column.ColumnName;
+				break;
+			case DataContainer.DataConnectOleDb:
+			case DataContainer.DataConnectOdbc:
+				text3 = StringResolver.tm(-1511822121);
+				text4 = StringResolver.tm(-1511822121);
+				break;
+			}
+			if (column.IsUpdatable)
+			{
+				if (text != string.Empty)
+				{
+					text += StringResolver.tm(-1511822113);
+				}
+				text = string.Concat(new string[]
+				{
+					text,
+					StringResolver.tm(-1511822144),
+					column.ColumnName,
+					StringResolver.tm(-1511822136),
+					text3,
+					StringResolver.tm(-1511822246)
+				});
+			}
+			if (column.IsKey)
+			{
+				if (text2 != string.Empty)
+				{
+					text2 += StringResolver.tm(-1511822157);
+				}
+				text2 = string.Concat(new string[]
+				{
+					text2,
+					StringResolver.tm(-1511822170),
+					column.ColumnName,
+					StringResolver.tm(-1511822136),
+					text4,
+					StringResolver.tm(-1511822161)
+				});
+			}
+		}
+		string text5 = string.Concat(new string[]
+		{
+			StringResolver.tm(-1511822192),
+			this.tableName,
+			StringResolver.tm(-1511822202),
+			text,
+			StringResolver.tm(-1511822270),
+			text2
+		});
+		this.updateCommand.CommandText = text5;
+	}
+
+	/// <summary>
+	/// The insert writes both key and updatable columns. Columns and values are listed in one loop,
+	/// which keeps the names, placeholders and parameters in the same order.
+	/// </summary>
+	private void BuildInsertCommand()
+	{
+		TableManager.ColumnInfo[] array = this.columns;
+		for (int i = 0; i < array.Length; i++)
+		{
+			TableManager.ColumnInfo column = array[i];
+			System.Data.Common.DbParameter dbParameter = DbFactory.wj(this.container);
+			if (column.IsKey || column.IsUpdatable)
+			{
+				dbParameter.ParameterName = StringResolver.tm(-1511822198) + column.ColumnName;
+				dbParameter.SourceColumn = column.ColumnName;
+				dbParameter.DbType = column.DbType;
+				dbParameter.Size = column.Size;
+				this.adapter.InsertCommand.Parameters.Add(dbParameter);
+			}
+		}
+		string text = string.Empty;
+		string text2 = string.Empty;
+		array = this.columns;
+		for (int i = 0; i < array.Length; i++)
+		{
+			TableManager.ColumnInfo column = array[i];
+			string text3 = string.Empty;
+			switch (this.container)
+			{
+			case DataContainer.DataConnectSqLite:
+			case DataContainer.DataConnectSqlServer:
+			case DataContainer.DataConnectOracleDb:
+				text3 = StringResolver.tm(-1511822198) + column.ColumnName;
+				break;
+			case DataContainer.DataConnectOleDb:
+			case DataContainer.DataConnectOdbc:
+				text3 = StringResolver.tm(-1511822121);
+				break;
+			}
+			if (column.IsKey || column.IsUpdatable)
+			{
+				if (text != string.Empty)
+				{
+					text += StringResolver.tm(-1511822113);
+				}
+				text = string.Concat(new string[]
+				{
+					text,
+					StringResolver.tm(-1511822144),
+					column.ColumnName,
+					StringResolver.tm(-1511821966)
+				});
+				if (text2 != string.Empty)
+				{
+					text2 += StringResolver.tm(-1511822113);
+				}
+				text2 = text2 + text3 + StringResolver.tm(-1511822246);
+			}
+		}
+		string text4 = string.Concat(new string[]
+		{
+			StringResolver.tm(-1511821957),
+			this.tableName,
+			StringResolver.tm(-1511821994),
+			text,
+			StringResolver.tm(-1511821985),
+			text2,
+			StringResolver.tm(-1511822008)
+		});
+		this.insertCommand.CommandText = text4;
+	}
+
+	/// <summary>
+	/// Rows are matched on their original key values only. Other columns are not checked, so
+	/// concurrency is left to CompareWithDatabase.
+	/// </summary>
+	private void BuildDeleteCommand()
+	{
+		TableManager.ColumnInfo[] array = this.columns;
+		for (int i = 0; i < array.Length; i++)
+		{
+			TableManager.ColumnInfo column = array[i];
+			System.Data.Common.DbParameter dbParameter = DbFactory.wj(this.container);
+			if (column.IsKey)
+			{
+				dbParameter.ParameterName = StringResolver.tm(-1511822198) + column.ColumnName;
+				dbParameter.SourceColumn = column.ColumnName;
+				dbParameter.DbType = column.DbType;
+				dbParameter.Size = column.Size;
+				dbParameter.SourceVersion = System.Data.DataRowVersion.Original;
+				this.adapter.DeleteCommand.Parameters.Add(dbParameter);
+			}
+		}
+		string text = string.Empty;
+		array = this.columns;
+		for (int i = 0; i < array.Length; i++)
+		{
+			TableManager.ColumnInfo column = array[i];
+			string text2 = string.Empty;
+			switch (this.container)
+			{
+			case DataContainer.DataConnectSqLite:
+			case DataContainer.DataConnectSqlServer:
+			case DataContainer.DataConnectOracleDb:
+				text2 = StringResolver.tm(-1511822198) + column.ColumnName;
+				break;
+			case DataContainer.DataConnectOleDb:
+			case DataContainer.DataConnectOdbc:
+				text2 = StringResolver.tm(-1511822121);
+				break;
+			}
+			if (column.IsKey)
+			{
+				if (text != string.Empty)
+				{
+					text += StringResolver.tm(-1511822157);
+				}
+				text = string.Concat(new string[]
+				{
+					text,
+					StringResolver.tm(-1511822170),
+					column.ColumnName,
+					StringResolver.tm(-1511822136),
+					text2,
+					StringResolver.tm(-1511822161)
+				});
+			}
+		}
+		string text3 = StringResolver.tm(-1511822032) + this.tableName + StringResolver.tm(-1511822045) + text;
+		this.deleteCommand.CommandText = text3;
+	}
+}
