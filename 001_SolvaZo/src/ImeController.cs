@@ -346,3 +346,13 @@ public sealed class ImeController
         }
     }
 }
+
+/// <summary>
+/// 入力モード（半角・全角・全角ひらがな）
+/// </summary>
+public enum KanaMode
+{
+    Narrow,
+    Wide,
+    WideHiragana
+}

@@ -41,7 +41,7 @@ Public NotInheritable Class AccessProvider
         End Get
     End Property
 
-    Public Function Exists() As Boolean
+    Public Overrides Function Exists() As Boolean
         Return File.Exists(_dbFilePath)
     End Function
 

@@ -9,7 +9,7 @@ Partial Public NotInheritable Class AddressLookupForm
     ''' Set when a phone combo loses focus; cleared after EndEdit on the next move.
     ''' </summary>
     Private comboChanged As Boolean
-    Private inputHistory As New InputHistoryManager()
+    Private inputHistory As New ImeController()
     Private yubinService As AddressService
 
     Public Sub New()
@@ -201,7 +201,7 @@ Partial Public NotInheritable Class AddressLookupForm
             Return
         End If
 
-        fileName = FileDialogHelper.kb("CSV出力", String.Empty, String.Empty, "csv")
+        fileName = FileDialogs.SaveFile("CSV出力", String.Empty, String.Empty, "csv")
 
         ' An empty file name ends the export without writing anything.
         If fileName = String.Empty Then
@@ -276,7 +276,7 @@ Partial Public NotInheritable Class AddressLookupForm
                     yubinService = Nothing
                 Else
                     Dim sysDb = New SqlServerProvider(AppConfig.tx.SysDatabaseConnectionStringSql, AppConfig.tx.YubinDatabaseConnectionStringSql)
-                    If sysDb.DataSource() Then
+                    If sysDb.Exists() Then
                         yubinService = New AddressService(AppConfig.ty, AppConfig.tx.YubinDatabaseConnectionStringSql)
 
                         ' A connection that opens but then fails akz is treated the same as no
@@ -486,7 +486,7 @@ Partial Public NotInheritable Class AddressLookupForm
 
         SetupControls()
 
-        inputHistory.jz(textBoxSei, textBoxMei)
+        inputHistory.Attach(textBoxSei, textBoxMei)
     End Sub
 
     ''' <summary>
@@ -512,7 +512,7 @@ Partial Public NotInheritable Class AddressLookupForm
             ini.WriteValue(Me.Name, "SplitterDistance", splitContainerMain.SplitterDistance.ToString())
         End If
 
-        inputHistory.ajt()
+        inputHistory.Detach()
     End Sub
 
     Private Sub Form_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize

@@ -24,6 +24,8 @@ Partial Public NotInheritable Class AppEditForm
     Private mSelectedComboText As String = String.Empty
     ' 구성 정보: 선택된 사용자 콤보박스 값
     Private mSelectedComboIndex As String = String.Empty
+    ' 메시지 상자 제목
+    Private ReadOnly c_DefaultTitle As String = Application.ProductName
 
 
     ''' <summary>

@@ -13,7 +13,7 @@ Public NotInheritable Class DataBrowserForm
     ''' Set when the combo box is entered and cleared on the next Move, which then runs AddNew once.
     ''' </summary>
     Private m_isNewData As Boolean
-    Private m_adaTextFilter As New InputHistoryManager()
+    Private m_adaTextFilter As New ImeController()
 
 #Region " GUIイベント処理 "
 
@@ -242,7 +242,7 @@ Public NotInheritable Class DataBrowserForm
         Me.awSplitContainer1.Panel2MinSize = 273
 
         Me.ControleControls()
-        Me.m_adaTextFilter.jz(Me.awTextBoxCaption, Me.awTextBoxId)
+        Me.m_adaTextFilter.Attach(Me.awTextBoxCaption, Me.awTextBoxId)
 
     End Sub
 
@@ -266,7 +266,7 @@ Public NotInheritable Class DataBrowserForm
             , awSplitContainer1.SplitterDistance.ToString)
         End If
 
-        Me.m_adaTextFilter.ajt()
+        Me.m_adaTextFilter.Detach()
 
     End Sub
 
@@ -289,7 +289,7 @@ Public NotInheritable Class DataBrowserForm
     Private Sub Navigate_Updating _
         (ByVal sender As Object _
         , ByVal e As ExecutionEventArgs) _
-        Handles awDbNavigate1.ActionCompleted
+        Handles awDbNavigate1.NavigateRequested
 
         ' The editor and timestamp are set for every action. Insert then adds the section, the
         ' next number, the editor and the timestamp as columns.
@@ -327,7 +327,7 @@ Public NotInheritable Class DataBrowserForm
     Private Sub Navigate_Updated _
         (ByVal sender As Object _
         , ByVal e As ActionEventArgs) _
-        Handles awDbNavigate1.NavigateRequested
+        Handles awDbNavigate1.ActionCompleted
 
         ControleControls()
 

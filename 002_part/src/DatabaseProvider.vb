@@ -4,6 +4,8 @@
 ''' </summary>
 Public MustInherit Class DatabaseProvider
 
+    MustOverride Function Exists() As Boolean
+
     MustOverride Function Create() As Boolean
 
     MustOverride Function Delete() As Boolean

@@ -42,7 +42,7 @@ Partial Public Class MainForm
 
             Case AwDatabaseType.SQLite
 
-                databaseFile = FileDialogHelper.SelectExistingFile(StringTable.Get(-1499427639), String.Empty, String.Empty, StringTable.Get(-1499427620))
+                databaseFile = FileDialogs.OpenFile(StringTable.Get(-1499427639), String.Empty, String.Empty, StringTable.Get(-1499427620))
                 ' An empty path ends the login with False and leaves the current connection
                 ' untouched.
                 If databaseFile = String.Empty Then
@@ -66,7 +66,7 @@ Partial Public Class MainForm
 
             Case AwDatabaseType.SqlServerCompact
 
-                databaseFile = FileDialogHelper.SelectExistingFile(StringTable.Get(-1499427639), String.Empty, String.Empty, StringTable.Get(-1499427667))
+                databaseFile = FileDialogs.OpenFile(StringTable.Get(-1499427639), String.Empty, String.Empty, StringTable.Get(-1499427667))
                 If databaseFile = String.Empty Then
                     Return False
                 End If
@@ -74,7 +74,7 @@ Partial Public Class MainForm
 
             Case AwDatabaseType.JetDatabase
 
-                databaseFile = FileDialogHelper.SelectExistingFile(StringTable.Get(-1499427639), String.Empty, String.Empty, StringTable.Get(-1499427741))
+                databaseFile = FileDialogs.OpenFile(StringTable.Get(-1499427639), String.Empty, String.Empty, StringTable.Get(-1499427741))
                 If databaseFile = String.Empty Then
                     Return False
                 End If
@@ -168,7 +168,7 @@ Partial Public Class MainForm
 
             Case AwDatabaseType.SQLite
 
-                databaseFile = FileDialogHelper.SelectNewFile(StringTable.Get(-1499427639), String.Empty, String.Empty, StringTable.Get(-1499427620))
+                databaseFile = FileDialogs.SaveFile(StringTable.Get(-1499427639), String.Empty, String.Empty, StringTable.Get(-1499427620))
                 If databaseFile = String.Empty Then
                     Return False
                 End If
@@ -191,7 +191,7 @@ Partial Public Class MainForm
 
             Case AwDatabaseType.SqlServerCompact
 
-                databaseFile = FileDialogHelper.SelectNewFile(StringTable.Get(-1499427639), String.Empty, String.Empty, StringTable.Get(-1499427667))
+                databaseFile = FileDialogs.SaveFile(StringTable.Get(-1499427639), String.Empty, String.Empty, StringTable.Get(-1499427667))
                 If databaseFile = String.Empty Then
                     Return False
                 End If
@@ -200,7 +200,7 @@ Partial Public Class MainForm
 
             Case AwDatabaseType.JetDatabase
 
-                databaseFile = FileDialogHelper.SelectNewFile(StringTable.Get(-1499427639), String.Empty, String.Empty, StringTable.Get(-1499427741))
+                databaseFile = FileDialogs.SaveFile(StringTable.Get(-1499427639), String.Empty, String.Empty, StringTable.Get(-1499427741))
                 If databaseFile = String.Empty Then
                     Return False
                 End If
@@ -212,7 +212,7 @@ Partial Public Class MainForm
         ' Check for an existing database
         isOverwrite = False
         If provider IsNot Nothing Then
-            isOverwrite = provider.DataSource()
+            isOverwrite = provider.Exists()
         End If
 
         Dim processId As String
@@ -933,9 +933,8 @@ Partial Public Class MainForm
                     Return False
                 End If
                 Dim provider As DatabaseProvider = DatabaseFactory.CreateProvider(AppConfig.Settings.SysDatabaseConnectionStringSql, AppConfig.Settings.YubinDatabaseConnectionStringSql)
-                ' True from DataSource() is treated as an existing postal-code database and
-                ' triggers the overwrite warning below.
-                fileExists = provider.DataSource()
+                ' An existing postal-code database triggers the overwrite warning below.
+                fileExists = provider.Exists()
             Case AwDatabaseType.SqlServerCompact
                 fileExists = File.Exists(AppConfig.YubinFileSqlce)
             Case AwDatabaseType.JetDatabase

@@ -44,7 +44,7 @@ Public NotInheritable Class SqlCeProvider
 
 #End Region
 
-    Public Function Exists() As Boolean
+    Public Overrides Function Exists() As Boolean
         Return File.Exists(_connection.DataSource)
     End Function
 

@@ -48,7 +48,7 @@ Public NotInheritable Class SqlServerProvider
         Return _dbConnection.Database
     End Function
 
-    Public Function Exists() As Boolean
+    Public Overrides Function Exists() As Boolean
         Dim result As Boolean = False
 
         ' The name goes in as a parameter, so it needs no quoting here.

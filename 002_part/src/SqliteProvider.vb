@@ -44,7 +44,7 @@ Public NotInheritable Class SqliteProvider
 
 #End Region
 
-    Public Function Exists() As Boolean
+    Public Overrides Function Exists() As Boolean
         Return File.Exists(_databaseFile)
     End Function
 

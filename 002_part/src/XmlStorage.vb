@@ -31,6 +31,14 @@ Public NotInheritable Class XmlStorage
         Return True
     End Function
 
+    Public Function Save(ByVal obj As [Object]) As Boolean
+        Return SaveToFile(obj)
+    End Function
+
+    Public Function Load() As [Object]
+        Return LoadFromFile()
+    End Function
+
     Public Function LoadFromFile() As [Object]
         ' A missing file, an unreadable file and invalid XML all give Nothing, so callers cannot
         ' tell them apart.
