@@ -591,7 +591,7 @@ Partial Public NotInheritable Class AddressLookupForm
         ' which action runs.
         Select Case toolStrip1.Items.IndexOf(e.ClickedItem)
             Case 1
-                Dim dialog As Form = New RowFilterDialog(awDbNavigate1.GetRecordSet().aht())
+                Dim dialog As Form = New RowFilterDialog(awDbNavigate1.GetRecordSet().GetView())
                 dialog.ShowDialog(Me)
 
                 UpdateControlState()

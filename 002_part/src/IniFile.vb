@@ -1,6 +1,7 @@
 Public NotInheritable Class IniFile
 
-    <System.Runtime.InteropServices.DllImport("kernel32.dll", CharSet:=System.Runtime.InteropServices.CharSet.Ansi)> _
+    ' The profile calls of kernel32 do not exist here; these two read and write the same
+    ' "[section]" and "key=value" lines in managed code.
     Private Shared Function GetPrivateProfileString( _
         ByVal lpSection As String, _
         ByVal lpKey As String, _
@@ -9,15 +10,55 @@ Public NotInheritable Class IniFile
         ByVal nSize As Integer, _
         ByVal lpFileName As String) _
     As Integer
+        Dim value As String = lpDefault
+        Dim lines As New List(Of String)
+        Dim index As Integer = FindProfileKey(lpSection, lpKey, lpFileName, lines)
+        If index >= 0 AndAlso index < lines.Count AndAlso lines(index).Contains("=") Then
+            value = lines(index).Substring(lines(index).IndexOf("="c) + 1).Trim()
+        End If
+        If value.Length > nSize - 1 Then value = value.Substring(0, nSize - 1)
+        lpString.Append(value)
+        Return value.Length
     End Function
 
-    <System.Runtime.InteropServices.DllImport("kernel32.dll", CharSet:=System.Runtime.InteropServices.CharSet.Ansi)> _
     Private Shared Function WritePrivateProfileString( _
         ByVal lpSection As String, _
         ByVal lpKey As String, _
         ByVal lpValue As String, _
         ByVal lpFileName As String) _
     As Integer
+        Dim lines As New List(Of String)
+        Dim index As Integer = FindProfileKey(lpSection, lpKey, lpFileName, lines)
+        If index >= 0 AndAlso index < lines.Count AndAlso lines(index).Contains("=") Then
+            lines(index) = lpKey & "=" & lpValue
+        ElseIf index >= 0 Then
+            lines.Insert(index, lpKey & "=" & lpValue)
+        Else
+            lines.Add("[" & lpSection & "]")
+            lines.Add(lpKey & "=" & lpValue)
+        End If
+        System.IO.File.WriteAllLines(lpFileName, lines)
+        Return 1
+    End Function
+
+    ''' <summary>
+    ''' Reads the file into lines and gives the line of the key in the section; without the key,
+    ''' the line after the section's last entry; without the section, -1.
+    ''' </summary>
+    Private Shared Function FindProfileKey(ByVal section As String, ByVal key As String, ByVal fileName As String, ByVal lines As List(Of String)) As Integer
+        If System.IO.File.Exists(fileName) Then lines.AddRange(System.IO.File.ReadAllLines(fileName))
+        Dim sectionEnd As Integer = -1
+        For i As Integer = 0 To lines.Count - 1
+            Dim line As String = lines(i).Trim()
+            If line.StartsWith("[") Then
+                If sectionEnd >= 0 Then Exit For
+                If String.Equals(line, "[" & section & "]", StringComparison.OrdinalIgnoreCase) Then sectionEnd = i + 1
+            ElseIf sectionEnd >= 0 AndAlso line <> String.Empty Then
+                If String.Equals(line.Split("="c)(0).Trim(), key, StringComparison.OrdinalIgnoreCase) Then Return i
+                sectionEnd = i + 1
+            End If
+        Next
+        Return sectionEnd
     End Function
 
     Private _filePath As String

@@ -14,10 +14,10 @@ Public NotInheritable Class PrintOptionsForm
         Public ServerName As String
         Public PrinterName As String
         Public ShareName As String
+        Public PortName As String
+        Public DriverName As String
         Public Comment As String
         Public Location As String
-        Public DriverName As String
-        Public PortName As String
         Public DevModeHandle As IntPtr
         Public SeparatorFile As String
         Public PrintProcessor As String
@@ -223,13 +223,9 @@ Public NotInheritable Class PrintOptionsForm
         'インストールされているプリンタを列挙する
         Dim fPrinters As New ArrayList
         Dim defaultIndex As Integer = 0
-        Dim needed As Integer = 0
-        ' The first call only returns the needed length in characters. If no name matches,
-        ' defaultIndex stays 0.
-        GetDefaultPrinter(Nothing, needed)
-
-        Dim defaultPrinter As New System.Text.StringBuilder(needed)
-        GetDefaultPrinter(defaultPrinter, needed)
+        ' A new PrinterSettings names the default printer. If no name matches, defaultIndex
+        ' stays 0.
+        Dim defaultPrinter As String = New PrinterSettings().PrinterName
 
         For Each printer As String In PrinterSettings.InstalledPrinters
             fPrinters.Add(printer)

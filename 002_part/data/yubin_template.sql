@@ -1,0 +1,8 @@
+CREATE TABLE yubin (
+    zip_code NVARCHAR(7) NOT NULL,
+    pref NVARCHAR(10) NOT NULL,
+    city NVARCHAR(50) NOT NULL,
+    town NVARCHAR(100) NOT NULL,
+    address NVARCHAR(100) NOT NULL,
+    other NVARCHAR(100) NOT NULL
+);
