@@ -201,7 +201,7 @@ Partial Public NotInheritable Class AddressLookupForm
             Return
         End If
 
-        fileName = FileDialogs.SaveFile("CSV出力", String.Empty, String.Empty, "csv")
+        fileName = FileDialogs.SaveFile("CSV出力", String.Empty, String.Empty, "csv|*.csv")
 
         ' An empty file name ends the export without writing anything.
         If fileName = String.Empty Then
@@ -533,8 +533,8 @@ Partial Public NotInheritable Class AddressLookupForm
 
         Select Case e.GetSource()
             Case ActionKind.AddNew
-                ' Only a new row also gets editor_id, regist_datetime and the GetNewId result.
-                e.SetColumnNames(New String() {"editor_id", "regist_datetime", "editor_pc", "guid"})
+                ' Only a new row also gets editor_id and its point_id, the GetNewId result.
+                e.SetColumnNames(New String() {"editor_id", "point_id", "editor_pc", "guid"})
                 e.SetColumnValues(New Object() {AppConfig.tx.EditorId, GetNewId(), AppConfig.tx.EditorId, Convert.ToDateTime(AppConfig.uj(Date.Now))})
             Case ActionKind.Update
                 If Not ValidateInput() Then

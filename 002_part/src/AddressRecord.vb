@@ -59,4 +59,52 @@ Public NotInheritable Class AddressRecord
         Return _other
     End Function
 
+    Public Function jy() As String
+        Return ti()
+    End Function
+
+    Public Function jz() As String
+        Return tj()
+    End Function
+
+    Public Function ka() As String
+        Return tk()
+    End Function
+
+    Public Function kb() As String
+        Return tl()
+    End Function
+
+    Public Function kc() As String
+        Return tm()
+    End Function
+
+    Public Function kh() As String
+        Return tr()
+    End Function
+
+    Public Function GetZipCode() As String
+        Return ti()
+    End Function
+
+    Public Function GetPref() As String
+        Return tj()
+    End Function
+
+    Public Function GetCity() As String
+        Return tk()
+    End Function
+
+    Public Function GetTown() As String
+        Return tl()
+    End Function
+
+    Public Function GetAddress() As String
+        Return tm()
+    End Function
+
+    Public Function GetOther() As String
+        Return tr()
+    End Function
+
 End Class

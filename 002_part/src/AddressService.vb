@@ -107,4 +107,16 @@ Public NotInheritable Class AddressService
         Return records
     End Function
 
+    Public Function je(ByVal zipCode As String) As AddressRecord()
+        Return se(zipCode)
+    End Function
+
+    Public Function jf(ByVal address As String) As AddressRecord()
+        Return sf(address)
+    End Function
+
+    Public Function je(ByVal typedAddress As String, ByVal foundAddress As String) As String
+        Return se(typedAddress, foundAddress)
+    End Function
+
 End Class

@@ -16,6 +16,8 @@ Public NotInheritable Class AppConfig
     Public Shared YubinConnectionString As String = String.Empty
     Public Shared EditorName As String = String.Empty
     Public Shared LastMessage As String = String.Empty
+    Public Shared ConnectionInfo As String = String.Empty
+    Public Shared DatabaseName As String = String.Empty
     Public Shared ProcessorArchitecture As System.Reflection.ProcessorArchitecture
 
     ''' <summary>

@@ -57,7 +57,7 @@ Partial Public NotInheritable Class AppEditForm
     End Function
 
     ''' <summary>
-    ''' Set before the dialog is shown. Load parses this as an integer combo index.
+    ''' Set before the dialog is shown. Load selects the editor with this value.
     ''' </summary>
     Public Sub SetSelectedValue(ByVal value As String)
         Me.mSelectedComboIndex = value
@@ -65,6 +65,18 @@ Partial Public NotInheritable Class AppEditForm
 
     Public Function GetSelectedText() As String
         Return Me.mSelectedComboText
+    End Function
+
+    Public Function GetEditorId() As String
+        Return Me.GetSelectedValue()
+    End Function
+
+    Public Sub SetEditorId(ByVal value As String)
+        Me.SetSelectedValue(value)
+    End Sub
+
+    Public Function GetUserName() As String
+        Return Me.GetSelectedText()
     End Function
 
 #End Region
@@ -87,11 +99,11 @@ Partial Public NotInheritable Class AppEditForm
             Me.radioMode2.Checked = True
         End If
 
-        ' A value that does not parse or is out of range is ignored, so the combo keeps its
-        ' default selection.
+        ' A value that matches no editor is ignored, so the combo keeps its default
+        ' selection.
         Try
             If Not Me.mSelectedComboIndex = String.Empty Then
-                Me.comboUser.SelectedIndex = Integer.Parse(Me.mSelectedComboIndex)
+                Me.comboUser.SelectedValue = Me.mSelectedComboIndex
             End If
         Catch
         End Try
@@ -143,6 +155,7 @@ Partial Public NotInheritable Class AppEditForm
                 Me.textPwd.Text = String.Empty
                 Me.textPwd.Focus()
                 e.Cancel = True
+                Return
             End If
 
             Me.mSelectedComboIndex = Me.comboUser.SelectedValue.ToString()

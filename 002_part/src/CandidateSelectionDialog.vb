@@ -53,4 +53,8 @@ Public NotInheritable Class CandidateSelectionDialog
         Me._selectedIndex = Me.listCandidate.SelectedIndex
     End Sub
 
+    Public Function xf() As Integer
+        Return GetSelectedIndex()
+    End Function
+
 End Class

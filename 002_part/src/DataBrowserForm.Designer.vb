@@ -20,7 +20,7 @@ Partial Class DataBrowserForm
     Private WithEvents awDbNavigate1 As RecordNavigator
     Private awSplitContainer1 As System.Windows.Forms.SplitContainer
     Private awListBoxCaptions As System.Windows.Forms.ListBox
-    Private awComboBoxEvidenceDelivery As System.Windows.Forms.ComboBox
+    Private WithEvents awComboBoxEvidenceDelivery As System.Windows.Forms.ComboBox
     Private awLabelEvidenceDelivery As System.Windows.Forms.Label
     Private awLabelCheckDate As System.Windows.Forms.Label
     Private awTextBoxCheckDate As System.Windows.Forms.TextBox

@@ -343,7 +343,7 @@ Public NotInheritable Class DataBrowserForm
 
     End Sub
 
-    Private Sub awComboBoxEvidenceDelivery_Enter(sender As Object, e As EventArgs)
+    Private Sub awComboBoxEvidenceDelivery_Enter(sender As Object, e As EventArgs) Handles awComboBoxEvidenceDelivery.Enter
 
         NativeRichTextHelper.SelectMatchingItem(CType(sender, ComboBox))
         Me.m_isNewData = True

@@ -12,4 +12,20 @@ Public MustInherit Class DatabaseProvider
 
     MustOverride Function Compact() As Boolean
 
+    Public Function FileExists() As Boolean
+        Return Exists()
+    End Function
+
+    Public Function VerifyFirst() As Boolean
+        Return Create()
+    End Function
+
+    Public Function VerifySecond() As Boolean
+        Return Delete()
+    End Function
+
+    Public Function VerifyThird() As Boolean
+        Return Compact()
+    End Function
+
 End Class

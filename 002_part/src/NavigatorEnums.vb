@@ -1,5 +1,6 @@
 ''' <summary>
-''' An action of RecordNavigator, asked for by its buttons or by the form that hosts it.
+''' An action of RecordNavigator, asked for by its buttons or by the form that hosts it. The names
+''' after Move are actions above under the names the hosts test.
 ''' </summary>
 Public Enum ActionKind
     None
@@ -21,6 +22,11 @@ Public Enum ActionKind
     EndEdit
     Move
     AddNew = Insert
+    [New] = Insert
+    Save = Update
+    VerifyField = Update
+    Change = Move
+    Leave = Synchronize
 End Enum
 
 Public Enum ActionResult
@@ -28,6 +34,7 @@ Public Enum ActionResult
     Aborted
     Cancel = Aborted
     IsCancel = Aborted
+    DataError = Aborted
 End Enum
 
 ''' <summary>

@@ -659,7 +659,7 @@ Partial Public NotInheritable Class RecordNavigator
 		' clears the filter.
 		If searchText <> String.Empty Then
 			If Me.baseFilter <> String.Empty Then
-				filterString = Me.baseFilter & " AND " & searchText
+				filterString = Me.baseFilter & " LIKE '%" & searchText & "%'"
 			Else
 				filterString = String.Empty
 			End If
@@ -725,7 +725,8 @@ Partial Public NotInheritable Class RecordNavigator
 		Dim retUpdate As SaveResult
 
 		If NavigateRequestedEvent IsNot Nothing Then
-			Dim requestedEventArgs As ExecutionEventArgs = New ExecutionEventArgs(navigateRequestKind)
+			' The hosts take every row move (buttons, row number, list box) as one request, Move.
+			Dim requestedEventArgs As ExecutionEventArgs = New ExecutionEventArgs(If(ActionKind.MoveFirst <= navigateRequestKind AndAlso navigateRequestKind <= ActionKind.MoveToRow OrElse navigateRequestKind = ActionKind.ListBoxMouse, ActionKind.Move, navigateRequestKind))
 			RaiseEvent NavigateRequested(Me, requestedEventArgs)
 			' A handler that marks the request done cancels it before any row is saved.
 			If requestedEventArgs.GetIsDone() Then
@@ -792,7 +793,7 @@ Partial Public NotInheritable Class RecordNavigator
 					Me.chkSort.Checked = Not Me.chkSort.Checked
 				End If
 
-				RaiseEvent ActionCompleted(Me, New ActionEventArgs(navigateRequestKind, ActionResult.Aborted, Me.currentEditMode))
+				RaiseEvent ActionCompleted(Me, New ActionEventArgs(navigateRequestKind, ActionResult.Aborted, Me.currentEditMode, Me.bindingManager.Count))
 
 				Return ActionResult.Aborted
 			Case SaveResult.Saved
@@ -885,7 +886,7 @@ Partial Public NotInheritable Class RecordNavigator
 
 		Me.UnlockControlStopping()
 		Me.RefreshDisplay()
-		RaiseEvent ActionCompleted(Me, New ActionEventArgs(navigateRequestKind, ret, Me.currentEditMode))
+		RaiseEvent ActionCompleted(Me, New ActionEventArgs(navigateRequestKind, ret, Me.currentEditMode, Me.bindingManager.Count))
 		Return ret
 	End Function
 
@@ -1158,6 +1159,69 @@ Partial Public NotInheritable Class RecordNavigator
 			End If
 			Me.listBox1.TopIndex = newTopIndex
 		End If
+	End Sub
+#End Region
+#Region "・NavigationBar の名前"
+	' The members above under the names that the C# program 001 gives its NavigationBar. The
+	' connection string comes before the connection kind there.
+	Public Function InitQuery(ByVal connectionString As String, ByVal dbConnection As Connection, ByVal dbTableName As String, ByVal selectColumnNames() As String, ByVal selectSqlWhereString As String) As Boolean
+		Return Me.Open(dbConnection, connectionString, dbTableName, selectColumnNames, selectSqlWhereString)
+	End Function
+
+	Public Function LoadData(ByVal connectionString As String, ByVal dbConnection As Connection, ByVal dbTableName As String, ByVal selectColumnNames() As String, ByVal selectSqlWhereString As String) As Boolean
+		Return Me.Open(dbConnection, connectionString, dbTableName, selectColumnNames, selectSqlWhereString)
+	End Function
+
+	Public Function GetView() As DataView
+		Return Me.GetDataView()
+	End Function
+
+	Public Function GetQuery() As TableAdapter
+		Return Me.GetRecordSet()
+	End Function
+
+	Public Function PerformAction(ByVal navigateRequestKind As ActionKind) As ActionResult
+		Return Me.ExecuteCommand(navigateRequestKind)
+	End Function
+
+	Public Sub RefreshList()
+		Me.RefreshDisplay()
+	End Sub
+
+	Public Sub SetRecordIndex(ByVal value As Integer)
+		Me.SetPosition(value)
+	End Sub
+
+	Public Sub SetTargetTable(ByVal value As String)
+		Me.SetCountText(value)
+	End Sub
+
+	Public Sub SetSourceTable(ByVal value As String)
+		Me.SetRowNumberText(value)
+	End Sub
+
+	Public Sub SetSearchColumn(ByVal value As String)
+		Me.SetBaseFilter(value)
+	End Sub
+
+	Public Sub SetFilter(ByVal value As String)
+		Me.SetSearchText(value)
+	End Sub
+
+	Public Sub SetReadOnly(ByVal value As Boolean)
+		Me.SetSortChecked(value)
+	End Sub
+
+	Public Sub SetSortColumn(ByVal value As String)
+		Me.SetSortExpression(value)
+	End Sub
+
+	Public Sub SetNavigationHandler(ByVal value As CurrentRowChangedHandler)
+		AddHandler ActionCompleted, value
+	End Sub
+
+	Public Sub SetClosingHandler(ByVal value As ActionHandler)
+		AddHandler NavigateRequested, value
 	End Sub
 #End Region
 End Class

@@ -13,7 +13,7 @@ Partial Public NotInheritable Class RecordsForm
     Private Sub gf_SelectList(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim ls_Where As String = "Item = '環境設定処理'"
         Me.io_Sql.Fill(AppConfig.BuildJoinQuery("ParamList", ""))
-        Me.io_Sql.Fill(ls_Where)
+        Me.io_Sql.GetView().RowFilter = ls_Where
         Me.idv_ParamList = Me.io_Sql.GetView()
         Me.idv_ParamList.AllowNew = False
         Me.dgv_List.DataSource = Me.idv_ParamList

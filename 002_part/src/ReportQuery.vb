@@ -85,6 +85,10 @@ Public NotInheritable Class ReportQuery
         Return ExecuteNonQuery(sql, selfOpen)
     End Function
 
+    Public Function Execute(ByVal sql As String, ByVal selfOpen As Boolean) As Boolean
+        Return ExecuteNonQuery(sql, selfOpen)
+    End Function
+
     Public Function ExecuteScalar(ByVal sql As String, ByVal selfOpen As Boolean) As Object
         Try
             If selfOpen Then _connection.Open()

@@ -31,4 +31,20 @@ Public NotInheritable Class ResultCounter
         _falseCount = 0
     End Sub
 
+    Public Sub SetIsOk(ByVal bl As Boolean)
+        Record(bl)
+    End Sub
+
+    Public Function GetErrorCount() As Integer
+        Return GetFailures()
+    End Function
+
+    Public Sub Add(ByVal bl As Boolean)
+        Record(bl)
+    End Sub
+
+    Public Function Count() As Integer
+        Return GetFailures()
+    End Function
+
 End Class

@@ -935,7 +935,7 @@ Public NotInheritable Class TableAdapter
 		' CommandBehavior.KeyInfo makes the schema table report key and read-only columns, and
 		' only the schema is read here. On any failure the method returns early, and tableFields
 		' and keyFields keep their previous contents.
-		Dim fullSelect As String = "select " & tableName
+		Dim fullSelect As String = "select * from " & tableName
 		fillCommand.CommandText = fullSelect
 		fillDataAdapter.SelectCommand = fillCommand
 

@@ -68,4 +68,52 @@ Public NotInheritable Class WindowLayoutSettings
         End If
     End Sub
 
+    Public Sub GetMaximazedChild(ByVal targetForm As System.Windows.Forms.Form)
+        RestoreWindowPosition(targetForm)
+    End Sub
+
+    Public Sub GetParentActiveChild(ByVal targetForm As System.Windows.Forms.Form)
+        RestoreWindowSize(targetForm)
+    End Sub
+
+    Public Sub RestoreMaximazedChild(ByVal targetForm As System.Windows.Forms.Form)
+        SaveWindowPosition(targetForm)
+    End Sub
+
+    Public Sub ActivateParentActiveChild(ByVal targetForm As System.Windows.Forms.Form)
+        SaveWindowSize(targetForm)
+    End Sub
+
+    Public Sub RestoreLocation(ByVal targetForm As System.Windows.Forms.Form)
+        RestoreWindowPosition(targetForm)
+    End Sub
+
+    Public Sub RestoreSize(ByVal targetForm As System.Windows.Forms.Form)
+        RestoreWindowSize(targetForm)
+    End Sub
+
+    Public Sub SaveLocation(ByVal targetForm As System.Windows.Forms.Form)
+        SaveWindowPosition(targetForm)
+    End Sub
+
+    Public Sub SaveSize(ByVal targetForm As System.Windows.Forms.Form)
+        SaveWindowSize(targetForm)
+    End Sub
+
+    Public Sub hn(ByVal targetForm As System.Windows.Forms.Form)
+        RestoreWindowPosition(targetForm)
+    End Sub
+
+    Public Sub hp(ByVal targetForm As System.Windows.Forms.Form)
+        RestoreWindowSize(targetForm)
+    End Sub
+
+    Public Sub hm(ByVal targetForm As System.Windows.Forms.Form)
+        SaveWindowPosition(targetForm)
+    End Sub
+
+    Public Sub ho(ByVal targetForm As System.Windows.Forms.Form)
+        SaveWindowSize(targetForm)
+    End Sub
+
 End Class

@@ -59,4 +59,12 @@ Public NotInheritable Class XmlStorage
         End Try
     End Function
 
+    Public Function GetXml() As [Object]
+        Return LoadFromFile()
+    End Function
+
+    Public Function PrintXml(ByVal obj As [Object]) As Boolean
+        Return SaveToFile(obj)
+    End Function
+
 End Class

@@ -1,0 +1,127 @@
+''' <summary>
+''' A SQLite database file that a test makes in the temp folder; Dispose deletes it.
+''' </summary>
+Friend NotInheritable Class TestDatabase
+    Implements IDisposable
+
+    Public ReadOnly File As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "AppTests_" & Guid.NewGuid().ToString("N") & ".sqlite")
+
+    Public Sub New(ByVal ParamArray statements() As String)
+        Execute(statements)
+    End Sub
+
+    ''' <summary>
+    ''' The connection text as the login would make it: SqliteProvider takes the file only from a
+    ''' quoted value.
+    ''' </summary>
+    Public ReadOnly Property ConnectionString As String
+        Get
+            Return "Data Source='" & File & "'"
+        End Get
+    End Property
+
+    Public Sub Execute(ByVal ParamArray statements() As String)
+        Using connection As New System.Data.SQLite.SQLiteConnection(ConnectionString)
+            connection.Open()
+            For Each statement As String In statements
+                Using command As System.Data.Common.DbCommand = connection.CreateCommand()
+                    command.CommandText = statement
+                    command.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
+    Public Function Scalar(ByVal sql As String) As Object
+        Using connection As New System.Data.SQLite.SQLiteConnection(ConnectionString)
+            connection.Open()
+            Using command As System.Data.Common.DbCommand = connection.CreateCommand()
+                command.CommandText = sql
+                Return command.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        System.IO.File.Delete(File)
+    End Sub
+
+End Class
+
+''' <summary>
+''' The VB main window as Program.vb starts it, with the connection state a login leaves behind.
+''' </summary>
+Public MustInherit Class AppSession
+    Implements IDisposable
+
+    Protected form As MainForm
+    ''' <summary>
+    ''' Exceptions that reach Application.ThreadException: under Mono a form whose Load throws
+    ''' stays open and its exception goes there, not to the caller of Show.
+    ''' </summary>
+    Protected ReadOnly thrown As New List(Of Exception)
+
+    Protected Sub New()
+        AddHandler Application.ThreadException, AddressOf OnThreadException
+        System.IO.File.Delete(FormMembers.Get(Of String)(AppConfig.SettingsStream, "filePath"))
+        AppConfig.Settings = New AppSettings()
+        form = New MainForm()
+        form.Show()
+    End Sub
+
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        form.Dispose()
+        RemoveHandler Application.ThreadException, AddressOf OnThreadException
+    End Sub
+
+    Private Sub OnThreadException(ByVal sender As Object, ByVal e As System.Threading.ThreadExceptionEventArgs)
+        thrown.Add(e.Exception)
+    End Sub
+
+    ''' <summary>
+    ''' Asserts that an exception of type T, thrown in the named method, reached
+    ''' Application.ThreadException (a form left open after a failed Load may add more as it
+    ''' paints).
+    ''' </summary>
+    Protected Sub AssertThrownIn(Of T As Exception)(ByVal method As String)
+        Assert.Contains(thrown, Function(exception) TypeOf exception Is T AndAlso exception.StackTrace.Contains(method))
+    End Sub
+
+    Protected Sub Click(ByVal item As String, ByVal ParamArray answers() As Action(Of Form))
+        ModalDialogs.Run(Sub() FormMembers.Get(Of ToolStripItem)(form, item).PerformClick(), answers)
+    End Sub
+
+    ''' <summary>
+    ''' Sets the connection state as LoginExistingMasterdata leaves it (its connection text and SQL
+    ''' are hidden strings, so the test gives the text of its own database).
+    ''' </summary>
+    Friend Sub LogIn(ByVal database As TestDatabase, ByVal mode As AppEditMode)
+        AppConfig.Settings.EditMode = mode
+        FormMembers.Call(form, "LoginUpdateDatabase", True, database.ConnectionString)
+        FormMembers.Call(form, "LoginProcessMenus")
+    End Sub
+
+    ''' <summary>
+    ''' A click on a tool strip item as the mouse gives it: under Mono PerformClick does not raise
+    ''' the strip's ItemClicked (or the drop-down's DropDownItemClicked), which the forms handle.
+    ''' </summary>
+    Friend Shared Sub ClickToolItem(ByVal item As ToolStripItem, ByVal ParamArray answers() As Action(Of Form))
+        Dim e As New ToolStripItemClickedEventArgs(item)
+        If TypeOf item.OwnerItem Is ToolStripDropDownItem Then
+            ModalDialogs.Run(Sub() FormMembers.Call(item.OwnerItem, "OnDropDownItemClicked", e), answers)
+        Else
+            ModalDialogs.Run(Sub() FormMembers.Call(item.Owner, "OnItemClicked", e), answers)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' An answer that types into the first text box of a dialog and presses OK.
+    ''' </summary>
+    Friend Shared Function TypeAndOk(ByVal text As String) As Action(Of Form)
+        Return Sub(dialog)
+                   FormMembers.Find(Of TextBox)(dialog).Text = text
+                   dialog.DialogResult = DialogResult.OK
+               End Sub
+    End Function
+
+End Class
