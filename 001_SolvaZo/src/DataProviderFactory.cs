@@ -71,16 +71,16 @@ public sealed class DataProviderFactory
             case ProviderKind.SQLite:
                 tmpConn = new System.Data.SQLite.SQLiteConnection();
                 break;
-            case ProviderKind.SQlServer:
+            case ProviderKind.SqlServer:
                 tmpConn = new System.Data.SqlClient.SqlConnection();
                 break;
-            case ProviderKind.SQLCompactEdition:
+            case ProviderKind.SqlServerCompact:
                 tmpConn = new System.Data.SqlServerCe.SqlCeConnection();
                 break;
-            case ProviderKind.OLEDB:
+            case ProviderKind.JetOleDb:
                 tmpConn = new System.Data.OleDb.OleDbConnection();
                 break;
-            case ProviderKind.ODBC:
+            case ProviderKind.Odbc:
                 tmpConn = new System.Data.Odbc.OdbcConnection();
                 break;
         }
@@ -104,16 +104,16 @@ public sealed class DataProviderFactory
             case ProviderKind.SQLite:
                 tmp = new System.Data.SQLite.SQLiteDataAdapter();
                 break;
-            case ProviderKind.SQlServer:
+            case ProviderKind.SqlServer:
                 tmp = new System.Data.SqlClient.SqlDataAdapter();
                 break;
-            case ProviderKind.SQLCompactEdition:
+            case ProviderKind.SqlServerCompact:
                 tmp = new System.Data.SqlServerCe.SqlCeDataAdapter();
                 break;
-            case ProviderKind.OLEDB:
+            case ProviderKind.JetOleDb:
                 tmp = new System.Data.OleDb.OleDbDataAdapter();
                 break;
-            case ProviderKind.ODBC:
+            case ProviderKind.Odbc:
                 tmp = new System.Data.Odbc.OdbcDataAdapter();
                 break;
         }
@@ -137,16 +137,16 @@ public sealed class DataProviderFactory
             case ProviderKind.SQLite:
                 tmp = new System.Data.SQLite.SQLiteCommand();
                 break;
-            case ProviderKind.SQlServer:
+            case ProviderKind.SqlServer:
                 tmp = new System.Data.SqlClient.SqlCommand();
                 break;
-            case ProviderKind.SQLCompactEdition:
+            case ProviderKind.SqlServerCompact:
                tmp = new System.Data.SqlServerCe.SqlCeCommand();
                 break;
-            case ProviderKind.OLEDB:
+            case ProviderKind.JetOleDb:
                 tmp = new System.Data.OleDb.OleDbCommand();
                 break;
-            case ProviderKind.ODBC:
+            case ProviderKind.Odbc:
                 tmp = new System.Data.Odbc.OdbcCommand();
                 break;
         }
@@ -170,16 +170,16 @@ public sealed class DataProviderFactory
             case ProviderKind.SQLite:
                 tmp = new System.Data.SQLite.SQLiteParameter();
                 break;
-            case ProviderKind.SQlServer:
+            case ProviderKind.SqlServer:
                 tmp = new System.Data.SqlClient.SqlParameter();
                 break;
-            case ProviderKind.SQLCompactEdition:
+            case ProviderKind.SqlServerCompact:
                 tmp = new System.Data.SqlServerCe.SqlCeParameter();
                 break;
-            case ProviderKind.OLEDB:
+            case ProviderKind.JetOleDb:
                 tmp = new System.Data.OleDb.OleDbParameter();
                 break;
-            case ProviderKind.ODBC:
+            case ProviderKind.Odbc:
                 tmp = new System.Data.Odbc.OdbcParameter();
                 break;
         }
@@ -203,16 +203,16 @@ public sealed class DataProviderFactory
             case ProviderKind.SQLite:
                 tmp = new System.Data.SQLite.SQLiteConnectionStringBuilder();
                 break;
-            case ProviderKind.SQlServer:
+            case ProviderKind.SqlServer:
                 tmp = new System.Data.SqlClient.SqlConnectionStringBuilder();
                 break;
-            case ProviderKind.SQLCompactEdition:
+            case ProviderKind.SqlServerCompact:
                 tmp = new System.Data.SqlServerCe.SqlCeConnectionStringBuilder();
                 break;
-            case ProviderKind.OLEDB:
+            case ProviderKind.JetOleDb:
                 tmp = new System.Data.OleDb.OleDbConnectionStringBuilder();
                 break;
-            case ProviderKind.ODBC:
+            case ProviderKind.Odbc:
                 tmp = new System.Data.Odbc.OdbcConnectionStringBuilder();
                 break;
         }

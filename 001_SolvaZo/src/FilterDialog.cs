@@ -671,7 +671,7 @@ public sealed class FilterDialog : Form
 		{
 			try
 			{
-				settingIndex = int.Parse(IniFile.Read(this.Name, StringResources.GetString(938643864), StringResources.GetString(938648643)));
+				settingIndex = int.Parse(IniFile.ReadValue(this.Name, StringResources.GetString(938643864), StringResources.GetString(938648643)));
 				SortField01.SelectedIndex = settingIndex;
 			}
 			catch{}
@@ -682,7 +682,7 @@ public sealed class FilterDialog : Form
 		{
 			// Keys combine the set number with the picker's Name, so renaming a picker orphans its
 			// stored state.
-			entries[i].SetState(IniFile.Read(this.Name, settingIndex.ToString() + StringResources.GetString(938655234) + entries[i].Name, string.Empty));
+			entries[i].SetState(IniFile.ReadValue(this.Name, settingIndex.ToString() + StringResources.GetString(938655234) + entries[i].Name, string.Empty));
 		}
 	}		
 
@@ -696,10 +696,10 @@ public sealed class FilterDialog : Form
 		SettingsStore IniFile = new SettingsStore();
 
 		// The current set number is written first so the same set is reopened next time.
-		IniFile.Write(this.Name, StringResources.GetString(938643864), settingIndex.ToString());
+		IniFile.WriteValue(this.Name, StringResources.GetString(938643864), settingIndex.ToString());
 		for(int i=0; i<=19; i++)
 		{
-			IniFile.Write(this.Name, settingIndex.ToString() + StringResources.GetString(938655234) + entries[i].Name, entries[i].GetState());
+			IniFile.WriteValue(this.Name, settingIndex.ToString() + StringResources.GetString(938655234) + entries[i].Name, entries[i].GetState());
 		}
 	}
 	

@@ -128,7 +128,7 @@ public sealed class FilteredListForm : Form
                      StringResources.DecodeString(938646536) +
                      StringResources.DecodeString(938656074);
 
-        if (!database.ee(table, sql, true))
+        if (!database.Fill(table, sql, true))
             return false;
 
         DataColumn codeColumn = new DataColumn();
@@ -365,8 +365,8 @@ public sealed class FilteredListForm : Form
 
         FormLayoutStore layout = new FormLayoutStore();
 
-        layout.rg(this);
-        layout.ri(this);
+        layout.RestoreWindowPosition(this);
+        layout.RestoreWindowSize(this);
 
         // Must run before GroupIndex is built, because it creates the view.
         LoadData();
@@ -385,8 +385,8 @@ public sealed class FilteredListForm : Form
         // Saved so the next form Load restores the same hand mode.
         AppContext.tv.HandCursorEnabled = previewControl.GetHandMode();
         FormLayoutStore layout = new FormLayoutStore();
-        layout.rf(this);
-        layout.rh(this);
+        layout.SaveWindowPosition(this);
+        layout.SaveWindowSize(this);
     }
 
     void ToolStrip_ItemClicked(object sender, System.Windows.Forms.ToolStripItemClickedEventArgs e)

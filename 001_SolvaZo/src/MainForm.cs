@@ -700,20 +700,20 @@ public sealed class MainForm : Form
 		// 
 		// privivan
 		// 
-		this.privivan.isIndex = -1;
+		this.privivan.SetPosition(-1);
 		this.privivan.Location = new System.Drawing.Point(0, 0);
 		this.privivan.Name = "privivan";
-		this.privivan.SelectedListBox = null;
-		this.privivan.SortField = "";
-		this.privivan.SortOption = "";
-		this.privivan.StatusFieldName = "";
-		this.privivan.StatusText = "";
+		this.privivan.SetListBox(null);
+		this.privivan.SetCountText("");
+		this.privivan.SetRowNumberText("");
+		this.privivan.SetBaseFilter("");
+		this.privivan.SetSearchText("");
 		this.privivan.Size = new System.Drawing.Size(704, 25);
-		this.privivan.TogglingRecord = false;
-		this.privivan.TrgFilterString = "";
+		this.privivan.SetSortChecked(false);
+		this.privivan.SetSortExpression("");
 		this.privivan.TabIndex = 0;
-		this.privivan.ToolButtonPressed += new NavigationHandler(this.tsTool_ButtonPressed);
-		this.privivan.QueryInited += new ClosingHandler(this.privivan_QueryInited);
+		this.privivan.ActionCompleted += new NavigationHandler(this.tsTool_ButtonPressed);
+		this.privivan.NavigateRequested += new ClosingHandler(this.privivan_QueryInited);
 		// 
 		// MainForm
 		// 
@@ -827,9 +827,9 @@ public sealed class MainForm : Form
 
 		// privivan searches the combined txtSearch column and filters on lngPid; txtSearch must be
 		// added to the table before this name is set.
-		privivan.StatusFieldName = "txtSearch";
-		privivan.TrgFilterString = "lngPid";
-		privivan.SelectedListBox = this.IstList;
+		privivan.SetBaseFilter("txtSearch");
+		privivan.SetSortExpression("lngPid");
+		privivan.SetListBox(this.IstList);
 
 		this.IstList.DataSource = dvData;
 		this.IstList.DisplayMember = "txtRecnumber";
@@ -874,7 +874,7 @@ public sealed class MainForm : Form
 
 	string GetNewKey()
 	{
-		DatabaseHelper objUf = new DatabaseHelper(AppContext.ConnectionString, AppContext.ConnectionStringEx);
+		DatabaseHelper objUf = new DatabaseHelper(AppContext.ConnectionStringEx, AppContext.ConnectionString);
 		int intMinKey = 1;
 		int intKey;
 		int intNewkey;
@@ -884,7 +884,7 @@ public sealed class MainForm : Form
 		// The maximum is taken only over rows whose lngUseid is the current editor, so each editor
 		// numbers records separately and two editors can produce the same lngPid.
 		strSql += " where lngUseid = " + AppContext.Settings.EditorId.ToString() + ";";
-		object fltKey = objUf.GetScalar(strSql, true);
+		object fltKey = objUf.ExecuteScalar(strSql, true);
 		// With no rows yet for this editor, MAX returns DBNull, so the first key is intMinKey (1).
 		// A stored maximum below 1 also restarts at 1; any other maximum n gives n + 1.
 		if (fltKey == System.DBNull.Value)
@@ -989,7 +989,7 @@ public sealed class MainForm : Form
 			case AwDatabaseType.SQLite:
 				if (System.IO.File.Exists(AppContext.YubinDbPathSqlite))
 				{
-					this.yubinDB = new EntryRepository(AppContext.ConnectionString, AppContext.YubinConnectionString);
+					this.yubinDB = new EntryRepository(AppContext.Provider, AppContext.YubinConnectionString);
 				}
 				else
 				{
@@ -1007,10 +1007,10 @@ public sealed class MainForm : Form
 					ConnectionStringDatabase clIsSqlConMngWk = new ConnectionStringDatabase(AppContext.Settings.SysDatabaseConnectionStringSql, AppContext.Settings.YubinDatabaseConnectionStringSql);
 					// The postal code database is used only if it can be reached and its table
 					// checks out; otherwise yubinDB stays null and lookups are turned off.
-					if (clIsSqlConMngWk.IsConnectable())
+					if (clIsSqlConMngWk.Exists())
 					{
-						this.yubinDB = new EntryRepository(AppContext.ConnectionString, AppContext.Settings.YubinDatabaseConnectionStringSql);
-						if (this.yubinDB.IsTableValid() == false)
+						this.yubinDB = new EntryRepository(AppContext.Provider, AppContext.Settings.YubinDatabaseConnectionStringSql);
+						if (this.yubinDB.akz() == false)
 						{
 							this.yubinDB = null;
 						}
@@ -1024,7 +1024,7 @@ public sealed class MainForm : Form
 			case AwDatabaseType.SqlServerCompact:
 				if (System.IO.File.Exists(AppContext.YubinDbPathSdf))
 				{
-					this.yubinDB = new EntryRepository(AppContext.ConnectionString, AppContext.YubinConnectionString);
+					this.yubinDB = new EntryRepository(AppContext.Provider, AppContext.YubinConnectionString);
 				}
 				else
 				{
@@ -1034,7 +1034,7 @@ public sealed class MainForm : Form
 			case AwDatabaseType.JetDatabase:
 				if (System.IO.File.Exists(AppContext.YubinDbPathMdb))
 				{
-					this.yubinDB = new EntryRepository(AppContext.ConnectionString, AppContext.YubinConnectionString);
+					this.yubinDB = new EntryRepository(AppContext.Provider, AppContext.YubinConnectionString);
 				}
 				else
 				{
@@ -1068,7 +1068,7 @@ public sealed class MainForm : Form
 				}
 				if (blUpsert && fdZip[0].GetOther() == string.Empty)
 				{
-					this.txt20.Text = this.yubinDB.MergeAddress(this.txt20.Text, strWk);
+					this.txt20.Text = this.yubinDB.se(this.txt20.Text, strWk);
 				}
 				else
 				{
@@ -1088,7 +1088,7 @@ public sealed class MainForm : Form
 				this.Update();
 				if (clWk.DialogResult == System.Windows.Forms.DialogResult.OK)
 				{
-					int intI = clWk.GetListSelectedIndex();
+					int intI = clWk.GetSelectedIndex();
 					this.txt1.Text = fdZip[intI].GetZipCode();
 					string strWk = fdZip[intI].GetPref() + fdZip[intI].GetCity() + fdZip[intI].GetTown();
 					if (fdZip[intI].GetOther() != string.Empty)
@@ -1097,7 +1097,7 @@ public sealed class MainForm : Form
 					}
 					if (blUpsert && fdZip[intI].GetOther() == string.Empty)
 					{
-						this.txt20.Text = this.yubinDB.MergeAddress(this.txt20.Text, strWk);
+						this.txt20.Text = this.yubinDB.se(this.txt20.Text, strWk);
 					}
 					else
 					{
@@ -1154,7 +1154,7 @@ public sealed class MainForm : Form
 
 	void SetControlButtonState()
 	{
-		switch (ClientModeInfo.Mode)
+		switch (ClientModeInfo.dv)
 		{
 			case "FormSearchProcess":
 				btnOpenNew.Enabled = false;
@@ -1229,8 +1229,9 @@ public sealed class MainForm : Form
 		// フォームの位置と状態を読み込む
 		//----------------------------------------
 		FormLayoutStore objLayout = new FormLayoutStore();
-		objLayout.LoadBounds(this);
-		objLayout.LoadState(this);
+		objLayout.RestoreWindowPosition(this);
+		objLayout.RestoreWindowSize(this);
+		objLayout.RestoreWindowState(this);
 
 		//----------------------------------------
 		// スプリッタの位置を読み込む
@@ -1240,7 +1241,7 @@ public sealed class MainForm : Form
 		{
 			// A missing or malformed stored splitter position is ignored, and the designer
 			// distance is kept.
-			split.SplitterDistance = Int32.Parse(objReg.GetValue(this.Name, "spliter", split.SplitterDistance.ToString()));
+			split.SplitterDistance = Int32.Parse(objReg.ReadValue(this.Name, "spliter", split.SplitterDistance.ToString()));
 		}
 		catch
 		{
@@ -1282,8 +1283,9 @@ public sealed class MainForm : Form
 		// フォームの位置と状態を保存する
 		//----------------------------------------
 		FormLayoutStore objLayout = new FormLayoutStore();
-		objLayout.SaveBounds(this);
-		objLayout.SaveState(this);
+		objLayout.SaveWindowPosition(this);
+		objLayout.SaveWindowSize(this);
+		objLayout.SaveWindowState(this);
 
 		//----------------------------------------
 		// スプリッタの位置を保存する
@@ -1292,7 +1294,7 @@ public sealed class MainForm : Form
 		// The splitter position is saved only in the normal window state, so a minimised or
 		// maximised layout is never stored.
 		if (WindowState == FormWindowState.Normal)
-			objReg.SetValue(this.Name, "spliter", split.SplitterDistance.ToString());
+			objReg.WriteValue(this.Name, "spliter", split.SplitterDistance.ToString());
 
 		this.clInputHistory.Detach();
 	}
@@ -1315,10 +1317,10 @@ public sealed class MainForm : Form
 	{
 		// Every record action stamps the editor id and the current time into lngEditorId and
 		// dtmUpdate, including actions other than New.
-		e.UpdateFields = new string[] { "lngEditorId", "dtmUpdate" };
-		e.UpdateValues = new object[] { AppContext.Settings.EditorId, System.Convert.ToDateTime(AppContext.FormatDateTime(DateTime.Now)) };
+		e.SetNames(new string[] { "lngEditorId", "dtmUpdate" });
+		e.SetValues(new object[] { AppContext.Settings.EditorId, System.Convert.ToDateTime(AppContext.FormatDateTime(DateTime.Now)) });
 
-		switch (e.Kind)
+		switch (e.GetSource())
 		{
 			case ActionKind.New:
 				string[] strFields = new string[4];
@@ -1333,13 +1335,13 @@ public sealed class MainForm : Form
 				objValues[1] = GetNewKey();
 				objValues[2] = AppContext.Settings.EditorId;
 				objValues[3] = System.Convert.ToDateTime(AppContext.FormatDateTime(DateTime.Now));
-				e.InsertFields = strFields;
-				e.InsertValues = objValues;
+				e.SetColumnNames(strFields);
+				e.SetColumnValues(objValues);
 				break;
 			case ActionKind.Save:
 				if (!Write())
 				{
-					e.Cancel = true;
+					e.SetIsDone(true);
 				}
 				break;
 			case ActionKind.Move:
@@ -1352,7 +1354,6 @@ public sealed class MainForm : Form
 					blComboEdited = false;
 				}
 				break;
-			case ActionKind.Update:
 			case ActionKind.Delete:
 				break;
 			default:
@@ -1366,7 +1367,7 @@ public sealed class MainForm : Form
 	void tsTool_ButtonPressed(object sender, ItemEventArgs e)
 	{
 		SetMenu();
-		ActionKind kind = e.Kind;
+		ActionKind kind = e.el();
 		if (kind == ActionKind.New)
 		{
 			txt33.Focus();
@@ -1404,7 +1405,7 @@ public sealed class MainForm : Form
 		switch (tsTool.Items.IndexOf(e.ClickedItem))
 		{
 			case 1:
-				Form frmFilter = new FilterDialog(privivan.GetQuery().GetCondition());
+				Form frmFilter = new FilterDialog(privivan.GetQuery().GetView());
 				frmFilter.ShowDialog(this);
 				SetMenu();
 				privivan.RefreshList();
@@ -1525,7 +1526,7 @@ public sealed class MainForm : Form
 			return;
 		}
 		Cursor.Current = Cursors.WaitCursor;
-		SearchResult[] fdZip = yubinDB.FindByAddress(txt20.Text.Trim());
+		SearchResult[] fdZip = yubinDB.sf(txt20.Text.Trim());
 		OpenConfList(fdZip, true);
 		Cursor.Current = Cursors.Default;
 	}
@@ -1543,7 +1544,7 @@ public sealed class MainForm : Form
 			return;
 		}
 		Cursor.Current = Cursors.WaitCursor;
-		SearchResult[] fdZip = yubinDB.FindByZipCode(txt1.Text);
+		SearchResult[] fdZip = yubinDB.se(txt1.Text);
 		OpenConfList(fdZip, false);
 		Cursor.Current = Cursors.Default;
 	}

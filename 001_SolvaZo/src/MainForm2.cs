@@ -440,7 +440,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
 
         EditorDialog dialog = new EditorDialog(firstValue, secondValue, editors.DefaultView, StringResources.DecodeString(938644170), StringResources.DecodeString(938644186));
         dialog.SetEditMode(AppContext.Settings.EditMode);
-        dialog.SetEditorId(AppContext.Settings.EditorId);
+        dialog.SetSelectedValue(AppContext.Settings.EditorId);
         dialog.ShowDialog(this);
 
         // The edit mode, the editor and the new connection are committed only on OK. Otherwise the
@@ -448,9 +448,9 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         if (dialog.DialogResult == System.Windows.Forms.DialogResult.OK)
         {
             AppContext.Settings.EditMode = dialog.GetEditMode();
-            AppContext.Settings.EditorId = dialog.GetEditorId();
+            AppContext.Settings.EditorId = dialog.GetSelectedValue();
             AppContext.SettingsStore.Save(AppContext.Settings);
-            AppContext.EditorName = dialog.GetEditorName();
+            AppContext.EditorName = dialog.GetSelectedText();
             SetCurrentDatabase(true, other);
             return true;
         }
@@ -717,7 +717,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         appParts[1] = StringResources.DecodeString(938670882);
         appParts[2] = System.Windows.Forms.Application.ProductName;
         appParts[3] = StringResources.DecodeString(938670898);
-        appParts[4] = ClientModeInfo.SchemaVersion;
+        appParts[4] = ClientModeInfo.DatabaseVersion;
         appParts[5] = StringResources.DecodeString(938670852);
         appParts[6] = nowText;
         appParts[7] = StringResources.DecodeString(938670865);
@@ -848,7 +848,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
             bool result = false;
             if (database != null)
             {
-                result = database.Maintain();
+                result = database.Compact();
             }
             errors.Add(result);
         }
@@ -938,7 +938,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
             DataRow row = table.Rows[0];
             try
             {
-                if (row[StringResources.DecodeString(938640041)].ToString() == System.Windows.Forms.Application.ProductName && row[StringResources.DecodeString(938640012)].ToString() == ClientModeInfo.SchemaVersion)
+                if (row[StringResources.DecodeString(938640041)].ToString() == System.Windows.Forms.Application.ProductName && row[StringResources.DecodeString(938640012)].ToString() == ClientModeInfo.DatabaseVersion)
                 {
                     matches = true;
                 }
@@ -1021,7 +1021,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
 
         this.Update();
 
-        if (result == System.Windows.Forms.DialogResult.OK && dialog.IsSelected())
+        if (result == System.Windows.Forms.DialogResult.OK && dialog.IsSelectionChanged())
         {
             databaseTypeIndex = dialog.GetSelectedIndex();
             switch (databaseTypeIndex)
@@ -1255,13 +1255,13 @@ public sealed class MainForm2 : System.Windows.Forms.Form
             case AwDatabaseType.SqlServerCompact:
             case AwDatabaseType.JetDatabase:
                 installer = new DatabaseInstaller(AppContext.Settings.DatabaseType, string.Empty, AppContext.PostalConnectionString, AppContext.InstallSourcePath, AppContext.InstallSourcePath2);
-                installer.AddProgressHandler(new DatabaseInstaller.ProgressHandler(Installer_Progress));
-                installed = installer.Install();
+                installer.SetProgressCallback(new DatabaseInstaller.ProgressCallback(Installer_Progress));
+                installed = installer.Run();
                 break;
             case AwDatabaseType.SqlServer:
                 installer = new DatabaseInstaller(AppContext.Settings.DatabaseType, AppContext.Settings.SysDatabaseConnectionStringSql, AppContext.Settings.YubinDatabaseConnectionStringSql, AppContext.InstallSourcePath, AppContext.InstallSourcePath2);
-                installer.AddProgressHandler(new DatabaseInstaller.ProgressHandler(Installer_Progress));
-                installed = installer.Install();
+                installer.SetProgressCallback(new DatabaseInstaller.ProgressCallback(Installer_Progress));
+                installed = installer.Run();
                 break;
         }
 
@@ -1355,7 +1355,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         installPostalMenuItem.Visible = true;
         listToolButton.Visible = open;
 
-        string userMode = ClientModeInfo.UserMode;
+        string userMode = ClientModeInfo.Edition;
         // This block must stay after the two type switches above, because it overrides the Enabled
         // values they set. The same two user modes make Load force SQLite, and disabling the type
         // and connection items here keeps that forced type from being changed.
@@ -1481,7 +1481,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         {
             AppContext.Settings = settings;
         }
-        string userMode = ClientModeInfo.UserMode;
+        string userMode = ClientModeInfo.Edition;
         // These are the same two user modes that UpdateControls restricts. The type is forced in
         // memory before databaseTypeIndex is derived, so the selector opens on SQLite. The forced
         // value reaches the settings store when the form closes.
@@ -1540,8 +1540,9 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         UpdateStatus();
 
         FormLayoutStore layoutStore = new FormLayoutStore();
-        layoutStore.RestoreLayout(this);
-        layoutStore.RestoreState(this);
+        layoutStore.RestoreWindowPosition(this);
+        layoutStore.RestoreWindowSize(this);
+        layoutStore.RestoreWindowState(this);
     }
 
     /// <summary>
@@ -1554,8 +1555,9 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         AppContext.SettingsStore.Save(AppContext.Settings);
 
         FormLayoutStore layoutStore = new FormLayoutStore();
-        layoutStore.SaveLayout(this);
-        layoutStore.SaveState(this);
+        layoutStore.SaveWindowPosition(this);
+        layoutStore.SaveWindowSize(this);
+        layoutStore.SaveWindowState(this);
     }
 
     private void openMenuItem_Click(object sender, System.EventArgs e)
@@ -1846,21 +1848,21 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     private void aboutMenuItem_Click(object sender, System.EventArgs e)
     {
         string text = string.Empty;
-        text += StringResources.DecodeString(938656326) + ClientModeInfo.UserMode;
+        text += StringResources.DecodeString(938656326) + ClientModeInfo.Edition;
         text += StringResources.DecodeString(938664035);
-        text += StringResources.DecodeString(938656173) + ClientModeInfo.VersionText;
+        text += StringResources.DecodeString(938656173) + ClientModeInfo.Version;
         text += StringResources.DecodeString(938664035);
         text += StringResources.DecodeString(938664035);
         text += StringResources.DecodeString(938656184);
         text += StringResources.DecodeString(938664035);
         text += StringResources.DecodeString(938656227);
         text += StringResources.DecodeString(938664035);
-        text += ClientModeInfo.Notice;
+        text += ClientModeInfo.Licenses;
 
         HelpDialog dialog = new HelpDialog();
         dialog.SetTitle(ClientModeInfo.Title);
-        dialog.SetTopic(HelpTopic.About);
-        dialog.SetText(text);
+        dialog.SetKind(HelpTopic.Database);
+        dialog.SetMessage(text);
         dialog.SetUrl(StringResources.DecodeString(938648515));
         dialog.ShowDialog(this);
     }

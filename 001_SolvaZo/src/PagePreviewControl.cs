@@ -1752,15 +1752,13 @@ public sealed partial class PagePreviewControl : UserControl
         private static extern int ReleaseDC(IntPtr hwnd, IntPtr hdc);
 
         /// <summary>
-        /// Reads one device capability of the whole-screen DC once and caches it. The DC is
-        /// released straight away.
+        /// Reads the horizontal resolution once, from the graphics of a bitmap, and caches it.
         /// </summary>
         public DpiReader()
         {
             // in DPI...
-            IntPtr hdc = GetDC(IntPtr.Zero);
-            dpiX = GetDeviceCaps(hdc, 88);
-            ReleaseDC(IntPtr.Zero, hdc);
+            using (Graphics graphics = Graphics.FromImage(new Bitmap(1, 1)))
+                dpiX = (int)graphics.DpiX;
         }
     }
 

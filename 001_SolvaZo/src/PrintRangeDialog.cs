@@ -643,13 +643,8 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 		ArrayList arrPrinters = new ArrayList();
 		//ï¿½fï¿½tï¿½Hï¿½ï¿½ï¿½gï¿½vï¿½ï¿½ï¿½ï¿½ï¿½^Ìï¿½ï¿½Xï¿½gï¿½Ê’u
 		int nDefaultPrinterIndex = 0;
-		int nBufSiz = 0;
-		// The first call with a null buffer only fills nBufSiz with the character count needed,
-		// including the terminator.
-		GetDefaultPrinter(null, ref nBufSiz);
-		System.Text.StringBuilder dftPrinter = new System.Text.StringBuilder(nBufSiz);
-		GetDefaultPrinter(dftPrinter, ref nBufSiz);
-		string sDefaultPrinter = dftPrinter.ToString();
+		// A new PrinterSettings names the default printer.
+		string sDefaultPrinter = new PrinterSettings().PrinterName;
 
 		// The combo box lists printers sorted by name, so the stored index refers to sorted order.
 		foreach (String sPrinter in PrinterSettings.InstalledPrinters)
@@ -688,7 +683,7 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 			// The stored value is the combo box index saved on the last accepted close, with the
 			// default printer's index as fallback. A non-numeric or out-of-range value throws, and
 			// the catch leaves the box unselected.
-			this.ComboBoxPrinterName.SelectedIndex = int.Parse(this._udService.rm(Application.ProductName, StringResources.aft(938652753), nDefaultPrinterIndex.ToString()));
+			this.ComboBoxPrinterName.SelectedIndex = int.Parse(this._udService.ReadValue(Application.ProductName, StringResources.aft(938652753), nDefaultPrinterIndex.ToString()));
 		}
 		catch
 		{
@@ -767,7 +762,7 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 		}
 
 		// The index is saved only after validation passes.
-		this._udService.akl(Application.ProductName, StringResources.aft(938652753), this.ComboBoxPrinterName.SelectedIndex.ToString());
+		this._udService.WriteValue(Application.ProductName, StringResources.aft(938652753), this.ComboBoxPrinterName.SelectedIndex.ToString());
 	}
 
 	private void ComboBoxPrinterName_SelectedIndexChanged(object sender, System.EventArgs e)

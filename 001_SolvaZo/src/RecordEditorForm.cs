@@ -263,7 +263,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 	private string GetNextCode()
 	{
 		// Create a string for the new code.
-		DatabaseHelper database = new DatabaseHelper(AppContext.ConnectionString, AppContext.DatabaseType);
+		DatabaseHelper database = new DatabaseHelper(AppContext.DatabaseType, AppContext.ConnectionString);
 		int firstCode = 1;
 		object value;
 		string sql = StringResources.GetString(938644507);
@@ -293,7 +293,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 	/// </summary>
 	private bool IsCodeUnused()
 	{
-		DatabaseHelper database = new DatabaseHelper(AppContext.ConnectionString, AppContext.DatabaseType);
+		DatabaseHelper database = new DatabaseHelper(AppContext.DatabaseType, AppContext.ConnectionString);
 		DataRowView view = this.navigationBar.GetCurrentRow();
 		if (view == null) {
 			return false;
@@ -379,7 +379,8 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 		this.LoadRecords();
 		// Restore the window layout.
 		cprogress = new FormLayoutStore();
-		cprogress.RestoreLayout(this);
+		cprogress.RestoreWindowPosition(this);
+		cprogress.RestoreWindowSize(this);
 		cprogress.RestoreWindowState(this);
 		// Open the settings file.
 		cregistry = new SettingsStore();
@@ -387,7 +388,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 		try {
 			// A missing or unreadable saved splitter distance is ignored and the designer value
 			// stays.
-			this.splitContainer.SplitterDistance = int.Parse(cregistry.GetSetting(this.Name, StringResources.GetString(938646330), Conversions.ToString(this.splitContainer.SplitterDistance)));
+			this.splitContainer.SplitterDistance = int.Parse(cregistry.ReadValue(this.Name, StringResources.GetString(938646330), Conversions.ToString(this.splitContainer.SplitterDistance)));
 		}
 		catch {
 		}
@@ -409,14 +410,15 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 		// Save the window layout.
 		FormLayoutStore cprogress;
 		cprogress = new FormLayoutStore();
-		cprogress.SaveLayout(this);
+		cprogress.SaveWindowPosition(this);
+		cprogress.SaveWindowSize(this);
 		cprogress.SaveWindowState(this);
 		// Open the settings file.
 		SettingsStore cregistry;
 		cregistry = new SettingsStore();
 		// Save settings if the window's WindowState is Normal.
 		if (WindowState == FormWindowState.Normal) {
-			cregistry.SaveSetting(this.Name, StringResources.GetString(938646330), Conversions.ToString(this.splitContainer.SplitterDistance));
+			cregistry.WriteValue(this.Name, StringResources.GetString(938646330), Conversions.ToString(this.splitContainer.SplitterDistance));
 		}
 		this.imeController.Detach();
 	}
@@ -435,22 +437,22 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 	private void NavigationBar_Action(object sender, ActionContext e)
 	{
 		// Set the editor and time values written with every change.
-		e.SetFields(new string[]{StringResources.GetString(938644705), StringResources.GetString(938644515)});
+		e.SetNames(new string[]{StringResources.GetString(938644705), StringResources.GetString(938644515)});
 		e.SetValues(new object[]{AppContext.CurrentUser.EditorId, System.Convert.ToDateTime(AppContext.TrimDateTime(System.DateTime.Now))});
-		ActionKind action = e.GetAction();
+		ActionKind action = e.GetSource();
 		if (action == ActionKind.AddNew) {
 			// Create new record for the incoming kind.
 			string[] newFields = new string[]{StringResources.GetString(938646275), StringResources.GetString(938644186), StringResources.GetString(938644705), StringResources.GetString(938644515)};
 			// A new record takes the form's kind and the next free code, so the code box can stay
 			// read-only.
 			object[] newValues = new object[]{this.recordKind, this.GetNextCode(), AppContext.CurrentUser.EditorId, System.Convert.ToDateTime(AppContext.TrimDateTime(System.DateTime.Now))};
-			e.SetNewFields(newFields);
-			e.SetNewValues(newValues);
+			e.SetColumnNames(newFields);
+			e.SetColumnValues(newValues);
 		}
 		else if (action == ActionKind.VerifyField) {
 			// If the code is already used, then cancel.
 			if (!this.IsCodeUnused()) {
-				e.SetCancel(true);
+				e.SetIsDone(true);
 			}
 		}
 		else if (action == ActionKind.Change) {
@@ -467,7 +469,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 	{
 		// Set Enabled property for text boxes.
 		this.UpdateControlStates();
-		if (e.GetAction() == ActionKind.AddNew) {
+		if (e.el() == ActionKind.AddNew) {
 			// Put cursor into the first editable box.
 			this.nameTextBox.Focus();
 		}

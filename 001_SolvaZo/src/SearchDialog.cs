@@ -117,10 +117,10 @@ public sealed class SearchDialog : Form {
 
     // The query text is queued first and the extra clause after it, so the view is built from both
     // in that order.
-    dataStore.AddSql(AppContext.BuildQuery(StringResources.GetString(938643942), StringResources.GetString(938643713)));
-    dataStore.AddSql(clause);
+    dataStore.Fill(AppContext.BuildQuery(StringResources.GetString(938643942), StringResources.GetString(938643713)));
+    dataStore.Fill(clause);
 
-    view = dataStore.CreateView();
+    view = dataStore.GetView();
     view.AllowNew = false;
 
     Grid05.DataSource = view;              // 明細Grid
@@ -145,7 +145,7 @@ public sealed class SearchDialog : Form {
   private void SearchDialog_FormClosing(object sender, FormClosingEventArgs e) {
 
     if (DialogResult == DialogResult.OK) {
-      dataStore.Save();
+      dataStore.SaveChanges();
       AppContext.Refresh();
     } else {
       // Undoes all pending edits on the table so that a cancelled dialog leaves the data as it

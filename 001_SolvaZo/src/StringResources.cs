@@ -1,0 +1,24 @@
+using System.Globalization;
+
+/// <summary>
+/// Stand-in for the program's hidden string table. It decodes nothing: every key comes back as its
+/// own text, so a caller that needs the real string gets the key instead. DecodeString, GetString
+/// and aft are the same function under the names the windows use.
+/// </summary>
+public static class StringResources
+{
+    public static string DecodeString(int key)
+    {
+        return key.ToString(CultureInfo.InvariantCulture);
+    }
+
+    public static string GetString(int key)
+    {
+        return DecodeString(key);
+    }
+
+    public static string aft(int key)
+    {
+        return DecodeString(key);
+    }
+}
