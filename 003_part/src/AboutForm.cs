@@ -1,34 +1,13 @@
 public sealed partial class AboutForm : System.Windows.Forms.Form
 {
 	/// <summary>
-	/// Sequential layout with Auto charset lets this struct be passed by reference to
-	/// SHGetFileInfo, whose character set must match the one chosen for the import.
+	/// The icon the system associates with the file. shell32's SHGetFileInfo does not exist here,
+	/// so the managed call gives it.
 	/// </summary>
-	[System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential, CharSet = System.Runtime.InteropServices.CharSet.Auto)]
-	private struct ShellFileInfo
+	private static System.Drawing.Icon GetFileIcon(string path)
 	{
-		public System.IntPtr IconHandle;
-		public System.IntPtr SystemImageList;
-		public int Attributes;
-		/// <summary>
-		/// The display name is marshalled as a fixed 260-character inline buffer, so longer names
-		/// come back truncated.
-		/// </summary>
-		[System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst = 260)]
-		public string DisplayName;
-		/// <summary>
-		/// The type name likewise uses a fixed 80-character inline buffer.
-		/// </summary>
-		[System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst = 80)]
-		public string TypeName;
+		return System.Drawing.Icon.ExtractAssociatedIcon(path);
 	}
-
-	/// <summary>
-	/// The size argument should be the marshalled size of ShellFileInfo so the shell writes within
-	/// the buffer.
-	/// </summary>
-	[System.Runtime.InteropServices.DllImport("shell32.dll", EntryPoint = "SHGetFileInfo")]
-	private static extern System.IntPtr SHGetFileInfo(string path, int fileAttributes, ref AboutForm.ShellFileInfo fileInfo, int fileInfoSize, int flags);
 
 	private System.ComponentModel.IContainer components;
 	private System.Windows.Forms.LinkLabel linkLabel;

@@ -21,4 +21,135 @@ public sealed class DbSession
 		this.connection.ConnectionString = this.connectionString;
 		this.command.Connection = this.connection;
 	}
+
+	/// <summary>
+	/// Opens the session's connection for the calls that do not open it by themselves.
+	/// </summary>
+	public bool EnableForeignKeys()
+	{
+		try
+		{
+			this.connection.Open();
+		}
+		catch
+		{
+			return false;
+		}
+		return true;
+	}
+
+	public bool FinishDatabase()
+	{
+		try
+		{
+			this.connection.Close();
+		}
+		catch
+		{
+			return false;
+		}
+		return true;
+	}
+
+	/// <summary>
+	/// Fills table with every row of the named table. With selfOpen the connection is opened and
+	/// closed around the call; failures come back as false.
+	/// </summary>
+	public bool FillDataTable(System.Data.DataTable table, string tableName, bool selfOpen)
+	{
+		try
+		{
+			if (selfOpen)
+			{
+				this.connection.Open();
+			}
+			this.command.CommandText = "SELECT * FROM " + tableName;
+			this.adapter.SelectCommand = this.command;
+			this.adapter.Fill(table);
+		}
+		catch
+		{
+			return false;
+		}
+		finally
+		{
+			if (selfOpen)
+			{
+				this.connection.Close();
+			}
+		}
+		return true;
+	}
+
+	public bool ExecuteTableSchema(string sql, bool selfOpen)
+	{
+		try
+		{
+			if (selfOpen)
+			{
+				this.connection.Open();
+			}
+			this.command.CommandText = sql;
+			this.command.ExecuteNonQuery();
+		}
+		catch
+		{
+			return false;
+		}
+		finally
+		{
+			if (selfOpen)
+			{
+				this.connection.Close();
+			}
+		}
+		return true;
+	}
+
+	/// <summary>
+	/// The first column of the first row, or null when the statement fails.
+	/// </summary>
+	public object ExecuteScalar(string sql, bool selfOpen)
+	{
+		try
+		{
+			if (selfOpen)
+			{
+				this.connection.Open();
+			}
+			this.command.CommandText = sql;
+			return this.command.ExecuteScalar();
+		}
+		catch
+		{
+			return null;
+		}
+		finally
+		{
+			if (selfOpen)
+			{
+				this.connection.Close();
+			}
+		}
+	}
+
+	public object GetCatalog(string sql, bool selfOpen)
+	{
+		return this.ExecuteScalar(sql, selfOpen);
+	}
+
+	public object ut(string sql, bool selfOpen)
+	{
+		return this.ExecuteScalar(sql, selfOpen);
+	}
+
+	public string GetDatabase()
+	{
+		return this.connection.Database;
+	}
+
+	public string GetServer()
+	{
+		return this.connection.DataSource;
+	}
 }

@@ -548,7 +548,7 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
 
     private void UserNameComboBox_TextChanged(System.Object sender, System.EventArgs e)
     {
-        ComboBoxHelper.AutoComplete(((System.Windows.Forms.ComboBox)sender));
+        ComboBoxHelper.AutoSelect(((System.Windows.Forms.ComboBox)sender));
         // Marks the user name as changed so the next Edit request saves first.
         this.userNameChanged = true;
     }

@@ -1382,22 +1382,22 @@ public sealed class MainForm : Form
 
     private void cascadeMenuItem_Click(object sender, EventArgs eventArgs)
     {
-
+        LayoutMdi(MdiLayout.Cascade);
     }
 
     private void tileHorizontalMenuItem_Click(object sender, EventArgs eventArgs)
     {
-
+        LayoutMdi(MdiLayout.TileHorizontal);
     }
 
     private void tileVerticalMenuItem_Click(object sender, EventArgs eventArgs)
     {
-
+        LayoutMdi(MdiLayout.TileVertical);
     }
 
     private void closeWindowMenuItem_Click(object sender, EventArgs eventArgs)
     {
-
+        ActiveMdiChild?.Close();
     }
 
     #endregion

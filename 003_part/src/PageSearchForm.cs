@@ -623,7 +623,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		InitializeControls();
 
 		// 入力コントロールの変換設定
-		changeTracker.gl(ref nameTextBox, ref nameKanaTextBox);
+		changeTracker.Attach(ref nameTextBox, ref nameKanaTextBox);
 	}
 
 	/// <summary>
@@ -651,7 +651,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		{
 			settings.xe(this.Name, StringResolver.tm(-1511819975), splitContainer.SplitterDistance.ToString());
 		}
-		changeTracker.wg();
+		changeTracker.Detach();
 	}
 
 	/// <summary>
