@@ -931,7 +931,7 @@ public sealed class MainForm : Form
 			MessageBox.Show(strMsg, "けんてきくんデータベースメンテナンスRe", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 			return;
 		}
-		string strFileName = FileDialogs.SaveFile("CSVファイル(*.csv)|*.csv", string.Empty, string.Empty, "csv");
+		string strFileName = FileDialogs.SaveFile("csv", string.Empty, string.Empty, "CSVファイル(*.csv)|*.csv");
 		if (strFileName == string.Empty)
 		{
 			return;
@@ -998,7 +998,7 @@ public sealed class MainForm : Form
 				break;
 			case AwDatabaseType.SqlServer:
 				if (AppContext.Settings.YubinDatabaseConnectionStringSql == string.Empty || 
-					AppContext.Settings.YubinDatabaseConnectionStringSql == string.Empty)
+					AppContext.Settings.SysDatabaseConnectionStringSql == string.Empty)
 				{
 					this.yubinDB = null;
 				}

@@ -111,6 +111,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 		this.editorComboBox.Size = new System.Drawing.Size(260, 20);
 		this.editorComboBox.TabIndex = 7;
 		this.editorComboBox.TabStop = false;
+		this.editorComboBox.Leave += new System.EventHandler(this.EditorComboBox_Changed);
 		this.editorLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.editorLabel.Location = new System.Drawing.Point(15, 90);
 		this.editorLabel.Name = StringResources.GetString(938645292);

@@ -1,15 +1,13 @@
-using System.Globalization;
-
 /// <summary>
 /// Stand-in for the program's hidden string table. It decodes nothing: every key comes back as its
-/// own text, so a caller that needs the real string gets the key instead. DecodeString, GetString
-/// and aft are the same function under the names the windows use.
+/// own text (StringTable.Get), so a caller that needs the real string gets the key instead.
+/// DecodeString, GetString and aft are the same function under the names the windows use.
 /// </summary>
 public static class StringResources
 {
     public static string DecodeString(int key)
     {
-        return key.ToString(CultureInfo.InvariantCulture);
+        return StringTable.Get(key);
     }
 
     public static string GetString(int key)

@@ -221,6 +221,7 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         this.Load += new System.EventHandler(Form_Load);
         this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(Form_FormClosing);
         this.Resize += new System.EventHandler(Form_Resize);
+        this.userNameComboBox.TextChanged += new System.EventHandler(UserNameComboBox_TextChanged);
 
         splitContainer.Panel1.ResumeLayout(false);
         splitContainer.Panel2.ResumeLayout(false);
@@ -245,9 +246,9 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         sql = sql + " FROM " + tableName + " AS A";
         // Rows come back ordered by controller ID, so the list reads in ID order.
         sql = sql + " ORDER BY A.CONTROLLER_ID;";
-        string[] checkColumns = AppContext.ToArray("CONTROLLER_ID", StringResolver.GetString(-1511818599));
+        string[] checkColumns = AppContext.ToArray(tableName, StringResolver.GetString(-1511818599));
 
-        navigator.Bind(AppContext.Database, AppContext.ConnectionString, "CONTROLLER_ID", checkColumns, sql);
+        navigator.Bind(AppContext.Database, AppContext.ConnectionString, tableName, checkColumns, sql);
         this.dataView = navigator.GetDataView();
 
         // LIST_TEXT joins the user name, the creation time and the edit marker, each left out when

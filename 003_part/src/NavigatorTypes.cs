@@ -2,7 +2,8 @@ using System;
 
 /// <summary>
 /// An action of RecordNavigator, raised by its buttons or asked for by the form that hosts it.
-/// AddNew is Add under the name PageSearchForm tests.
+/// AddNew is Add under the name PageSearchForm tests, Edit is Update under the name
+/// DocumentEditorForm tests.
 /// </summary>
 public enum NavigationAction
 {
@@ -20,7 +21,6 @@ public enum NavigationAction
     Sort,
     Filter,
     ClearFilter,
-    Edit,
     Save,
     Close,
     Validate,
@@ -28,7 +28,8 @@ public enum NavigationAction
     CancelEdit,
     PositionChanged,
     ConfirmChanges,
-    AddNew = Add
+    AddNew = Add,
+    Edit = Update
 }
 
 public enum ActionOutcome

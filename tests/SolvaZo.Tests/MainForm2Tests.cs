@@ -31,6 +31,8 @@ public class MainForm2Tests : IDisposable
     {
         form.Dispose();
         File.Delete(AppConfig.YubinFileSqlite);
+        File.Delete(AppConfig.TemplateFile);
+        File.Delete(AppConfig.DatabaseFile);
     }
 
     private static MainForm2 StartMainForm2()
