@@ -52,19 +52,6 @@ Public MustInherit Class AppSession
     End Sub
 
     ''' <summary>
-    ''' A click on a tool strip item as the mouse gives it: under Mono PerformClick does not raise
-    ''' the strip's ItemClicked (or the drop-down's DropDownItemClicked), which the forms handle.
-    ''' </summary>
-    Friend Shared Sub ClickToolItem(ByVal item As ToolStripItem, ByVal ParamArray answers() As Action(Of Form))
-        Dim e As New ToolStripItemClickedEventArgs(item)
-        If TypeOf item.OwnerItem Is ToolStripDropDownItem Then
-            ModalDialogs.Run(Sub() FormMembers.Call(item.OwnerItem, "OnDropDownItemClicked", e), answers)
-        Else
-            ModalDialogs.Run(Sub() FormMembers.Call(item.Owner, "OnItemClicked", e), answers)
-        End If
-    End Sub
-
-    ''' <summary>
     ''' An answer that types into the first text box of a dialog and presses OK.
     ''' </summary>
     Friend Shared Function TypeAndOk(ByVal text As String) As Action(Of Form)

@@ -47,11 +47,11 @@ Public Class PointEditorTests
     End Sub
 
     Private Sub ClickNavigator(ByVal button As String, ByVal ParamArray answers() As Action(Of Form))
-        ClickToolItem(FormMembers.Get(Of ToolStripItem)(navigator, button), answers)
+        ModalDialogs.ClickToolItem(FormMembers.Get(Of ToolStripItem)(navigator, button), answers)
     End Sub
 
     Private Sub ClickEditor(ByVal item As String, ByVal ParamArray answers() As Action(Of Form))
-        ClickToolItem(FormMembers.Get(Of ToolStripItem)(editor, item), answers)
+        ModalDialogs.ClickToolItem(FormMembers.Get(Of ToolStripItem)(editor, item), answers)
     End Sub
 
     Private Function Shown(ByVal control As String) As String

@@ -90,15 +90,6 @@ public class DataJobsTests : IDisposable
         ModalDialogs.Run(() => FormMembers.Get<ToolStripItem>(form, item).PerformClick(), answers);
     }
 
-    /// <summary>
-    /// A click on a tool strip item as the mouse gives it: under Mono PerformClick does not raise
-    /// the strip's ItemClicked, which the forms handle.
-    /// </summary>
-    private static void ClickToolItem(ToolStripItem item, params Action<Form>[] answers)
-    {
-        ModalDialogs.Run(() => FormMembers.Call(item.Owner, "OnItemClicked", new ToolStripItemClickedEventArgs(item)), answers);
-    }
-
     private static void ClickButton(Form child, string button, string textBox, string text)
     {
         FormMembers.Get<TextBox>(child, textBox).Text = text;
@@ -145,7 +136,7 @@ public class DataJobsTests : IDisposable
 
     private static void ClickNavigator(Form child, string button, params Action<Form>[] answers)
     {
-        ClickToolItem(FormMembers.Get<ToolStripItem>(FormMembers.Get<RecordNavigator>(child, "navigator"), button), answers);
+        ModalDialogs.ClickToolItem(FormMembers.Get<ToolStripItem>(FormMembers.Get<RecordNavigator>(child, "navigator"), button), answers);
     }
 
     /// <summary>
@@ -245,7 +236,7 @@ public class DataJobsTests : IDisposable
         ClickButton(search, "mapButton", "mapTextBox", "Nordhafen");
         Assert.Empty(ModalDialogs.Seen);
         Assert.Throws<NullReferenceException>(() => ClickButton(search, "termLookupButton", "termTextBox", "Nordhafen"));
-        var export = Assert.Throws<System.Reflection.TargetInvocationException>(() => ClickToolItem(FormMembers.Get<ToolStripItem>(search, "toolStripButton2")));
+        var export = Assert.Throws<System.Reflection.TargetInvocationException>(() => ModalDialogs.ClickToolItem(FormMembers.Get<ToolStripItem>(search, "toolStripButton2")));
         Assert.IsType<NullReferenceException>(export.InnerException);
         Assert.Contains("PageSearchForm.SaveToFile", export.InnerException.StackTrace);
     }

@@ -39,6 +39,19 @@ public static class ModalDialogs
         finally { timer.Stop(); timer.Dispose(); }
     }
 
+    /// <summary>
+    /// A click on a tool strip item as the mouse gives it: under Mono PerformClick does not raise
+    /// the strip's ItemClicked (or the drop-down's DropDownItemClicked), which the forms handle.
+    /// </summary>
+    public static void ClickToolItem(ToolStripItem item, params Action<Form>[] answers)
+    {
+        var e = new ToolStripItemClickedEventArgs(item);
+        if (item.OwnerItem is ToolStripDropDownItem)
+            Run(() => FormMembers.Call(item.OwnerItem, "OnDropDownItemClicked", e), answers);
+        else
+            Run(() => FormMembers.Call(item.Owner, "OnItemClicked", e), answers);
+    }
+
     /// <summary>An answer that closes the dialog with the given result.</summary>
     public static Action<Form> Answer(DialogResult result)
     {

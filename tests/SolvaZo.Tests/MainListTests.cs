@@ -57,12 +57,12 @@ public class MainListTests : SolvaZoSession
 
     private void ClickNavigator(string button, params Action<Form>[] answers)
     {
-        ClickToolItem(FormMembers.Get<ToolStripItem>(navigator, button), answers);
+        ModalDialogs.ClickToolItem(FormMembers.Get<ToolStripItem>(navigator, button), answers);
     }
 
     private void ClickList(string item, params Action<Form>[] answers)
     {
-        ClickToolItem(FormMembers.Get<ToolStripItem>(list, item), answers);
+        ModalDialogs.ClickToolItem(FormMembers.Get<ToolStripItem>(list, item), answers);
     }
 
     private void ClickButton(string button, params Action<Form>[] answers)

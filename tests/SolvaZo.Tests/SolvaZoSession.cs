@@ -70,19 +70,6 @@ public abstract class SolvaZoSession : IDisposable
     }
 
     /// <summary>
-    /// A click on a tool strip item as the mouse gives it: under Mono PerformClick does not raise
-    /// the strip's ItemClicked (or the drop-down's DropDownItemClicked), which the forms handle.
-    /// </summary>
-    protected static void ClickToolItem(ToolStripItem item, params Action<Form>[] answers)
-    {
-        var e = new ToolStripItemClickedEventArgs(item);
-        if (item.OwnerItem is ToolStripDropDownItem)
-            ModalDialogs.Run(() => FormMembers.Call(item.OwnerItem, "OnDropDownItemClicked", e), answers);
-        else
-            ModalDialogs.Run(() => FormMembers.Call(item.Owner, "OnItemClicked", e), answers);
-    }
-
-    /// <summary>
     /// An answer that fills the dialog and presses OK once per entry, as a user does again after
     /// a refusal: each try runs from the dialog's own message loop, so the message box of a
     /// refusal is answered too. A dialog still open after the last entry is cancelled.
