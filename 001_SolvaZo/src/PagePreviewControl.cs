@@ -1744,13 +1744,6 @@ public sealed partial class PagePreviewControl : UserControl
     {
         private int dpiX;
 
-        [DllImport("gdi32.dll")]
-        private static extern int GetDeviceCaps(IntPtr hdc, int nIndex);
-        [DllImport("user32.dll")]
-        private static extern IntPtr GetDC(IntPtr hwnd);
-        [DllImport("user32.dll")]
-        private static extern int ReleaseDC(IntPtr hwnd, IntPtr hdc);
-
         /// <summary>
         /// Reads the horizontal resolution once, from the graphics of a bitmap, and caches it.
         /// </summary>

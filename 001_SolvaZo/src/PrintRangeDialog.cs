@@ -282,8 +282,6 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 	private static extern int ClosePrinter(IntPtr hPrinter);
 	[DllImport("winspool.drv", EntryPoint = "GetPrinter")]
 	private static extern int GetPrinter(IntPtr hPrinter, int dwLevel, IntPtr pPrinter, int dwBuf, out int dwNeeded);
-	[DllImport("winspool.drv", EntryPoint = "GetDefaultPrinter", CharSet = CharSet.Auto)]
-	private static extern int GetDefaultPrinter(StringBuilder pszBuffer, ref int pcchBuffer);
 
 	/// <summary>
 	/// ï¿½vï¿½ï¿½ï¿½fï¿½[ï¿½^ï¿½ï¿½ï¿½ï¿½ï¿½Wï¿½ï¿½ï¿½Xï¿½ï¿½ï¿½ï¿½ï¿½ï¿½ï¿½ï¿½ï¿½ï¿½ï¿½ï¿½Iï¿½uï¿½Wï¿½Fï¿½Nï¿½g

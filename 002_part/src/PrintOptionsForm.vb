@@ -49,10 +49,6 @@ Public NotInheritable Class PrintOptionsForm
            ByVal hPrinter As IntPtr, ByVal dwLevel As Int32, _
            ByVal pPrinter As IntPtr, ByVal dwBuf As Int32, ByRef dwNeeded As Int32) As Int32
     End Function
-    <DllImport("winspool.drv", EntryPoint:="GetDefaultPrinter", CharSet:=CharSet.Auto)> _
-    Private Shared Function GetDefaultPrinter( _
-           ByVal pBuffer As System.Text.StringBuilder, ByRef pcchBuffer As Integer) As Int32
-    End Function
 
     ''' <summary>
     ''' This instance is replaced by the constructor argument.
