@@ -8,47 +8,47 @@ using System.Reflection;
 /// </summary>
 public static class AppContext
 {
-    public static AppSettings Settings { get => AppConfig.Settings; set => AppConfig.Settings = value; }
-    public static AppSettings tv => AppConfig.Settings;
-    public static AppSettings CurrentUser => AppConfig.Settings;
-    public static XmlStorage SettingsStore => AppConfig.SettingsStream;
+    public static AppSettings Settings { get { return AppConfig.Settings; } set { AppConfig.Settings = value; } }
+    public static AppSettings tv { get { return AppConfig.Settings; } }
+    public static AppSettings CurrentUser { get { return AppConfig.Settings; } }
+    public static XmlStorage SettingsStore { get { return AppConfig.SettingsStream; } }
 
-    public static string ConnectionString { get => AppConfig.ConnectionString; set => AppConfig.ConnectionString = value; }
-    public static string ua => AppConfig.ConnectionString;
-    public static string DatabasePath => AppConfig.ConnectionString;
-    public static Connection Provider { get => AppConfig.ConnectionType; set => AppConfig.ConnectionType = value; }
-    public static Connection tw => AppConfig.ConnectionType;
-    public static Connection DatabaseType => AppConfig.ConnectionType;
-    public static Connection ConnectionStringEx => AppConfig.ConnectionType;
+    public static string ConnectionString { get { return AppConfig.ConnectionString; } set { AppConfig.ConnectionString = value; } }
+    public static string ua { get { return AppConfig.ConnectionString; } }
+    public static string DatabasePath { get { return AppConfig.ConnectionString; } }
+    public static Connection Provider { get { return AppConfig.ConnectionType; } set { AppConfig.ConnectionType = value; } }
+    public static Connection tw { get { return AppConfig.ConnectionType; } }
+    public static Connection DatabaseType { get { return AppConfig.ConnectionType; } }
+    public static Connection ConnectionStringEx { get { return AppConfig.ConnectionType; } }
 
-    public static string PostalConnectionString { get => AppConfig.YubinConnectionString; set => AppConfig.YubinConnectionString = value; }
-    public static string YubinConnectionString => AppConfig.YubinConnectionString;
-    public static string SqlitePostalPath => AppConfig.YubinFileSqlite;
-    public static string YubinDbPathSqlite => AppConfig.YubinFileSqlite;
-    public static string CompactPostalPath => AppConfig.YubinFileSqlce;
-    public static string YubinDbPathSdf => AppConfig.YubinFileSqlce;
-    public static string JetPostalPath => AppConfig.YubinFileJet;
-    public static string YubinDbPathMdb => AppConfig.YubinFileJet;
-    public static string InstallSourcePath => AppConfig.TemplateFile;
-    public static string InstallSourcePath2 => AppConfig.DatabaseFile;
+    public static string PostalConnectionString { get { return AppConfig.YubinConnectionString; } set { AppConfig.YubinConnectionString = value; } }
+    public static string YubinConnectionString { get { return AppConfig.YubinConnectionString; } }
+    public static string SqlitePostalPath { get { return AppConfig.YubinFileSqlite; } }
+    public static string YubinDbPathSqlite { get { return AppConfig.YubinFileSqlite; } }
+    public static string CompactPostalPath { get { return AppConfig.YubinFileSqlce; } }
+    public static string YubinDbPathSdf { get { return AppConfig.YubinFileSqlce; } }
+    public static string JetPostalPath { get { return AppConfig.YubinFileJet; } }
+    public static string YubinDbPathMdb { get { return AppConfig.YubinFileJet; } }
+    public static string InstallSourcePath { get { return AppConfig.TemplateFile; } }
+    public static string InstallSourcePath2 { get { return AppConfig.DatabaseFile; } }
 
-    public static string EditorName { get => AppConfig.EditorName; set => AppConfig.EditorName = value; }
-    public static string LastMessage { get => AppConfig.LastMessage; set => AppConfig.LastMessage = value; }
-    public static ProcessorArchitecture Architecture { get => AppConfig.ProcessorArchitecture; set => AppConfig.ProcessorArchitecture = value; }
+    public static string EditorName { get { return AppConfig.EditorName; } set { AppConfig.EditorName = value; } }
+    public static string LastMessage { get { return AppConfig.LastMessage; } set { AppConfig.LastMessage = value; } }
+    public static ProcessorArchitecture Architecture { get { return AppConfig.ProcessorArchitecture; } set { AppConfig.ProcessorArchitecture = value; } }
 
-    public static DataSet DsPref => AppConfig.uh;
-    public static DataSet Lookups => AppConfig.uh;
-    public static DataSet MasterData => AppConfig.uh;
-    public static void Init() => AppConfig.alb();
-    public static void LoadLookups() => AppConfig.alb();
-    public static void PrepareMasterData() => AppConfig.alb();
-    public static void Refresh() => AppConfig.ReloadParameters();
-    public static void UpdateStatus() => AppConfig.uj();
-    public static void ClearCurrentEntry() => AppConfig.uj();
-    public static string[] GetFieldNames(string tableName, string keyName) => AppConfig.uj(tableName, keyName);
-    public static string BuildQuery(string tableName, string orderBy) => AppConfig.BuildJoinQuery(tableName, orderBy);
+    public static DataSet DsPref { get { return AppConfig.uh; } }
+    public static DataSet Lookups { get { return AppConfig.uh; } }
+    public static DataSet MasterData { get { return AppConfig.uh; } }
+    public static void Init() { AppConfig.alb(); }
+    public static void LoadLookups() { AppConfig.alb(); }
+    public static void PrepareMasterData() { AppConfig.alb(); }
+    public static void Refresh() { AppConfig.ReloadParameters(); }
+    public static void UpdateStatus() { AppConfig.uj(); }
+    public static void ClearCurrentEntry() { AppConfig.uj(); }
+    public static string[] GetFieldNames(string tableName, string keyName) { return AppConfig.uj(tableName, keyName); }
+    public static string BuildQuery(string tableName, string orderBy) { return AppConfig.BuildJoinQuery(tableName, orderBy); }
 
-    public static string FormatDate(DateTime value) => AppConfig.CreateProcessId(value);
-    public static string FormatDateTime(DateTime value) => AppConfig.uj(value);
-    public static string TrimDateTime(DateTime value) => AppConfig.uj(value);
+    public static string FormatDate(DateTime value) { return AppConfig.CreateProcessId(value); }
+    public static string FormatDateTime(DateTime value) { return AppConfig.uj(value); }
+    public static string TrimDateTime(DateTime value) { return AppConfig.uj(value); }
 }

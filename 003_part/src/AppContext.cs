@@ -9,42 +9,42 @@ using System.Reflection;
 /// </summary>
 public static class AppContext
 {
-    public static AppSettings Settings { get => AppConfig.Settings; set => AppConfig.Settings = value; }
-    public static XmlStorage SettingsFile => AppConfig.SettingsStream;
-    public static ProcessorArchitecture Architecture { get => AppConfig.ProcessorArchitecture; set => AppConfig.ProcessorArchitecture = value; }
+    public static AppSettings Settings { get { return AppConfig.Settings; } set { AppConfig.Settings = value; } }
+    public static XmlStorage SettingsFile { get { return AppConfig.SettingsStream; } }
+    public static ProcessorArchitecture Architecture { get { return AppConfig.ProcessorArchitecture; } set { AppConfig.ProcessorArchitecture = value; } }
 
-    public static DataContainer Container { get => AppConfig.ConnectionType; set => AppConfig.ConnectionType = value; }
-    public static DataContainer Database => AppConfig.ConnectionType;
-    public static DataContainer km => AppConfig.ConnectionType;
-    public static string ConnectionString { get => AppConfig.ConnectionString; set => AppConfig.ConnectionString = value; }
-    public static string kq => AppConfig.ConnectionString;
+    public static DataContainer Container { get { return AppConfig.ConnectionType; } set { AppConfig.ConnectionType = value; } }
+    public static DataContainer Database { get { return AppConfig.ConnectionType; } }
+    public static DataContainer km { get { return AppConfig.ConnectionType; } }
+    public static string ConnectionString { get { return AppConfig.ConnectionString; } set { AppConfig.ConnectionString = value; } }
+    public static string kq { get { return AppConfig.ConnectionString; } }
 
-    public static string ConnectionInfo { get => AppConfig.ConnectionInfo; set => AppConfig.ConnectionInfo = value; }
-    public static string DatabaseName => AppConfig.DatabaseName;
-    public static string UserName { get => AppConfig.EditorName; set => AppConfig.EditorName = value; }
-    public static string PendingMessage { get => AppConfig.LastMessage; set => AppConfig.LastMessage = value; }
+    public static string ConnectionInfo { get { return AppConfig.ConnectionInfo; } set { AppConfig.ConnectionInfo = value; } }
+    public static string DatabaseName { get { return AppConfig.DatabaseName; } }
+    public static string UserName { get { return AppConfig.EditorName; } set { AppConfig.EditorName = value; } }
+    public static string PendingMessage { get { return AppConfig.LastMessage; } set { AppConfig.LastMessage = value; } }
 
     /// <summary>
     /// The current user is the editor the settings name.
     /// </summary>
-    public static AppSettings CurrentUser => AppConfig.Settings;
-    public static AppSettings kl => AppConfig.Settings;
+    public static AppSettings CurrentUser { get { return AppConfig.Settings; } }
+    public static AppSettings kl { get { return AppConfig.Settings; } }
 
-    public static DataSet MasterData => AppConfig.uh;
-    public static DataSet kv => AppConfig.uh;
-    public static void EnsureLoaded() => AppConfig.alb();
-    public static void xi() => AppConfig.alb();
-    public static void ReloadData() => AppConfig.uj();
-    public static void kx() => AppConfig.uj();
-    public static string[] ToArray(string tableName, string keyName) => AppConfig.uj(tableName, keyName);
-    public static string[] kx(string tableName, string keyName) => AppConfig.uj(tableName, keyName);
-    public static string NormalizeDateTime(DateTime value) => AppConfig.uj(value);
-    public static string kx(DateTime value) => AppConfig.uj(value);
-    public static string FormatDate(DateTime value) => AppConfig.CreateProcessId(value);
+    public static DataSet MasterData { get { return AppConfig.uh; } }
+    public static DataSet kv { get { return AppConfig.uh; } }
+    public static void EnsureLoaded() { AppConfig.alb(); }
+    public static void xi() { AppConfig.alb(); }
+    public static void ReloadData() { AppConfig.uj(); }
+    public static void kx() { AppConfig.uj(); }
+    public static string[] ToArray(string tableName, string keyName) { return AppConfig.uj(tableName, keyName); }
+    public static string[] kx(string tableName, string keyName) { return AppConfig.uj(tableName, keyName); }
+    public static string NormalizeDateTime(DateTime value) { return AppConfig.uj(value); }
+    public static string kx(DateTime value) { return AppConfig.uj(value); }
+    public static string FormatDate(DateTime value) { return AppConfig.CreateProcessId(value); }
 
     /// <summary>
     /// The lookup file and its connection are the postal-code database's.
     /// </summary>
-    public static string kn => AppConfig.tz;
-    public static string kr => AppConfig.ud;
+    public static string kn { get { return AppConfig.tz; } }
+    public static string kr { get { return AppConfig.ud; } }
 }

@@ -1397,7 +1397,10 @@ public sealed class MainForm : Form
 
     private void closeWindowMenuItem_Click(object sender, EventArgs eventArgs)
     {
-        ActiveMdiChild?.Close();
+        if (ActiveMdiChild != null)
+        {
+            ActiveMdiChild.Close();
+        }
     }
 
     #endregion

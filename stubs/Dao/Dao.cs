@@ -72,7 +72,7 @@ namespace DAO
         {
         }
 
-        public Workspace Item(int index) => _items[index];
+        public Workspace Item(int index) { return _items[index]; }
     }
 
     public class Workspace

@@ -52,11 +52,11 @@ namespace System.Data.SqlServerCe
             set
             {
                 _connection = (SqlCeConnection)value;
-                _inner.Connection = _connection?.Inner;
+                _inner.Connection = _connection == null ? null : _connection.Inner;
             }
         }
 
-        protected override DbParameterCollection DbParameterCollection => _parameters;
+        protected override DbParameterCollection DbParameterCollection { get { return _parameters; } }
 
         // The transaction is the SQLite one that SqlCeConnection.BeginTransaction hands out.
         protected override DbTransaction DbTransaction
@@ -65,17 +65,17 @@ namespace System.Data.SqlServerCe
             set { ((DbCommand)_inner).Transaction = value; }
         }
 
-        public override void Cancel() => _inner.Cancel();
+        public override void Cancel() { _inner.Cancel(); }
 
-        protected override DbParameter CreateDbParameter() => new SqlCeParameter();
+        protected override DbParameter CreateDbParameter() { return new SqlCeParameter(); }
 
-        protected override DbDataReader ExecuteDbDataReader(CommandBehavior behavior) => _inner.ExecuteReader(behavior);
+        protected override DbDataReader ExecuteDbDataReader(CommandBehavior behavior) { return _inner.ExecuteReader(behavior); }
 
-        public override int ExecuteNonQuery() => _inner.ExecuteNonQuery();
+        public override int ExecuteNonQuery() { return _inner.ExecuteNonQuery(); }
 
-        public override object ExecuteScalar() => _inner.ExecuteScalar();
+        public override object ExecuteScalar() { return _inner.ExecuteScalar(); }
 
-        public override void Prepare() => _inner.Prepare();
+        public override void Prepare() { _inner.Prepare(); }
 
         protected override void Dispose(bool disposing)
         {

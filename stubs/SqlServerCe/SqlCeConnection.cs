@@ -29,23 +29,23 @@ namespace System.Data.SqlServerCe
         }
 
         /// <summary>The database file path; Nothing when the connection string names none.</summary>
-        public override string DataSource => _dataSource;
+        public override string DataSource { get { return _dataSource; } }
 
-        public override string Database => Inner.Database;
+        public override string Database { get { return Inner.Database; } }
 
-        public override string ServerVersion => Inner.ServerVersion;
+        public override string ServerVersion { get { return Inner.ServerVersion; } }
 
-        public override ConnectionState State => Inner.State;
+        public override ConnectionState State { get { return Inner.State; } }
 
-        public override void ChangeDatabase(string databaseName) => Inner.ChangeDatabase(databaseName);
+        public override void ChangeDatabase(string databaseName) { Inner.ChangeDatabase(databaseName); }
 
-        public override void Open() => Inner.Open();
+        public override void Open() { Inner.Open(); }
 
-        public override void Close() => Inner.Close();
+        public override void Close() { Inner.Close(); }
 
-        protected override DbTransaction BeginDbTransaction(IsolationLevel isolationLevel) => Inner.BeginTransaction(isolationLevel);
+        protected override DbTransaction BeginDbTransaction(IsolationLevel isolationLevel) { return Inner.BeginTransaction(isolationLevel); }
 
-        protected override DbCommand CreateDbCommand() => new SqlCeCommand { Connection = this };
+        protected override DbCommand CreateDbCommand() { return new SqlCeCommand { Connection = this }; }
 
         protected override void Dispose(bool disposing)
         {

@@ -63,6 +63,6 @@ namespace System.Data.SqlServerCe
             set { Inner.Value = value; }
         }
 
-        public override void ResetDbType() => Inner.ResetDbType();
+        public override void ResetDbType() { Inner.ResetDbType(); }
     }
 }

@@ -18,9 +18,9 @@ namespace System.Data.SqlServerCe
             _inner = inner;
         }
 
-        public override int Count => _items.Count;
+        public override int Count { get { return _items.Count; } }
 
-        public override object SyncRoot => ((ICollection)_items).SyncRoot;
+        public override object SyncRoot { get { return ((ICollection)_items).SyncRoot; } }
 
         public override int Add(object value)
         {
@@ -42,21 +42,21 @@ namespace System.Data.SqlServerCe
             _inner.Clear();
         }
 
-        public override bool Contains(object value) => IndexOf(value) >= 0;
+        public override bool Contains(object value) { return IndexOf(value) >= 0; }
 
-        public override bool Contains(string value) => IndexOf(value) >= 0;
+        public override bool Contains(string value) { return IndexOf(value) >= 0; }
 
-        public override void CopyTo(Array array, int index) => ((ICollection)_items).CopyTo(array, index);
+        public override void CopyTo(Array array, int index) { ((ICollection)_items).CopyTo(array, index); }
 
-        public override IEnumerator GetEnumerator() => _items.GetEnumerator();
+        public override IEnumerator GetEnumerator() { return _items.GetEnumerator(); }
 
-        protected override DbParameter GetParameter(int index) => _items[index];
+        protected override DbParameter GetParameter(int index) { return _items[index]; }
 
-        protected override DbParameter GetParameter(string parameterName) => _items[IndexOf(parameterName)];
+        protected override DbParameter GetParameter(string parameterName) { return _items[IndexOf(parameterName)]; }
 
-        public override int IndexOf(object value) => _items.IndexOf(value as SqlCeParameter);
+        public override int IndexOf(object value) { return _items.IndexOf(value as SqlCeParameter); }
 
-        public override int IndexOf(string parameterName) => _items.FindIndex(p => string.Equals(p.ParameterName, parameterName, StringComparison.OrdinalIgnoreCase));
+        public override int IndexOf(string parameterName) { return _items.FindIndex(p => string.Equals(p.ParameterName, parameterName, StringComparison.OrdinalIgnoreCase)); }
 
         public override void Insert(int index, object value)
         {
@@ -65,7 +65,7 @@ namespace System.Data.SqlServerCe
             _inner.Insert(index, parameter.Inner);
         }
 
-        public override void Remove(object value) => RemoveAt(IndexOf(value));
+        public override void Remove(object value) { RemoveAt(IndexOf(value)); }
 
         public override void RemoveAt(int index)
         {
@@ -73,7 +73,7 @@ namespace System.Data.SqlServerCe
             _inner.RemoveAt(index);
         }
 
-        public override void RemoveAt(string parameterName) => RemoveAt(IndexOf(parameterName));
+        public override void RemoveAt(string parameterName) { RemoveAt(IndexOf(parameterName)); }
 
         protected override void SetParameter(int index, DbParameter value)
         {
@@ -82,6 +82,6 @@ namespace System.Data.SqlServerCe
             _inner[index] = parameter.Inner;
         }
 
-        protected override void SetParameter(string parameterName, DbParameter value) => SetParameter(IndexOf(parameterName), value);
+        protected override void SetParameter(string parameterName, DbParameter value) { SetParameter(IndexOf(parameterName), value); }
     }
 }

@@ -19,7 +19,7 @@ public static class ComboBoxHelper
         }
     }
 
-    public static void AutoSelect(ComboBox comboBox) => AdjustSelection(comboBox);
+    public static void AutoSelect(ComboBox comboBox) { AdjustSelection(comboBox); }
 
-    public static void hk(ComboBox comboBox) => AutoSelect(comboBox);
+    public static void hk(ComboBox comboBox) { AutoSelect(comboBox); }
 }
