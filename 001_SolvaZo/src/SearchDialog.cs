@@ -117,8 +117,7 @@ public sealed class SearchDialog : Form {
 
     // The query text is queued first and the extra clause after it, so the view is built from both
     // in that order.
-    dataStore.Fill(AppContext.BuildQuery(StringResources.GetString(938643942), StringResources.GetString(938643713)));
-    dataStore.Fill(clause);
+    dataStore.Fill(AppContext.BuildQuery(StringResources.GetString(938643942), StringResources.GetString(938643713)) + " " + clause);
 
     view = dataStore.GetView();
     view.AllowNew = false;
