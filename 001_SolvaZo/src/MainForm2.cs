@@ -707,7 +707,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
                 break;
         }
 
-        // The product name and ClientModeInfo.SchemaVersion written into this row are exactly the
+        // The product name and ClientModeInfo.DatabaseVersion written into this row are exactly the
         // two values IsApplicationDatabase compares when a database is opened. Changing either one
         // makes every database created earlier fail that check and be refused by OpenDatabase.
         sql = StringResources.DecodeString(938671064);
@@ -920,7 +920,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
 
     /// <summary>
     /// Returns true only when the fill succeeds, returns at least one row, and the first row's two
-    /// columns equal Application.ProductName and ClientModeInfo.SchemaVersion. A missing column
+    /// columns equal Application.ProductName and ClientModeInfo.DatabaseVersion. A missing column
     /// throws inside the try and gives false. Rows after the first are never looked at.
     /// </summary>
     private bool IsApplicationDatabase(string connectionString)
