@@ -8,6 +8,8 @@ public sealed class DbSession
 
 	private string connectionString;
 
+	private DataContainer container;
+
 	/// <summary>
 	/// Connection, command and adapter all come from the same container kind, so they share one
 	/// provider. The command is bound to this session's connection.
@@ -18,18 +20,25 @@ public sealed class DbSession
 		this.command = DbFactory.wi(container);
 		this.adapter = DbFactory.wh(container);
 		this.connectionString = connectionString;
+		this.container = container;
 		this.connection.ConnectionString = this.connectionString;
 		this.command.Connection = this.connection;
 	}
 
 	/// <summary>
-	/// Opens the session's connection for the calls that do not open it by themselves.
+	/// Opens the session's connection for the calls that do not open it by themselves, and turns
+	/// foreign keys on when the session is a SQLite one.
 	/// </summary>
 	public bool EnableForeignKeys()
 	{
 		try
 		{
 			this.connection.Open();
+			if (this.container == DataContainer.SQLite)
+			{
+				this.command.CommandText = "PRAGMA foreign_keys = ON";
+				this.command.ExecuteNonQuery();
+			}
 		}
 		catch
 		{
