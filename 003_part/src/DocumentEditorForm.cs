@@ -278,7 +278,7 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         this.recordListBox.DataSource = this.dataView;
         this.recordListBox.DisplayMember = "CONTROLLER_ID";
         this.controllerTextBox.DataBindings.Add("Text", this.dataView, "CONTROLLER_ID");
-        this.passwordTextBox.DataBindings.Add("Text", this.dataView, "CONTROLLER_ID");
+        this.passwordTextBox.DataBindings.Add("Text", this.dataView, "PASSWORD");
         this.verificationTextBox.DataBindings.Add("Text", this.dataView, "VERIFY");
         this.createdTextBox.DataBindings.Add("Text", this.dataView, "CREATED");
         this.userNameComboBox.DataBindings.Add("Text", this.dataView, "USERNAME");
