@@ -45,7 +45,8 @@ public sealed class RecordListForm : Form
 
 		private void RecordListForm_FormClosing(object sender, FormClosingEventArgs e)
 		{
+			// OK first commits the grid's cell edit and the current row's edit, so they are saved;
 			// Cancel rejects the table's pending changes, so the grid's edits are not kept.
-			if (DialogResult == DialogResult.OK) { tableManager.SaveAll(); AppContext.kx(); } else { recordView.Table.RejectChanges(); }
+			if (DialogResult == DialogResult.OK) { recordGrid.EndEdit(); BindingContext[recordView].EndCurrentEdit(); tableManager.SaveAll(); AppContext.kx(); } else { recordView.Table.RejectChanges(); }
 		}
 	}
