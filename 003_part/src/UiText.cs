@@ -30,8 +30,8 @@ internal class UiText
     /// MainForm builds the connection text as prefix + selected path + suffix for opening, creating
     /// and the status info. ConnectionSuffix also ends both password commands.
     /// </summary>
-    public static String ConnectionPrefix = "DataBase ";
-    public static String ConnectionSuffix = " WHERE type = 'index'";
+    public static String ConnectionPrefix = "Data Source='";
+    public static String ConnectionSuffix = "'";
     public static String DatabaseNotRecognized = "Strategisch-taktische Datenbank wurde nicht erkannt." + "\n" +
         "Evtl. ist sie veraltet oder fehlerhaft." + "\n" +
         "Zum Abruf dieser Datenbank melden Sie sich bitte auf der Service-Seite an und führen Sie" + "\n" +

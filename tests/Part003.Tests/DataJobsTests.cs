@@ -72,8 +72,8 @@ public class DataJobsTests : IDisposable
 
     /// <summary>
     /// The state a successful Open and login leave: an Admin editor, the connection set, then
-    /// menus and status updated. Open's own connection text (UiText prefix + path + suffix) opens
-    /// nothing, so the test gives the text of its database.
+    /// menus and status updated. Open stops before the login (see below), so the test sets the
+    /// text of its database.
     /// </summary>
     private void Connect()
     {
@@ -140,9 +140,8 @@ public class DataJobsTests : IDisposable
     }
 
     /// <summary>
-    /// The connection text is UiText's "DataBase " + path + " WHERE type = 'index'"
-    /// (MainForm.cs:514), which opens no file, and the signature columns the check compares are
-    /// hidden (MainForm.cs:935); so the file is never recognized and the login is not reached.
+    /// The signature columns the check compares are hidden (MainForm.cs:935), so the file is
+    /// never recognized and the login is not reached.
     /// </summary>
     [Fact]
     public void OpenShowsTheFileIsNotRecognized()
@@ -155,9 +154,10 @@ public class DataJobsTests : IDisposable
     }
 
     /// <summary>
-    /// The verifier takes the file from the quoted value of the connection text, 'index' in
-    /// UiText's suffix, so it creates "index" in the working folder; every table and row
-    /// statement is hidden (MainForm.cs:672-776), so the run ends with the failure message.
+    /// The verifier takes the file from the quoted value of the connection text, so it creates
+    /// the chosen file, not one named after a quoted word of the suffix in the working folder;
+    /// every table and row statement is hidden (MainForm.cs:672-776), so the run ends with the
+    /// failure message.
     /// </summary>
     [Fact]
     public void CreateFailsAtTheHiddenStatements()
@@ -171,8 +171,8 @@ public class DataJobsTests : IDisposable
             Click("createDatabaseMenuItem", ChooseFile(chosen, "Save"), ModalDialogs.Answer(DialogResult.OK));
 
             Assert.Equal(new[] { UiText("SelectDatabaseTitle"), UiText("OperationFailed") }, ModalDialogs.Seen);
-            Assert.False(File.Exists(chosen));
-            Assert.True(File.Exists(Path.Combine(folder, "index")));
+            Assert.True(File.Exists(chosen));
+            Assert.False(File.Exists(Path.Combine(folder, "index")));
         }
         finally
         {
