@@ -1434,7 +1434,7 @@ public sealed partial class RecordNavigator : UserControl
 
     private void ViewListboxEnter(object sender, System.EventArgs e)
     {
-        if (0 < bmgMain.Count)
+        if (bmgMain != null && 0 < bmgMain.Count)
         {
             EditData = bmgMain.Current;
         }

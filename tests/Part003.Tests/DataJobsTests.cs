@@ -296,7 +296,7 @@ public class DataJobsTests : IDisposable
     /// <summary>
     /// Each button and the jump box hand their action to the editor; with no bound store the
     /// navigator then stops, so nothing moves, and the filter never reaches its garbled clause
-    /// (RecordNavigator.cs:789).
+    /// (RecordNavigator.cs:789). A record list attached to the unbound navigator can be entered.
     /// </summary>
     [Fact]
     public void NavigatorActionsReachTheEditorButMoveNothing()
@@ -312,6 +312,9 @@ public class DataJobsTests : IDisposable
         }
         navigator.SetPositionText("2");
         FormMembers.Call(FormMembers.Get<TextBox>(navigator, "txtCurrent"), "OnLeave", EventArgs.Empty);
+        var recordList = new ListBox();
+        navigator.SetRecordList(recordList);
+        FormMembers.Call(recordList, "OnEnter", EventArgs.Empty);
 
         Assert.Equal(new List<NavigationAction> { NavigationAction.First, NavigationAction.Previous, NavigationAction.Next, NavigationAction.Last, NavigationAction.Add, NavigationAction.Delete, NavigationAction.Update, NavigationAction.Sort, NavigationAction.Filter, NavigationAction.ClearFilter, NavigationAction.Jump }, actions);
         Assert.Null(navigator.GetDataView());
