@@ -123,13 +123,17 @@ public sealed class TableManager
 
 	/// <summary>
 	/// ReadSchema must run before the three builders, because they read columns and the IsKey and
-	/// IsUpdatable flags it fills. Parameters are appended to the commands, so each further call
-	/// adds another set.
+	/// IsUpdatable flags it fills; a first call whose schema read fails returns false. Each builder
+	/// replaces its command's parameters, so a further call does not add another set.
 	/// </summary>
 	public bool LoadData(string selectText)
 	{
 		this.selectCommand.CommandText = selectText;
 		this.ReadSchema();
+		if (this.columns == null)
+		{
+			return false;
+		}
 		this.BuildUpdateCommand();
 		this.BuildInsertCommand();
 		this.BuildDeleteCommand();
