@@ -1004,6 +1004,7 @@ public sealed class TableManager
 	/// </summary>
 	private void BuildUpdateCommand()
 	{
+		this.adapter.UpdateCommand.Parameters.Clear();
 		TableManager.ColumnInfo[] array = this.columns;
 		for (int i = 0; i < array.Length; i++)
 		{
@@ -1106,6 +1107,7 @@ public sealed class TableManager
 	/// </summary>
 	private void BuildInsertCommand()
 	{
+		this.adapter.InsertCommand.Parameters.Clear();
 		TableManager.ColumnInfo[] array = this.columns;
 		for (int i = 0; i < array.Length; i++)
 		{
@@ -1178,6 +1180,7 @@ public sealed class TableManager
 	/// </summary>
 	private void BuildDeleteCommand()
 	{
+		this.adapter.DeleteCommand.Parameters.Clear();
 		TableManager.ColumnInfo[] array = this.columns;
 		for (int i = 0; i < array.Length; i++)
 		{
