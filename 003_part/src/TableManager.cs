@@ -691,6 +691,13 @@ public sealed class TableManager
 				return SaveResult.DataSourceAccessUpdateSuccDirected;
 			}
 			return SaveResult.DataSourceAccessUpdateFailEntryMissing;
+		case ChangeCheckResult.DataAccessExecuteSuccRowMissing:
+			// An added row is not in the database yet, so it is inserted.
+			if (this.SaveAdded())
+			{
+				return SaveResult.DataSourceAccessUpdateSuccDirected;
+			}
+			return SaveResult.DataSourceAccessUpdateFailEntryMissing;
 		case ChangeCheckResult.DataAccessExecuteFailValuesChanged:
 			return SaveResult.DataSourceAccessUpdateFailValuesChanged;
 		case ChangeCheckResult.DataAccessExecuteSuccRowDeleted:
