@@ -440,19 +440,16 @@ public sealed class TableManager
 			return ChangeCheckResult.DataAccessExecuteSuccRowMissing;
 		}
 		// These scratch rows are created but never added to the table. They hold one value per
-		// updatable, non-key column.
+		// updatable column, an updatable key included.
 		System.Data.DataRow originalRow = this.view.Table.NewRow();
 		System.Data.DataRow currentRow = this.view.Table.NewRow();
 		TableManager.ColumnInfo[] array = this.columns;
 		for (int i = 0; i < array.Length; i++)
 		{
 			TableManager.ColumnInfo column = array[i];
-			if (!column.IsKey)
+			if (column.IsUpdatable)
 			{
-				if (column.IsUpdatable)
-				{
-					currentRow[column.ColumnName] = dataRow[column.ColumnName];
-				}
+				currentRow[column.ColumnName] = dataRow[column.ColumnName];
 			}
 		}
 		// RejectChanges brings back the original values so they can be read. The edits saved in
@@ -462,17 +459,14 @@ public sealed class TableManager
 		for (int i = 0; i < array2.Length; i++)
 		{
 			TableManager.ColumnInfo column = array2[i];
-			if (!column.IsKey)
+			if (column.IsUpdatable)
 			{
-				if (column.IsUpdatable)
+				originalRow[column.ColumnName] = dataRow[column.ColumnName];
+				// Writing back only the differing values keeps unedited columns from being
+				// marked as changed.
+				if (!dataRow[column.ColumnName].Equals(currentRow[column.ColumnName]))
 				{
-					originalRow[column.ColumnName] = dataRow[column.ColumnName];
-					// Writing back only the differing values keeps unedited columns from being
-					// marked as changed.
-					if (!dataRow[column.ColumnName].Equals(currentRow[column.ColumnName]))
-					{
-						dataRow[column.ColumnName] = currentRow[column.ColumnName];
-					}
+					dataRow[column.ColumnName] = currentRow[column.ColumnName];
 				}
 			}
 		}
@@ -492,7 +486,8 @@ public sealed class TableManager
 				System.Data.Common.DbParameter keyParameter = DbFactory.wj(this.container);
 				keyParameter.ParameterName = StringResolver.tm(-1511822198) + column.ColumnName;
 				keyParameter.DbType = column.DbType;
-				keyParameter.Value = dataRow[column.ColumnName];
+				// The original key finds the database row even when the key itself was edited.
+				keyParameter.Value = dataRow[column.ColumnName, System.Data.DataRowVersion.Original];
 				this.queryCommand.Parameters.Add(keyParameter);
 				string placeholder = keyParameter.ParameterName;
 				// OleDb and ODBC bind parameters by position, so a positional placeholder replaces
