@@ -78,6 +78,9 @@ public sealed class TableManager
 		this.adapter.UpdateCommand = this.updateCommand;
 		this.adapter.InsertCommand = this.insertCommand;
 		this.adapter.DeleteCommand = this.deleteCommand;
+		// On SQLite the saves run in one transaction and accept their rows only after the commit,
+		// so rows sent before a failure stay pending when the transaction rolls back.
+		this.adapter.AcceptChangesDuringUpdate = this.container != DataContainer.DataConnectSqLite;
 		this.queryCommand.Connection = this.connection;
 	}
 
@@ -221,8 +224,8 @@ public sealed class TableManager
 	}
 
 	/// <summary>
-	/// On SQLite all pending changes go through one transaction. Other providers apply each row on
-	/// its own. Every failure is reported only as false.
+	/// On SQLite all pending changes go through one transaction and are accepted once it commits.
+	/// Other providers apply each row on its own. Every failure is reported only as false.
 	/// </summary>
 	public bool SaveAll()
 	{
@@ -235,6 +238,7 @@ public sealed class TableManager
 				System.Data.Common.DbTransaction dbTransaction = this.connection.BeginTransaction();
 				this.adapter.Update(this.table);
 				dbTransaction.Commit();
+				this.table.AcceptChanges();
 			}
 			else
 			{
@@ -266,8 +270,13 @@ public sealed class TableManager
 			if (this.container == DataContainer.DataConnectSqLite)
 			{
 				System.Data.Common.DbTransaction dbTransaction = this.connection.BeginTransaction();
-				this.adapter.Update(this.table.Select(null, null, System.Data.DataViewRowState.Deleted));
+				System.Data.DataRow[] rows = this.table.Select(null, null, System.Data.DataViewRowState.Deleted);
+				this.adapter.Update(rows);
 				dbTransaction.Commit();
+				foreach (System.Data.DataRow row in rows)
+				{
+					row.AcceptChanges();
+				}
 			}
 			else
 			{
@@ -299,8 +308,13 @@ public sealed class TableManager
 			if (this.container == DataContainer.DataConnectSqLite)
 			{
 				System.Data.Common.DbTransaction dbTransaction = this.connection.BeginTransaction();
-				this.adapter.Update(this.table.Select(null, null, System.Data.DataViewRowState.ModifiedCurrent));
+				System.Data.DataRow[] rows = this.table.Select(null, null, System.Data.DataViewRowState.ModifiedCurrent);
+				this.adapter.Update(rows);
 				dbTransaction.Commit();
+				foreach (System.Data.DataRow row in rows)
+				{
+					row.AcceptChanges();
+				}
 			}
 			else
 			{
@@ -332,8 +346,13 @@ public sealed class TableManager
 			if (this.container == DataContainer.DataConnectSqLite)
 			{
 				System.Data.Common.DbTransaction dbTransaction = this.connection.BeginTransaction();
-				this.adapter.Update(this.table.Select(null, null, System.Data.DataViewRowState.Added));
+				System.Data.DataRow[] rows = this.table.Select(null, null, System.Data.DataViewRowState.Added);
+				this.adapter.Update(rows);
 				dbTransaction.Commit();
+				foreach (System.Data.DataRow row in rows)
+				{
+					row.AcceptChanges();
+				}
 			}
 			else
 			{
