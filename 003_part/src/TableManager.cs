@@ -527,10 +527,12 @@ public sealed class TableManager
 		text4 = text4 + StringResolver.tm(-1511822270) + text;
 		this.queryCommand.CommandText = text4;
 		System.Data.Common.DbDataReader dbDataReader;
+		bool hasRow;
 		try
 		{
 			this.connection.Open();
 			dbDataReader = this.queryCommand.ExecuteReader();
+			hasRow = dbDataReader.Read();
 		}
 		catch
 		{
@@ -540,7 +542,7 @@ public sealed class TableManager
 			}
 			return ChangeCheckResult.DataAccessExecuteFailRowMissing;
 		}
-		if (dbDataReader.Read())
+		if (hasRow)
 		{
 			try
 			{
