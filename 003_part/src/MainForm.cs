@@ -970,6 +970,7 @@ public sealed class MainForm : Form
             if (ok)
             {
                 AppContext.ConnectionString = path;
+                AppContext.ConnectionInfo = UiText.ConnectionPrefix + AppContext.DatabaseName + UiText.ConnectionSuffix;
             }
             else
             {
@@ -978,7 +979,6 @@ public sealed class MainForm : Form
             }
         // Runs on both paths: the container always returns to DataContainer.Default.
         AppContext.Container = DataContainer.Default;
-        AppContext.ConnectionInfo = UiText.ConnectionPrefix + AppContext.DatabaseName + UiText.ConnectionSuffix;
     }
     #endregion
     #region Private Method MenuView
