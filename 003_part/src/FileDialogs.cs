@@ -68,6 +68,7 @@ public sealed class FileDialogs
 		{
 			result = openFileDialog.FileName;
 		}
+		openFileDialog.Dispose();
 		return result;
 	}
 
@@ -117,6 +118,7 @@ public sealed class FileDialogs
 			string text = ex.Message + StringResolver.tm(-1511824063);
 			System.Windows.Forms.MessageBox.Show(text, StringResolver.tm(-1511822796), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);
 		}
+		openFileDialog.Dispose();
 		return result;
 	}
 
@@ -161,6 +163,7 @@ public sealed class FileDialogs
 		{
 			result = saveFileDialog.FileName;
 		}
+		saveFileDialog.Dispose();
 		return result;
 	}
 }
