@@ -462,7 +462,11 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         {
             settings.WriteValue(this.Name.ToString(), "SplitterDistance", this.splitContainer.SplitterDistance.ToString());
         }
-        this.changeTracker.Detach();
+        // A cancelled close keeps the form open, so the change tracker stays attached.
+        if (!e.Cancel)
+        {
+            this.changeTracker.Detach();
+        }
     }
 
     private void Form_Resize(System.Object sender, System.EventArgs e)
