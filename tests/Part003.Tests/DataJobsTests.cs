@@ -24,8 +24,8 @@ using TableManager = part003::TableManager;
 /// <summary>
 /// The data jobs of 003's main window, each run from its menu on a database the test makes. Every
 /// grid and editor binds through TableManager, whose schema read is a hidden select
-/// (TableManager.cs:862); it fails, the column list stays null and BuildUpdateCommand throws
-/// (TableManager.cs:1004), so those jobs stop in their Load.
+/// (TableManager.cs:889); it fails, so LoadData answers false, no TableManager code throws and
+/// those jobs stop in their Load, where they use the view they did not get.
 /// </summary>
 public class DataJobsTests : IDisposable
 {
@@ -208,7 +208,6 @@ public class DataJobsTests : IDisposable
     {
         Connect();
         PageSearchForm search = OpenChild<PageSearchForm>("pageSearchMenuItem");
-        AssertThrownIn<NullReferenceException>("TableManager.BuildUpdateCommand");
         AssertThrownIn<NullReferenceException>("PageSearchForm.InitializeData");
 
         var seen = new List<string>();
@@ -242,7 +241,8 @@ public class DataJobsTests : IDisposable
     }
 
     /// <summary>
-    /// The editor binds its own table with its columns, and Load stops in TableManager. Add still
+    /// The editor binds its own table with its columns; the bind fails without an exception, and
+    /// Load stops at its Jet-style list expression (DocumentEditorForm.cs:263). Add still
     /// asks the editor for its insert values: the next controller id query mixes a DataColumn
     /// CONVERT and a hidden fragment into its SQL (DocumentEditorForm.cs:302-303) and fails, the
     /// null it gets is taken as 0 (DocumentEditorForm.cs:309), so it offers id 1, which the table
@@ -260,7 +260,8 @@ public class DataJobsTests : IDisposable
             if (e.GetAction() == NavigationAction.Add) insertValues = e.GetInsertValues();
             if (e.GetAction() == NavigationAction.Delete) deleteCancelled = e.GetCancel();
         });
-        AssertThrownIn<NullReferenceException>("TableManager.BuildUpdateCommand");
+        AssertThrownIn<EvaluateException>("DocumentEditorForm.LoadData");
+        Assert.DoesNotContain(thrown, exception => exception.StackTrace.Contains("TableManager."));
         TableManager store = FormMembers.Get<TableManager>(FormMembers.Get<RecordNavigator>(editor, "navigator"), "privivanDataManager");
         Assert.Equal(UiText("SingleEncounterTitle"), store.GetTableName());
         Assert.Equal(new[] { "DATAROW_ID", "CONTROLLER_ID", "PASSWORD", "VERIFY", "USERNAME", "CREATED", "EDITED" }, store.GetUpdatableColumns());
@@ -323,12 +324,12 @@ public class DataJobsTests : IDisposable
     }
 
     /// <summary>
-    /// Load stops in TableManager (RecordListForm.cs:40), so Cancel finds no view to reject
-    /// (RecordListForm.cs:49) and Mono keeps the dialog, which the test hides; OK saves the empty
-    /// table and reloads the master data.
+    /// LoadData answers false and Load stops at the grid's hidden column names
+    /// (RecordListForm.cs:43); Cancel rejects the empty view and closes, OK saves the empty table
+    /// and reloads the master data.
     /// </summary>
     [Fact]
-    public void RecordListCancelFailsAndOkReloadsTheMasterData()
+    public void RecordListCancelKeepsAndOkReloadsTheMasterData()
     {
         Connect();
         AppContext.EnsureLoaded();
@@ -340,11 +341,12 @@ public class DataJobsTests : IDisposable
             try { dialog.DialogResult = DialogResult.Cancel; }
             catch (NullReferenceException e) { cancelError = e; dialog.Hide(); }
         });
-        Assert.Contains("RecordListForm.RecordListForm_FormClosing", cancelError.StackTrace);
+        Assert.Null(cancelError);
         Assert.Single(AppContext.MasterData.Tables["USER"].Rows);
         Click("recordListMenuItem", ModalDialogs.Answer(DialogResult.OK));
 
         AssertThrownIn<NullReferenceException>("RecordListForm.RecordListForm_Load");
+        Assert.DoesNotContain(thrown, exception => exception.StackTrace.Contains("TableManager."));
         Assert.Equal(2, AppContext.MasterData.Tables["USER"].Rows.Count);
     }
 
