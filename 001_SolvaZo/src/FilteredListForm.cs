@@ -134,9 +134,9 @@ public sealed class FilteredListForm : Form
         DataColumn codeColumn = new DataColumn();
         codeColumn.ColumnName = "district_code";
         codeColumn.DataType = typeof(string);
-        // Trims trailing spaces from the id; the description expression below refers to this
-        // column, so it must be added first.
-        codeColumn.Expression = "Rtrim([fund_district_id])";
+        // Trims the spaces around the id (expressions have no Rtrim); the description expression
+        // below refers to this column, so it must be added first.
+        codeColumn.Expression = "Trim([fund_district_id])";
 
         table.Columns.Add(codeColumn);
         //
@@ -144,7 +144,7 @@ public sealed class FilteredListForm : Form
         nameColumn.ColumnName = "district_name";
         nameColumn.DataType = typeof(string);
         // Names longer than 32 characters are cut to fit the field width.
-        nameColumn.Expression = "Left([DistrictName], 32)";
+        nameColumn.Expression = "Substring([DistrictName], 1, 32)";
 
         table.Columns.Add(nameColumn);
         //

@@ -823,7 +823,9 @@ public sealed class MainForm : Form
 		dvData.Table.Columns["txtEPref"].DefaultValue = "";
 		dvData.Table.Columns["txtEAddress"].DefaultValue = "";
 		dvData.Table.Columns["txtPR"].DefaultValue = string.Empty;
-		dvData.Table.Columns["lngEditorId"].DefaultValue = string.Empty;
+		// A numeric lngEditorId takes no empty string; the record actions stamp it on new rows.
+		if (dvData.Table.Columns["lngEditorId"].DataType == typeof(string))
+			dvData.Table.Columns["lngEditorId"].DefaultValue = string.Empty;
 
 		// privivan searches the combined txtSearch column and filters on lngPid; txtSearch must be
 		// added to the table before this name is set.

@@ -121,6 +121,20 @@ public class MainListTests : SolvaZoSession
     }
 
     /// <summary>
+    /// The list loads as well where lngEditorId is numeric, as its name says.
+    /// </summary>
+    [Fact]
+    public void ListLoadsWithANumericEditorId()
+    {
+        database.Execute("ALTER TABLE privivan_t_rec_company DROP COLUMN lngEditorId", "ALTER TABLE privivan_t_rec_company ADD COLUMN lngEditorId INTEGER");
+
+        OpenList();
+
+        Assert.Empty(thrown);
+        Assert.Equal(new[] { "R-001", "R-002", "R-003" }, Numbers());
+    }
+
+    /// <summary>
     /// New gets the editor's next lngPid from the visible max query (over all of the editor's
     /// rows, 11 here) and the editor stamps; writing it stops at the hidden insert text
     /// (TableAdapter.vb:1195), so the database keeps its five rows.
