@@ -160,7 +160,7 @@ public sealed class ImeController
         /// <remarks></remarks>
         public bool PreFilterMessage(ref System.Windows.Forms.Message m)
         {
-            // 256 bytes is the largest composition result this buffer can hold.
+            // 256 bytes hold most composition results; a longer one gets a buffer of its length.
             byte[] ByteStr = new byte[256];
             string InsertStr = string.Empty;
             VbStrConv conv;
@@ -194,6 +194,10 @@ public sealed class ImeController
                     // First call with a null buffer asks only for the byte length of the result
                     // string.
                     int strLenHani = ImmGetCompositionString(hIMC, 0x200, null, 0);
+                    if(strLenHani > ByteStr.Length)
+                    {
+                        ByteStr = new byte[strLenHani];
+                    }
                     ImmGetCompositionString(hIMC, 0x200, ByteStr, strLenHani);
                     for(int i = 0; i < strLenHani; i++)
                     {
@@ -248,11 +252,11 @@ public sealed class ImeController
                     {
                         if(ModeFlag == KanaMode.Narrow)
                         {
-                            InsertStr = System.Convert.ToChar(12309).ToString() + System.Convert.ToChar(12310).ToString();
+                            InsertStr = "  ";
                         }
                         else
                         {
-                            InsertStr = "  ";
+                            InsertStr = System.Convert.ToChar(12288).ToString();
                         }
                     }
 

@@ -135,6 +135,26 @@ public class MainListTests : SolvaZoSession
     }
 
     /// <summary>
+    /// A full-width space typed in the number box (WM_CHAR 12288) is copied to the store name as
+    /// two narrow spaces in the narrow kana mode and kept in the wide one.
+    /// </summary>
+    [Fact]
+    public void FullWidthSpaceIsCopiedInTheKanaModesWidth()
+    {
+        OpenList();
+        var ime = FormMembers.Get<ImeController>(list, "clInputHistory");
+        var filter = FormMembers.Get<IMessageFilter>(ime, "objIMEInput");
+        var typed = Message.Create(Field("txt33").Handle, 0x102, (IntPtr)12288, IntPtr.Zero);
+        Field("txt33").Focus();
+
+        filter.PreFilterMessage(ref typed);
+        Assert.Equal("  Store \"A\"", Field("txt26").Text);
+        ime.SetKanaMode(KanaMode.Wide);
+        filter.PreFilterMessage(ref typed);
+        Assert.Equal("\u3000  Store \"A\"", Field("txt26").Text);
+    }
+
+    /// <summary>
     /// New gets the editor's next lngPid from the visible max query (over all of the editor's
     /// rows, 11 here) and the editor stamps; writing it stops at the hidden insert text
     /// (TableAdapter.vb:1195), so the database keeps its five rows.
