@@ -931,6 +931,7 @@ public sealed partial class PagePreviewControl : UserControl
         // 페이지 미리보기 바탕화면 초기화
         Graphics graphics = previewPictureBox.CreateGraphics();
         graphics.Clear(previewPictureBox.BackColor);
+        graphics.Dispose();
 
         float pageWidth = pageSize.Width * zoom;
         float pageHeight = pageSize.Height * zoom;
@@ -959,6 +960,7 @@ public sealed partial class PagePreviewControl : UserControl
         previewPictureBox.Refresh();
         previewPictureBox.Visible = true;
         pagePanel.Controls.Remove(pagePreview);
+        pagePreview.Dispose();
     }
 
     private void setPaperSize()
@@ -1479,11 +1481,12 @@ public sealed partial class PagePreviewControl : UserControl
             return;
         }
 
-        // Printing uses the same millimetre units without zoom, shifted by the negated getX and
-        // getY values of the selected printer. true marks printer output.
+        // Printing uses the same millimetre units without zoom, shifted back by the physical offset
+        // of the selected printer, which getX and getY give in printer dots. true marks printer
+        // output.
         e.Graphics.PageUnit = GraphicsUnit.Millimeter;
         var matrix = new Matrix();
-        matrix.Translate(-printControler.getX(), -printControler.getY());
+        matrix.Translate(-printControler.getX() * 25.4f / e.Graphics.DpiX, -printControler.getY() * 25.4f / e.Graphics.DpiY);
         matrix.Scale(1f, 1f);
         e.Graphics.MultiplyTransform(matrix, MatrixOrder.Append);
         pagePaintHandler?.Invoke(this, new PageRenderArgs(e.Graphics, true, currentPage));

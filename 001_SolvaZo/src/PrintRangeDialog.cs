@@ -686,6 +686,12 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 		catch
 		{
 		}
+		// A box left unselected, or an index of -1 stored by an OK without a printer, takes the
+		// default printer.
+		if (this.ComboBoxPrinterName.SelectedIndex == -1 && nPrintersCount > 0)
+		{
+			this.ComboBoxPrinterName.SelectedIndex = nDefaultPrinterIndex;
+		}
 	}
 
 	//ï¿½ï¿½ï¿½Ìƒtï¿½Hï¿½[ï¿½ï¿½ï¿½ï¿½Â‚ï¿½ï¿½ï¿½^[ï¿½Cï¿½xï¿½ï¿½ï¿½g
@@ -801,9 +807,15 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 		udPInfo.Arguments = "/name Microsoft.DevicesAndPrinters /page \"" + printerSet.PrinterName.Replace("\"", string.Empty) + "\"";
 		Process myProcess = new Process();
 		myProcess.StartInfo = udPInfo;
-		myProcess.Start();
-
-		this.Cursor = System.Windows.Forms.Cursors.Default;
+		try
+		{
+			myProcess.Start();
+		}
+		finally
+		{
+			myProcess.Dispose();
+			this.Cursor = System.Windows.Forms.Cursors.Default;
+		}
 	}
 
 	private void RadioButtonSelectAll_CheckedChanged(object sender, System.EventArgs e)
