@@ -61,6 +61,7 @@ public sealed class FileDialogs
             result = dlg.FileName;
         }
 
+        dlg.Dispose();
         return result;
     }
 
@@ -118,6 +119,7 @@ public sealed class FileDialogs
             System.Windows.Forms.MessageBox.Show(str , "警告", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
         }
 
+        dlg.Dispose();
         return result;
     }
 
@@ -168,6 +170,7 @@ public sealed class FileDialogs
             result = dlg.FileName;
         }
 
+        dlg.Dispose();
         return result;
     }
 }

@@ -404,6 +404,7 @@ public sealed class FilteredListForm : Form
             case 1:
                 FilterDialog dialog = new FilterDialog(view);
                 dialog.ShowDialog(this);
+                dialog.Dispose();
                 break;
         }
         previewControl.Refresh();

@@ -1274,11 +1274,12 @@ public sealed class MainForm : Form
 	//----------------------------------------
 	void MainForm_FormClosing(object sender, FormClosingEventArgs e)
 	{
-		// When the user cancels leaving the record, closing is cancelled, but the layout is still
-		// saved and the IME history is still detached.
+		// When the user cancels leaving the record, closing is cancelled, and the layout is not
+		// saved nor the IME history detached.
 		if (privivan.PerformAction(ActionKind.Leave) == DialogAnswer.Cancel)
 		{
 			e.Cancel = true;
+			return;
 		}
 
 		//----------------------------------------

@@ -403,10 +403,11 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 	{
 		// Cancel closing if the data in the text boxes is bad.
 		DialogAnswer answer;
-		// A data error cancels the close, but the layout, splitter and IME steps below still run.
+		// A data error cancels the close and skips the layout, splitter and IME steps below.
 		answer = this.navigationBar.PerformAction(ActionKind.Close);
 		if (answer == DialogAnswer.DataError) {
 			e.Cancel = true;
+			return;
 		}
 		// Save the window layout.
 		FormLayoutStore cprogress;
