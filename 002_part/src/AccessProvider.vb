@@ -286,30 +286,31 @@ Public NotInheritable Class AccessProvider
         Dim result As Boolean = True
 
         Dim daoDbEngine As New DBEngineClass()
+        Dim daoDatabaseReplica As Database = Nothing, daoDatabaseMaster As Database = Nothing
+        Dim daoWorkspaceReplica As DAO.Workspace = daoDbEngine.Workspaces.Item(0)
+        Dim daoWorkspaceMaster As DAO.Workspace = daoDbEngine.Workspaces.Item(0)
 
         Try
-            Dim daoDatabaseReplica, daoDatabaseMaster As Database
             Dim qSelect, selectStatement As String
-            Dim daoWorkspaceReplica As DAO.Workspace = daoDbEngine.Workspaces.Item(0)
-            daoDatabaseReplica = daoWorkspaceReplica.OpenDatabase(System.IO.Path.GetDirectoryName(databaseFileNameSource), Nothing, Nothing, "ODBC;DATABASE = ")
-            Dim daoWorkspaceMaster As DAO.Workspace = daoDbEngine.Workspaces.Item(0)
+            daoDatabaseReplica = daoWorkspaceReplica.OpenDatabase(databaseFileNameSource, Nothing, Nothing, Nothing)
             daoDatabaseMaster = daoWorkspaceMaster.OpenDatabase(_dbFilePath, Nothing, Nothing, Nothing)
-            selectStatement = "[;DATABASE=" & System.IO.Path.GetDirectoryName(databaseFileNameSource) & "\" & System.IO.Path.GetFileName(databaseFileNameSource)
-            qSelect = "SELECT * INTO [" & tableName & "] IN '' " & selectStatement
+            ' Copies the table of the source file into this file.
+            selectStatement = "[;DATABASE=" & System.IO.Path.GetDirectoryName(databaseFileNameSource) & "\" & System.IO.Path.GetFileName(databaseFileNameSource) & "]"
+            qSelect = "SELECT * INTO [" & tableName & "] FROM [" & tableName & "] IN '' " & selectStatement
 
             daoDatabaseMaster.Execute(qSelect, Nothing)
-            ' Errors while closing are ignored, so they cannot turn a completed statement into
-            ' False.
-            Try
-                daoDatabaseReplica.Close()
-                daoWorkspaceReplica.Close()
-                daoDatabaseMaster.Close()
-                daoWorkspaceMaster.Close()
-            Catch
-            End Try
         Catch
             result = False
         Finally
+            ' Errors while closing are ignored, so they cannot turn a completed statement into
+            ' False.
+            Try
+                If daoDatabaseReplica IsNot Nothing Then daoDatabaseReplica.Close()
+                daoWorkspaceReplica.Close()
+                If daoDatabaseMaster IsNot Nothing Then daoDatabaseMaster.Close()
+                daoWorkspaceMaster.Close()
+            Catch
+            End Try
             ' Releases DAO COM objects so their file locks drop, whether or not the statement
             ' succeeded.
             System.GC.Collect()
@@ -334,10 +335,10 @@ Public NotInheritable Class AccessProvider
 
         ' False overwrites any existing sql.ini instead of appending to it.
         Dim writer As New StreamWriter(exportPath & "\sql.ini", False)
+        Dim daoDatabase As Database = Nothing
+        Dim daoRecordset As Recordset = Nothing
+        Dim daoWorkspace As DAO.Workspace = daoDbEngine.Workspaces.Item(0)
         Try
-            Dim daoDatabase As Database
-            Dim daoRecordset As Recordset
-            Dim daoWorkspace As DAO.Workspace = daoDbEngine.Workspaces.Item(0)
             daoDatabase = daoWorkspace.OpenDatabase(_dbFilePath, Nothing, Nothing, Nothing)
             daoRecordset = daoDatabase.OpenRecordset(selectStatement, RecordsetTypeEnum.dbOpenDynaset, RecordsetOptionEnum.dbConsistent, LockTypeEnum.dbOptimistic)
 
@@ -383,19 +384,18 @@ Public NotInheritable Class AccessProvider
                 writer.WriteLine(line)
             Next
 
-            ' Close errors are swallowed, so only failures before this point return False.
-            Try
-                writer.Close()
-
-                daoRecordset.Close()
-                daoDatabase.Close()
-                daoWorkspace.Close()
-            Catch
-            End Try
-
         Catch
             result = False
         Finally
+            ' Close errors are swallowed, so they never return False.
+            Try
+                writer.Close()
+
+                If daoRecordset IsNot Nothing Then daoRecordset.Close()
+                If daoDatabase IsNot Nothing Then daoDatabase.Close()
+                daoWorkspace.Close()
+            Catch
+            End Try
             System.GC.Collect()
             System.GC.WaitForPendingFinalizers()
         End Try

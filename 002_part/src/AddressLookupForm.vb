@@ -272,7 +272,7 @@ Partial Public NotInheritable Class AddressLookupForm
                     yubinService = Nothing
                 End If
             Case AwDatabaseType.SqlServer
-                If AppConfig.tx.YubinDatabaseConnectionStringSql = String.Empty OrElse AppConfig.tx.YubinDatabaseConnectionStringSql = String.Empty Then
+                If AppConfig.tx.SysDatabaseConnectionStringSql = String.Empty OrElse AppConfig.tx.YubinDatabaseConnectionStringSql = String.Empty Then
                     yubinService = Nothing
                 Else
                     Dim sysDb = New SqlServerProvider(AppConfig.tx.SysDatabaseConnectionStringSql, AppConfig.tx.YubinDatabaseConnectionStringSql)

@@ -55,9 +55,9 @@ Public NotInheritable Class SqlCeProvider
         End If
 
         Try
-            Dim dbCreation As SqlCeEngine = New SqlCeEngine(_connectionString)
-            dbCreation.CreateDatabase()
-            dbCreation.Dispose()
+            Using dbCreation As SqlCeEngine = New SqlCeEngine(_connectionString)
+                dbCreation.CreateDatabase()
+            End Using
         Catch
             Return False
         End Try
@@ -87,10 +87,10 @@ Public NotInheritable Class SqlCeProvider
         Dim result As Boolean
 
         Try
-            Dim shrinkDB As SqlCeEngine = New SqlCeEngine(_connectionString)
-            ' Shrink reclaims empty pages in place, using the same connection string.
-            shrinkDB.Shrink()
-            shrinkDB.Dispose()
+            Using shrinkDB As SqlCeEngine = New SqlCeEngine(_connectionString)
+                ' Shrink reclaims empty pages in place, using the same connection string.
+                shrinkDB.Shrink()
+            End Using
             result = True
         Catch
             result = False

@@ -20,13 +20,13 @@ Public NotInheritable Class SqlServerProvider
     ''' An invalid connection string is rethrown as a plain Exception with message
     ''' "dbNotExistOrCorrupt"; the original exception is dropped.
     ''' </summary>
-    Public Sub New(ByVal dbConnectionString As String, ByVal masterDbConnectionString As String)
+    Public Sub New(ByVal masterDbConnectionString As String, ByVal dbConnectionString As String)
         _connectionString = dbConnectionString
         _masterConnectionString = masterDbConnectionString
 
         Try
-            _masterConnection.ConnectionString = _connectionString
-            _dbConnection.ConnectionString = _masterConnectionString
+            _masterConnection.ConnectionString = _masterConnectionString
+            _dbConnection.ConnectionString = _connectionString
 
         Catch
             Dim message As String = "dbNotExistOrCorrupt"
