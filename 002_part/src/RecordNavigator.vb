@@ -534,7 +534,7 @@ Partial Public NotInheritable Class RecordNavigator
 				End If
 				beforeCommitMessageString = "重複の更新を検出しました。更新を中止して表示内容を最新版に置き換えます。"
 				System.Windows.Forms.MessageBox.Show(beforeCommitMessageString, "メッセージ", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
-				Me.dbTableAdpter.DeleteRow(primaryColumnStringList, True)
+				Me.dbTableAdpter.RefreshRow(primaryColumnStringList)
 				result = SaveResult.Conflict
 			Case CommitOutcome.Committed
 				' 指定された列に値を設定して反映する
@@ -1067,7 +1067,7 @@ Partial Public NotInheritable Class RecordNavigator
 	Private Sub ListBox_Enter(ByVal sender As Object, ByVal e As EventArgs)
 		' Captures the state before the click so that PerformNavigate and PerformNavigateCompleted
 		' compare against it.
-		If 0 < Me.bindingManager.Count Then
+		If Me.bindingManager IsNot Nothing AndAlso 0 < Me.bindingManager.Count Then
 			Me.beforeCommitValue = Me.bindingManager.Current
 		Else
 			Me.beforeCommitValue = Nothing

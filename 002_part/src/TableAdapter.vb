@@ -123,6 +123,7 @@ Public NotInheritable Class TableAdapter
 		' Use the select statement to connect
 		' and determine what our data looks like
 		getFields()
+		If tableFields Is Nothing Then Return False
 
 		' Initialize the database update commands based on what we
 		' learned above about the fields from the table
@@ -223,6 +224,9 @@ Public NotInheritable Class TableAdapter
 				' like you updating an identity column IF you are NOT inserting row with a specific identity (the default).
 
 				Dim trans As DbTransaction = dbConn.BeginTransaction()
+				updateCommand.Transaction = trans
+				insertCommand.Transaction = trans
+				deleteCommand.Transaction = trans
 				' Updating the whole table sends inserts, updates and deletes together. Each row
 				' sent successfully is accepted in memory.
 				adapter.Update(tableData)
@@ -255,6 +259,7 @@ Public NotInheritable Class TableAdapter
 				' like you updating an identity column IF you are NOT inserting row with a specific identity (the default).
 
 				Dim trans As DbTransaction = dbConn.BeginTransaction
+				deleteCommand.Transaction = trans
 				' Only rows marked Deleted are passed, so only the delete command runs and other
 				' pending edits stay pending.
 				adapter.Update(tableData.Select(Nothing, Nothing, DataViewRowState.Deleted))
@@ -290,6 +295,7 @@ Public NotInheritable Class TableAdapter
 				' like you updating an identity column IF you are NOT inserting row with a specific identity (the default).
 
 				Dim trans As DbTransaction = dbConn.BeginTransaction
+				updateCommand.Transaction = trans
 				' Only Modified rows are passed, so only the update command runs.
 				adapter.Update(tableData.Select(Nothing, Nothing, DataViewRowState.ModifiedCurrent))
 				trans.Commit()
@@ -318,6 +324,7 @@ Public NotInheritable Class TableAdapter
 			If accessType = Connection.JetOleDb Then
 				'Only do insert in a transaction if we are using access
 				Dim trans As DbTransaction = dbConn.BeginTransaction
+				insertCommand.Transaction = trans
 				' Only Added rows are passed, so only the insert command runs.
 				adapter.Update(tableData.Select(Nothing, Nothing, DataViewRowState.Added))
 				trans.Commit()
@@ -1086,6 +1093,7 @@ Public NotInheritable Class TableAdapter
 		Dim updateParms As String
 		Dim updateText As String
 		Dim sqlParam As DbParameter
+		adapter.UpdateCommand.Parameters.Clear()
 		' Parameters are added in tableFields order, writable columns first and key columns
 		' second, the same order in which the placeholders appear in the text built below. SQLite
 		' and ODBC bind their "?" marks by position, so both loops must walk tableFields in the
@@ -1160,6 +1168,7 @@ Public NotInheritable Class TableAdapter
 	''' </summary>
 	Private Sub initInsertCommand()
 		Dim sqlParam As DbParameter
+		adapter.InsertCommand.Parameters.Clear()
 		For Each fieldVal As ColumnInfo In tableFields
 			sqlParam = DatabaseFactory.CreateParameter(accessType)
 
@@ -1208,6 +1217,7 @@ Public NotInheritable Class TableAdapter
 	''' </summary>
 	Private Sub initDeleteCommand()
 		Dim sqlParam As DbParameter
+		adapter.DeleteCommand.Parameters.Clear()
 		For Each fieldVal As ColumnInfo In tableFields
 			sqlParam = DatabaseFactory.CreateParameter(accessType)
 

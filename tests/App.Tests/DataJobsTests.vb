@@ -83,8 +83,9 @@ Public Class DataJobsTests
 
     ''' <summary>
     ''' Stops at DataBrowserForm.vb:40: the table (and its select) is a hidden string, so
-    ''' TableAdapter finds no columns and Fill throws (TableAdapter.vb:1093). Under Mono the Load
-    ''' exception goes to Application.ThreadException and the window stays open, empty.
+    ''' TableAdapter finds no columns, Fill fails and the form reads a view it never got
+    ''' (DataBrowserForm.vb:52). Under Mono the Load exception goes to Application.ThreadException
+    ''' and the window stays open, empty.
     ''' </summary>
     <Fact>
     Public Sub ItemEditorStopsAtTheHiddenTable()
@@ -94,12 +95,13 @@ Public Class DataJobsTests
             Click("menuEditItm1")
 
             AssertThrownIn(Of NullReferenceException)("DataBrowserForm.InitializeData")
+            Assert.DoesNotContain(thrown, Function(exception) exception.StackTrace.Contains("TableAdapter."))
             Assert.Empty(ModalDialogs.Seen)
         End Using
     End Sub
 
     ''' <summary>
-    ''' Shows only the environment items; OK cannot save (TableAdapter.vb:1143, the update text is
+    ''' Shows only the environment items; OK cannot save (TableAdapter.vb:1151, the update text is
     ''' hidden), Cancel takes the edit back.
     ''' </summary>
     <Fact>

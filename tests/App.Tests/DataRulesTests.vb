@@ -145,6 +145,41 @@ Public Class DataRulesTests
     End Sub
 
     ''' <summary>
+    ''' The editors' table adapter: a table it cannot read gives False, and a second Fill keeps
+    ''' one parameter per column on the commands that save (SQL Server Compact keeps duplicates).
+    ''' </summary>
+    <Fact>
+    Public Sub TableAdapterFillFailsOnAMissingTableAndCanBeRepeated()
+        Using database As New TestDatabase("CREATE TABLE t (id INTEGER PRIMARY KEY, name TEXT)")
+            Assert.False(New TableAdapter(Connection.SqliteClient, database.ConnectionString, "missing").Fill("SELECT * FROM missing"))
+
+            Dim table As New TableAdapter(Connection.SqlCeClient, database.ConnectionString, "t")
+            Dim adapter As Common.DbDataAdapter = FormMembers.Get(Of Common.DbDataAdapter)(table, "adapter")
+            Dim counts As Func(Of Integer()) = Function() {adapter.UpdateCommand.Parameters.Count, adapter.InsertCommand.Parameters.Count, adapter.DeleteCommand.Parameters.Count}
+            Assert.True(table.Fill("SELECT * FROM t"))
+            Dim first As Integer() = counts()
+            Assert.True(table.Fill("SELECT * FROM t"))
+
+            Assert.Equal(1, first(2))
+            Assert.Equal(first, counts())
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A list box given to the navigator can be entered before the navigator has a table.
+    ''' </summary>
+    <Fact>
+    Public Sub NavigatorListBoxEnterBeforeOpenIsHandled()
+        Using navigator As New RecordNavigator(), list As New ListBox()
+            navigator.SetListBox(list)
+
+            FormMembers.Call(list, "OnEnter", EventArgs.Empty)
+
+            Assert.Equal(-1, FormMembers.Get(Of Integer)(navigator, "listBoxSelectedIndex"))
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' C2: entering the item editor's combo marks the next move for a new row.
     ''' </summary>
     <Fact>

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The point editor (AddressLookupForm) as the Edit menu opens it, on a point table the test
-''' makes. Saving a row needs TableAdapter's hidden SQL (the row check at TableAdapter.vb:534, the
-''' insert, update and delete texts at 1195, 1143 and 1241), so every change stops there.
+''' makes. Saving a row needs TableAdapter's hidden SQL (the row check at TableAdapter.vb:541, the
+''' insert, update and delete texts at 1204, 1151 and 1251), so every change stops there.
 ''' </summary>
 <Collection("App")>
 Public Class PointEditorTests
@@ -112,7 +112,7 @@ Public Class PointEditorTests
 
     ''' <summary>
     ''' The new row gets the editor's next point_id and its stamps; writing it stops at the hidden
-    ''' insert text (TableAdapter.vb:1195), so the database keeps its three rows.
+    ''' insert text (TableAdapter.vb:1204), so the database keeps its three rows.
     ''' </summary>
     <Fact>
     Public Sub InsertMakesTheNextPointUpToTheHiddenInsert()
@@ -129,7 +129,7 @@ Public Class PointEditorTests
     End Sub
 
     ''' <summary>
-    ''' No keeps the row; Yes goes on to the row check, whose SQL is hidden (TableAdapter.vb:534).
+    ''' No keeps the row; Yes goes on to the row check, whose SQL is hidden (TableAdapter.vb:541).
     ''' </summary>
     <Fact>
     Public Sub DeleteAsksThenStopsAtTheHiddenRowCheck()
@@ -146,7 +146,7 @@ Public Class PointEditorTests
 
     ''' <summary>
     ''' Update reloads what others saved; an edit cannot be saved (the row check at
-    ''' TableAdapter.vb:534 and the update text at 1143 are hidden), so it stays unsaved.
+    ''' TableAdapter.vb:541 and the update text at 1151 are hidden), so it stays unsaved.
     ''' </summary>
     <Fact>
     Public Sub UpdateReloadsButCannotSaveAnEdit()

@@ -92,8 +92,8 @@ public class DataJobsTests : SolvaZoSession
 
     /// <summary>
     /// A record editor loads the hidden table 938643942 with hidden SQL (RecordEditorForm.cs:225);
-    /// TableAdapter finds no such table (TableAdapter.vb:958) and fails on the missing columns
-    /// (1093). Its editor box, attached now (C3), marks the pending change when left.
+    /// TableAdapter finds no such table (TableAdapter.vb:965), so Fill fails and the form reads a
+    /// view it never got. Its editor box, attached now (C3), marks the pending change when left.
     /// </summary>
     [Fact]
     public void RecordEditorStopsAtTheHiddenTable()
@@ -103,8 +103,8 @@ public class DataJobsTests : SolvaZoSession
         Click("recordEditor1MenuItem");
 
         var editor = Assert.IsType<RecordEditorForm>(Assert.Single(form.MdiChildren));
-        AssertThrownIn<NullReferenceException>("TableAdapter.initUpdateCommand");
         AssertThrownIn<NullReferenceException>("RecordEditorForm.LoadRecords");
+        Assert.DoesNotContain(thrown, exception => exception.StackTrace.Contains("TableAdapter."));
         FormMembers.Call(FormMembers.Get<ComboBox>(editor, "editorComboBox"), "OnLeave", EventArgs.Empty);
         Assert.True(FormMembers.Get<bool>(editor, "editorChanged"));
     }
@@ -164,8 +164,9 @@ public class DataJobsTests : SolvaZoSession
 
     /// <summary>
     /// The editor list loads the hidden table 938643942 (SearchDialog.cs:120, failing as the record
-    /// editor's does), so it has no rows and no view: OK saves nothing and reloads the master
-    /// data; any other close rejects the edits on the missing view (SearchDialog.cs:153).
+    /// editor's does), so its view is empty and Load stops at the hidden column names
+    /// (SearchDialog.cs:133): OK saves nothing and reloads the master data; any other close
+    /// rejects the edits on that empty view (SearchDialog.cs:153).
     /// </summary>
     [Fact]
     public void EditorListStopsAtTheHiddenTable()
@@ -174,10 +175,9 @@ public class DataJobsTests : SolvaZoSession
 
         Click("searchMenuItem", OkWith(dialog => { }));
         AssertThrownIn<NullReferenceException>("SearchDialog.SearchDialog_Load");
-        Assert.DoesNotContain(thrown, exception => exception.StackTrace.Contains("SearchDialog_FormClosing"));
 
         Click("searchMenuItem", CancelAnswer());
-        AssertThrownIn<NullReferenceException>("SearchDialog.SearchDialog_FormClosing");
+        Assert.DoesNotContain(thrown, exception => exception.StackTrace.Contains("SearchDialog_FormClosing"));
         Assert.Empty(Application.OpenForms.OfType<SearchDialog>());
     }
 

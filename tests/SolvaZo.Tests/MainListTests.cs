@@ -8,7 +8,7 @@ using Xunit;
 /// <summary>
 /// The main list (class MainForm) as MainForm2 opens it, on a company table the test makes. Its
 /// query and field names are visible; saving a row needs TableAdapter's hidden SQL (the row check
-/// at TableAdapter.vb:534 and the insert text at 1195), so every change stops there.
+/// at TableAdapter.vb:541 and the insert text at 1204), so every change stops there.
 /// </summary>
 public class MainListTests : SolvaZoSession
 {
@@ -157,7 +157,7 @@ public class MainListTests : SolvaZoSession
     /// <summary>
     /// New gets the editor's next lngPid from the visible max query (over all of the editor's
     /// rows, 11 here) and the editor stamps; writing it stops at the hidden insert text
-    /// (TableAdapter.vb:1195), so the database keeps its five rows.
+    /// (TableAdapter.vb:1204), so the database keeps its five rows.
     /// </summary>
     [Fact]
     public void NewTakesTheEditorsNextPidUpToTheHiddenInsert()
@@ -176,7 +176,7 @@ public class MainListTests : SolvaZoSession
 
     /// <summary>
     /// Delete asks first; Yes and the save of an edit both go to the row check, whose SQL is
-    /// hidden (TableAdapter.vb:534), so the rows stay as they are.
+    /// hidden (TableAdapter.vb:541), so the rows stay as they are.
     /// </summary>
     [Fact]
     public void DeleteAndSaveStopAtTheHiddenRowCheck()
