@@ -148,58 +148,58 @@ Public NotInheritable Class PrintOptionsForm
                 result = "一時停止中"
 
             Case 2
-                result = "一時停止することができません"
-
-            Case 4
                 result = "エラー"
 
+            Case 4
+                result = "削除待ち"
+
             Case 8
-                result = "一時停止されました"
+                result = "紙詰まり"
 
             Case 16
-                result = "指定されたドライバは印刷のための準備ができています"
+                result = "用紙切れ"
 
             Case 32
-                result = "印刷の準備中です"
+                result = "手差し給紙"
 
             Case 64
-                result = "サーバー不明のエラー"
+                result = "用紙の問題"
             Case 128
-                result = "プリントスピーカーはユーザーの手で運ばれます"
+                result = "オフライン"
             Case 256
-                result = "プリントスピーカーがカバーを開けて設定に影響を与えました"
+                result = "データ送受信中"
             Case 512
-                result = "例外ヘルパー"
+                result = "ビジー"
             Case 1024
-                result = "プリントスピーカーは自動でトレイを切り替えます"
+                result = "印刷中"
             Case 2048
                 result = "排出スペースがいっぱいです"
             Case 4096
-                result = "紙不足"
+                result = "使用できません"
             Case 8192
-                result = "まだユーザーがオンにしていません"
+                result = "待機中"
             Case 16384
-                result = "我们的打印机没有粉"
+                result = "処理中"
             Case 32768
-                result = "スペース不足のため印刷できない"
+                result = "初期化中"
             Case 65536
-                result = "プリンタは処理中です"
+                result = "ウォームアップ中"
             Case 131072
-                result = "プリントスピーカーが手動で両面印刷します"
+                result = "トナー残量わずか"
             Case 262144
-                result = "出力トレイに満杯のメッセージを入力"
+                result = "トナー切れ"
             Case 524288
-                result = "出力トレイがほぼいっぱいになっています"
+                result = "現在のページを印刷できません"
             Case 1048576
-                result = "印刷スピーカーは印刷時に解像度を下げます"
+                result = "ユーザーの操作が必要です"
             Case 2097152
-                result = "プリンターは毛包です"
+                result = "メモリ不足"
             Case 4194304
-                result = "プリンタは要求された長さの印刷用紙を供給できません。"
+                result = "カバーが開いています"
             Case 8388608
-                result = "プリンタは印刷用紙サイズ要件を満たしていません。"
+                result = "サーバー状態不明"
             Case 16777216
-                result = "プリンタでこの状態が返されますORプリンタ，内部印刷キュー内のすべての印刷ジョブが一時停止します、プリンタによって解決されます"
+                result = "省電力モード"
 
         End Select
 
@@ -341,9 +341,10 @@ Public NotInheritable Class PrintOptionsForm
         Try
             Dim pi2 As PrinterInfo = Me.GetPrinterInfo(Me.printSettings.PrinterName)
             Me.labelPrinterbState.Text = Me.PrinterStateToString(pi2.Status)
-            Me.labelPaperKind.Text = pi2.Location
-            Me.labelPaperSize.Text = pi2.Comment
-            Me.labelPaperSource.Text = pi2.DriverName
+            ' The labels are read by position, top to bottom: driver, port, comment.
+            Me.labelPaperKind.Text = pi2.DriverName
+            Me.labelPaperSize.Text = pi2.PortName
+            Me.labelPaperSource.Text = pi2.Comment
         Catch
             ' The labels are cleared so they do not keep the previous printer's values.
             Me.labelPrinterbState.Text = ""
@@ -371,6 +372,7 @@ Public NotInheritable Class PrintOptionsForm
         _process = New System.Diagnostics.Process
         _process.StartInfo = _ProcessStartInfo
         _process.Start()
+        _process.Dispose()
         ' The cursor is reset right after Start, without waiting for the properties window.
         Me.Cursor = Windows.Forms.Cursors.Default
     End Sub
