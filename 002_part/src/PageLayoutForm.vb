@@ -14,7 +14,11 @@ Public NotInheritable Class PageLayoutForm
 
     Private dt_Data As New DataTable
 
-    Private dvw_Data As DataView
+    ''' <summary>
+    ''' The empty table's view until Create_View fills the table, so a paint before Load or after
+    ''' a failed fill shows no rows.
+    ''' </summary>
+    Private dvw_Data As DataView = dt_Data.DefaultView
 
     ''' <summary>
     ''' Rows per sheet. This sets both the row pitch drawn in Pint_Pge and the page split in
@@ -55,8 +59,8 @@ Public NotInheritable Class PageLayoutForm
 #Region "Методы"
 
     ''' <summary>
-    ''' Returns False when the table cannot be filled. The view, filter and sort are then left
-    ''' unset.
+    ''' Returns False when the table cannot be filled. The view then stays the empty table's, with
+    ''' no filter or sort.
     ''' </summary>
     Private Function Create_View() As Boolean
         '
@@ -122,17 +126,14 @@ Public NotInheritable Class PageLayoutForm
         Me.dvw_Data.RowFilter = str_Filtr
         '
         Dim Str_Sort As String = String.Empty
-        ' The sort key has the form "Table.Field ASC" and depends on the report type.
+        ' The sort key has the form "Field ASC" and depends on the report type.
         Select Case Me.esi_Report
             Case Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.FieldNameDep
-                Str_Sort += Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.FieldNameDep
-                Str_Sort += "." + Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.FieldNameDepName
+                Str_Sort += Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.FieldNameDepName
             Case Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContRef
-                Str_Sort += Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContRef
-                Str_Sort += "." + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameContDate
+                Str_Sort += Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameContDate
             Case Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContHist
-                Str_Sort += Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContHist
-                Str_Sort += "." + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContDate
+                Str_Sort += Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContDate
         End Select
         Str_Sort += " ASC"
         Str_Sort += ""
@@ -225,7 +226,7 @@ Public NotInheritable Class PageLayoutForm
         Dim Str_Zgl As String = Me.Text
         pe.GetGraphics().DrawString(Str_Zgl, New Font("Tahoma", 12), brush, New RectangleF(15.0F, 15, 180.0F, 5.0F), sf_Bd_Rw)
         '
-        Str_Zgl = "Время создания:" + System.DateTime.Now.ToString("dd.MM.yyyy hh:mm")
+        Str_Zgl = "Время создания:" + System.DateTime.Now.ToString("dd.MM.yyyy HH:mm")
         ' Uses the same rectangle as the title but is right-aligned, so both fit on one line while
         ' the title stays short.
         pe.GetGraphics().DrawString(Str_Zgl, New Font("Tahoma", 7), brush, New RectangleF(15.0F, 15, 180.0F, 5.0F), sf_Rgt)
@@ -330,6 +331,7 @@ Public NotInheritable Class PageLayoutForm
                 Dim pmr As New RowFilterDialog(Me.dvw_Data)
                 ' ShowDialog blocks until the dialog closes, so the Refresh below runs afterwards.
                 pmr.ShowDialog(Me)
+                pmr.Dispose()
                 '
         End Select
         Me.awPrintPreview1.Refresh()

@@ -18,7 +18,11 @@ Public NotInheritable Class PrintPreviewForm
     Private mFG As ReportQuery
     Private mPrint As PageCalculator
     Private mdtPrint As New DataTable
-    Private mdvPrint As DataView
+    ''' <summary>
+    ''' The empty table's view until LoadPrintData fills the table, so a paint before Load or after
+    ''' a failed fill shows no records.
+    ''' </summary>
+    Private mdvPrint As DataView = mdtPrint.DefaultView
     ''' <summary>
     ''' Drives the array size, the section height and the page calculator together. Boxes are fixed
     ''' at 45 high plus a 2 offset, so a section must stay at least 47: 6 per page gives 249 / 6 =
@@ -45,7 +49,7 @@ Public NotInheritable Class PrintPreviewForm
         '
         If mFG.Fill(mdtPrint, xSelectCommand, True) = False Then
             ' On failure the expression columns, filter and sort are never set up and mdvPrint
-            ' stays Nothing.
+            ' stays the empty table's view.
             Return False
         End If
 
@@ -201,7 +205,7 @@ Public NotInheritable Class PrintPreviewForm
             '
             ' === Left Records Values ===
             '
-            pdcs = mdvPrint(iRecord)("LocalBirthYear").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 3, 65, 5), sf)
+            pdcs = mdvPrint(iRecord)("Id").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 3, 65, 5), sf)
             pdcs = mdvPrint(iRecord)("LastName").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 8, 65, 5), sf)
             pdcs = mdvPrint(iRecord)("FirstName").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 13, 65, 5), sf)
             pdcs = mdvPrint(iRecord)("MiddleName").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 18, 65, 5), sf)
@@ -244,7 +248,7 @@ Public NotInheritable Class PrintPreviewForm
 
         LoadPrintData()
 
-        ' Must follow LoadPrintData, which creates mdvPrint with its filter and sort.
+        ' Must follow LoadPrintData, which fills mdvPrint's table and sets its filter and sort.
         mPrint = New PageCalculator(mdvPrint, mNumRecordsPerPage, String.Empty)
 
         ' Cleared so the first PagePrinted does not build the calculator a second time.
@@ -280,6 +284,7 @@ Public NotInheritable Class PrintPreviewForm
                 ' ShowDialog is modal, so the Refresh below runs only after the dialog closes.
                 Dim tp As New RowFilterDialog(mdvPrint)
                 tp.ShowDialog(Me)
+                tp.Dispose()
 
         End Select
 

@@ -152,6 +152,26 @@ Public Class DataJobsTests
     End Sub
 
     ''' <summary>
+    ''' When their fill fails, the previews open with no rows: the listing without its tables
+    ''' (PrintPreviewForm.vb:46), and a report under one of the form's own keys at its column list
+    ''' (PageLayoutForm.vb:77).
+    ''' </summary>
+    <Fact>
+    Public Sub PreviewsAreEmptyWhenTheirFillFails()
+        Using database As New TestDatabase("CREATE TABLE t (id INTEGER)")
+            LogIn(database, AppEditMode.General)
+            Dim report As New PageLayoutForm(Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.FieldNameDep, String.Empty)
+            report.MdiParent = form
+
+            Click("menuPreview01")
+            report.Show()
+
+            Assert.Empty(thrown)
+            Assert.Equal(2, form.MdiChildren.Length)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Stops at PageLayoutForm.vb:77, its select being a bare column list that names no table, and
     ''' then throws at 301: the hidden report key matches none of the three reports.
     ''' </summary>
