@@ -36,19 +36,19 @@ public static class AppContext
     public static string LastMessage { get { return AppConfig.LastMessage; } set { AppConfig.LastMessage = value; } }
     public static ProcessorArchitecture Architecture { get { return AppConfig.ProcessorArchitecture; } set { AppConfig.ProcessorArchitecture = value; } }
 
-    public static DataSet DsPref { get { return AppConfig.uh; } }
-    public static DataSet Lookups { get { return AppConfig.uh; } }
-    public static DataSet MasterData { get { return AppConfig.uh; } }
-    public static void Init() { AppConfig.alb(); }
-    public static void LoadLookups() { AppConfig.alb(); }
-    public static void PrepareMasterData() { AppConfig.alb(); }
+    public static DataSet DsPref { get { return AppConfig.MasterData; } }
+    public static DataSet Lookups { get { return AppConfig.MasterData; } }
+    public static DataSet MasterData { get { return AppConfig.MasterData; } }
+    public static void Init() { AppConfig.LoadMasterData(); }
+    public static void LoadLookups() { AppConfig.LoadMasterData(); }
+    public static void PrepareMasterData() { AppConfig.LoadMasterData(); }
     public static void Refresh() { AppConfig.ReloadParameters(); }
-    public static void UpdateStatus() { AppConfig.uj(); }
-    public static void ClearCurrentEntry() { AppConfig.uj(); }
-    public static string[] GetFieldNames(string tableName, string keyName) { return AppConfig.uj(tableName, keyName); }
+    public static void UpdateStatus() { AppConfig.ReloadMasterData(); }
+    public static void ClearCurrentEntry() { AppConfig.ReloadMasterData(); }
+    public static string[] GetFieldNames(string tableName, string keyName) { return AppConfig.GetFieldNames(tableName, keyName); }
     public static string BuildQuery(string tableName, string orderBy) { return AppConfig.BuildJoinQuery(tableName, orderBy); }
 
     public static string FormatDate(DateTime value) { return AppConfig.CreateProcessId(value); }
-    public static string FormatDateTime(DateTime value) { return AppConfig.uj(value); }
-    public static string TrimDateTime(DateTime value) { return AppConfig.uj(value); }
+    public static string FormatDateTime(DateTime value) { return AppConfig.FormatDateTime(value); }
+    public static string TrimDateTime(DateTime value) { return AppConfig.FormatDateTime(value); }
 }

@@ -1012,7 +1012,7 @@ public sealed class MainForm : Form
 					if (clIsSqlConMngWk.Exists())
 					{
 						this.yubinDB = new EntryRepository(AppContext.Provider, AppContext.Settings.YubinDatabaseConnectionStringSql);
-						if (this.yubinDB.akz() == false)
+						if (this.yubinDB.IsTableValid() == false)
 						{
 							this.yubinDB = null;
 						}
@@ -1070,7 +1070,7 @@ public sealed class MainForm : Form
 				}
 				if (blUpsert && fdZip[0].GetOther() == string.Empty)
 				{
-					this.txt20.Text = this.yubinDB.se(this.txt20.Text, strWk);
+					this.txt20.Text = this.yubinDB.MergeAddress(this.txt20.Text, strWk);
 				}
 				else
 				{
@@ -1099,7 +1099,7 @@ public sealed class MainForm : Form
 					}
 					if (blUpsert && fdZip[intI].GetOther() == string.Empty)
 					{
-						this.txt20.Text = this.yubinDB.se(this.txt20.Text, strWk);
+						this.txt20.Text = this.yubinDB.MergeAddress(this.txt20.Text, strWk);
 					}
 					else
 					{
@@ -1370,7 +1370,7 @@ public sealed class MainForm : Form
 	void tsTool_ButtonPressed(object sender, ItemEventArgs e)
 	{
 		SetMenu();
-		ActionKind kind = e.el();
+		ActionKind kind = e.GetAction();
 		if (kind == ActionKind.New)
 		{
 			txt33.Focus();
@@ -1529,7 +1529,7 @@ public sealed class MainForm : Form
 			return;
 		}
 		Cursor.Current = Cursors.WaitCursor;
-		SearchResult[] fdZip = yubinDB.sf(txt20.Text.Trim());
+		SearchResult[] fdZip = yubinDB.FindByAddress(txt20.Text.Trim());
 		OpenConfList(fdZip, true);
 		Cursor.Current = Cursors.Default;
 	}
@@ -1547,7 +1547,7 @@ public sealed class MainForm : Form
 			return;
 		}
 		Cursor.Current = Cursors.WaitCursor;
-		SearchResult[] fdZip = yubinDB.se(txt1.Text);
+		SearchResult[] fdZip = yubinDB.FindByZipCode(txt1.Text);
 		OpenConfList(fdZip, false);
 		Cursor.Current = Cursors.Default;
 	}

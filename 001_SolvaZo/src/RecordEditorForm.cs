@@ -471,7 +471,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 	{
 		// Set Enabled property for text boxes.
 		this.UpdateControlStates();
-		if (e.el() == ActionKind.AddNew) {
+		if (e.GetAction() == ActionKind.AddNew) {
 			// Put cursor into the first editable box.
 			this.nameTextBox.Focus();
 		}

@@ -17,11 +17,11 @@ Public NotInheritable Class ActionEventArgs
         _count = count
     End Sub
 
-    Public Function el() As ActionKind
+    Public Function GetAction() As ActionKind
         Return _kind
     End Function
 
-    Public Function ahq() As EditMode
+    Public Function GetEditMode() As EditMode
         Return _mode
     End Function
 

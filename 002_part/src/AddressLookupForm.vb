@@ -17,7 +17,7 @@ Partial Public NotInheritable Class AddressLookupForm
     End Sub
 
     Private Sub InitializeData()
-        AppConfig.alb()
+        AppConfig.LoadMasterData()
 
         Dim sql = "SELECT *"
         sql += " FROM point"
@@ -29,9 +29,9 @@ Partial Public NotInheritable Class AddressLookupForm
         sql += ", address2"
         sql += ", address3"
 
-        Dim keyFields = AppConfig.uj("point", "point_id")
+        Dim keyFields = AppConfig.GetFieldNames("point", "point_id")
 
-        awDbNavigate1.Open(AppConfig.ty, AppConfig.uc, "point", keyFields, sql)
+        awDbNavigate1.Open(AppConfig.ConnectionType, AppConfig.ConnectionString, "point", keyFields, sql)
 
         recordView = awDbNavigate1.GetDataView()
 
@@ -128,21 +128,21 @@ Partial Public NotInheritable Class AddressLookupForm
 
         ' Each combo gets its own DataView, so each has its own position and choosing an item in
         ' one does not move the others.
-        Dim pointDv = New DataViewManager(AppConfig.uh)
+        Dim pointDv = New DataViewManager(AppConfig.MasterData)
 
-        comboItem1.DataSource = pointDv.CreateDataView(AppConfig.uh.Tables("point_telecom"))
+        comboItem1.DataSource = pointDv.CreateDataView(AppConfig.MasterData.Tables("point_telecom"))
         comboItem1.ValueMember = "telecom_id"
         comboItem1.DisplayMember = "telecom_name"
 
-        comboItem2.DataSource = pointDv.CreateDataView(AppConfig.uh.Tables("point_mobile"))
+        comboItem2.DataSource = pointDv.CreateDataView(AppConfig.MasterData.Tables("point_mobile"))
         comboItem2.ValueMember = "telecom_id"
         comboItem2.DisplayMember = "telecom_name"
 
-        comboItem3.DataSource = pointDv.CreateDataView(AppConfig.uh.Tables("point_fax"))
+        comboItem3.DataSource = pointDv.CreateDataView(AppConfig.MasterData.Tables("point_fax"))
         comboItem3.ValueMember = "telecom_id"
         comboItem3.DisplayMember = "telecom_name"
 
-        comboBoxEditorPc.DataSource = pointDv.CreateDataView(AppConfig.uh.Tables("point_edior_pc"))
+        comboBoxEditorPc.DataSource = pointDv.CreateDataView(AppConfig.MasterData.Tables("point_edior_pc"))
         comboBoxEditorPc.ValueMember = "telecom_id"
         comboBoxEditorPc.DisplayMember = "telecom_name"
     End Sub
@@ -154,7 +154,7 @@ Partial Public NotInheritable Class AddressLookupForm
     ''' digits, because the "00000" format only sets a minimum width.
     ''' </summary>
     Private Function GetNewId() As String
-        Dim pointMasterGyou = New ReportQuery(AppConfig.ty, AppConfig.uc)
+        Dim pointMasterGyou = New ReportQuery(AppConfig.ConnectionType, AppConfig.ConnectionString)
 
         Dim idMax As Integer
         Dim newId = 1
@@ -163,9 +163,9 @@ Partial Public NotInheritable Class AddressLookupForm
 
         Dim sql = "SELECT MAX(point_id)"
         sql += " FROM point"
-        sql = sql + " WHERE editor_id = '" + AppConfig.tx.EditorId.ToString() + "'"
+        sql = sql + " WHERE editor_id = '" + AppConfig.Settings.EditorId.ToString() + "'"
 
-        value = pointMasterGyou.aho(sql, True)
+        value = pointMasterGyou.ExecuteScalar(sql, True)
 
         ' MAX over zero matching rows yields NULL, which arrives here as DBNull.Value rather than
         ' Nothing.
@@ -264,24 +264,24 @@ Partial Public NotInheritable Class AddressLookupForm
     ''' dereference it without a check.
     ''' </summary>
     Private Sub InitializeAddressService()
-        Select Case AppConfig.tx.DatabaseType
+        Select Case AppConfig.Settings.DatabaseType
             Case AwDatabaseType.SQLite
-                If File.Exists(AppConfig.tz) Then
-                    yubinService = New AddressService(AppConfig.ty, AppConfig.ud)
+                If File.Exists(AppConfig.YubinFileSqlite) Then
+                    yubinService = New AddressService(AppConfig.ConnectionType, AppConfig.YubinConnectionString)
                 Else
                     yubinService = Nothing
                 End If
             Case AwDatabaseType.SqlServer
-                If AppConfig.tx.SysDatabaseConnectionStringSql = String.Empty OrElse AppConfig.tx.YubinDatabaseConnectionStringSql = String.Empty Then
+                If AppConfig.Settings.SysDatabaseConnectionStringSql = String.Empty OrElse AppConfig.Settings.YubinDatabaseConnectionStringSql = String.Empty Then
                     yubinService = Nothing
                 Else
-                    Dim sysDb = New SqlServerProvider(AppConfig.tx.SysDatabaseConnectionStringSql, AppConfig.tx.YubinDatabaseConnectionStringSql)
+                    Dim sysDb = New SqlServerProvider(AppConfig.Settings.SysDatabaseConnectionStringSql, AppConfig.Settings.YubinDatabaseConnectionStringSql)
                     If sysDb.Exists() Then
-                        yubinService = New AddressService(AppConfig.ty, AppConfig.tx.YubinDatabaseConnectionStringSql)
+                        yubinService = New AddressService(AppConfig.ConnectionType, AppConfig.Settings.YubinDatabaseConnectionStringSql)
 
                         ' A connection that opens but then fails akz is treated the same as no
                         ' lookup source.
-                        If Not yubinService.akz() Then
+                        If Not yubinService.IsTableValid() Then
                             yubinService = Nothing
                         End If
                     Else
@@ -289,14 +289,14 @@ Partial Public NotInheritable Class AddressLookupForm
                     End If
                 End If
             Case AwDatabaseType.SqlServerCompact
-                If File.Exists(AppConfig.ua) Then
-                    yubinService = New AddressService(AppConfig.ty, AppConfig.ud)
+                If File.Exists(AppConfig.YubinFileSqlce) Then
+                    yubinService = New AddressService(AppConfig.ConnectionType, AppConfig.YubinConnectionString)
                 Else
                     yubinService = Nothing
                 End If
             Case AwDatabaseType.JetDatabase
-                If File.Exists(AppConfig.ub) Then
-                    yubinService = New AddressService(AppConfig.ty, AppConfig.ud)
+                If File.Exists(AppConfig.YubinFileJet) Then
+                    yubinService = New AddressService(AppConfig.ConnectionType, AppConfig.YubinConnectionString)
                 Else
                     yubinService = Nothing
                 End If
@@ -312,22 +312,22 @@ Partial Public NotInheritable Class AddressLookupForm
 
         If ayarr IsNot Nothing Then
             If ayarr.Length = 1 Then
-                textBoxYubinBangou.Text = ayarr(0).ti()
+                textBoxYubinBangou.Text = ayarr(0).GetZipCode()
 
                 Dim address As String
 
-                address = ayarr(0).tj() +
-                    ayarr(0).tk() +
-                    ayarr(0).tl()
+                address = ayarr(0).GetPref() +
+                    ayarr(0).GetCity() +
+                    ayarr(0).GetTown()
 
-                If ayarr(0).tr() <> String.Empty Then
-                    address += ayarr(0).tm()
+                If ayarr(0).GetOther() <> String.Empty Then
+                    address += ayarr(0).GetAddress()
                 End If
 
                 ' With onlyAya set and an empty tr, the current address text and the composed
                 ' address are passed to yubinService.se instead of overwriting the field.
-                If onlyAya AndAlso ayarr(0).tr() = String.Empty Then
-                    textBoxAddress.Text = yubinService.se(textBoxAddress.Text, address)
+                If onlyAya AndAlso ayarr(0).GetOther() = String.Empty Then
+                    textBoxAddress.Text = yubinService.MergeAddress(textBoxAddress.Text, address)
                 Else
                     textBoxAddress.Text = address
                 End If
@@ -346,20 +346,20 @@ Partial Public NotInheritable Class AddressLookupForm
                 If ayoForm.DialogResult = System.Windows.Forms.DialogResult.OK Then
                     Dim idx = ayoForm.GetSelectedIndex()
 
-                    textBoxYubinBangou.Text = ayarr(idx).ti()
+                    textBoxYubinBangou.Text = ayarr(idx).GetZipCode()
 
                     Dim address As String
 
-                    address = ayarr(idx).tj() +
-                        ayarr(idx).tk() +
-                        ayarr(idx).tl()
+                    address = ayarr(idx).GetPref() +
+                        ayarr(idx).GetCity() +
+                        ayarr(idx).GetTown()
 
-                    If ayarr(idx).tr() <> String.Empty Then
-                        address += ayarr(idx).tm()
+                    If ayarr(idx).GetOther() <> String.Empty Then
+                        address += ayarr(idx).GetAddress()
                     End If
 
-                    If onlyAya AndAlso ayarr(idx).tr() = String.Empty Then
-                        textBoxAddress.Text = yubinService.se(textBoxAddress.Text, address)
+                    If onlyAya AndAlso ayarr(idx).GetOther() = String.Empty Then
+                        textBoxAddress.Text = yubinService.MergeAddress(textBoxAddress.Text, address)
                     Else
                         textBoxAddress.Text = address
                     End If
@@ -458,7 +458,7 @@ Partial Public NotInheritable Class AddressLookupForm
     End Sub
 
     Private Sub Form_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        AppConfig.alb()
+        AppConfig.LoadMasterData()
 
         InitializeData()
         ' Must run before SetupControls, which reads yubinService.
@@ -529,13 +529,13 @@ Partial Public NotInheritable Class AddressLookupForm
         e.SetNames(New String() {"editor_pc", "guid"})
         ' Names and values are matched by position, so both arrays must keep the same length and
         ' order.
-        e.SetValues(New Object() {AppConfig.tx.EditorId, Convert.ToDateTime(AppConfig.uj(Date.Now))})
+        e.SetValues(New Object() {AppConfig.Settings.EditorId, Convert.ToDateTime(AppConfig.FormatDateTime(Date.Now))})
 
         Select Case e.GetSource()
             Case ActionKind.AddNew
                 ' Only a new row also gets editor_id and its point_id, the GetNewId result.
                 e.SetColumnNames(New String() {"editor_id", "point_id", "editor_pc", "guid"})
-                e.SetColumnValues(New Object() {AppConfig.tx.EditorId, GetNewId(), AppConfig.tx.EditorId, Convert.ToDateTime(AppConfig.uj(Date.Now))})
+                e.SetColumnValues(New Object() {AppConfig.Settings.EditorId, GetNewId(), AppConfig.Settings.EditorId, Convert.ToDateTime(AppConfig.FormatDateTime(Date.Now))})
             Case ActionKind.Update
                 If Not ValidateInput() Then
                     e.SetIsDone(True)
@@ -553,13 +553,13 @@ Partial Public NotInheritable Class AddressLookupForm
     Private Sub awDbNavigate1_ActionCompleted(sender As Object, e As ActionEventArgs) Handles awDbNavigate1.ActionCompleted
         UpdateControlState()
 
-        Select Case e.el()
+        Select Case e.GetAction()
             Case ActionKind.AddNew
                 textBoxSei.Focus()
         End Select
 
-        If e.ahq() = EditMode.None Then
-            AppConfig.uj()
+        If e.GetEditMode() = EditMode.None Then
+            AppConfig.ReloadMasterData()
         End If
     End Sub
 
@@ -711,7 +711,7 @@ Partial Public NotInheritable Class AddressLookupForm
 
         Cursor.Current = Cursors.WaitCursor
 
-        ayarr = yubinService.sf(textBoxAddress.Text.Trim())
+        ayarr = yubinService.FindByAddress(textBoxAddress.Text.Trim())
 
         SetAddress(ayarr, True)
 
@@ -731,7 +731,7 @@ Partial Public NotInheritable Class AddressLookupForm
 
         Cursor.Current = Cursors.WaitCursor
 
-        ayarr = yubinService.se(textBoxYubinBangou.Text)
+        ayarr = yubinService.FindByZipCode(textBoxYubinBangou.Text)
 
         SetAddress(ayarr, False)
 

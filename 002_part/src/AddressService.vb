@@ -16,7 +16,7 @@ Public NotInheritable Class AddressService
     ''' <summary>
     ''' True when the postal-code table is there and can be read.
     ''' </summary>
-    Public Function akz() As Boolean
+    Public Function IsTableValid() As Boolean
         Dim query As New ReportQuery(_kind, _connectionString)
         Return query.ExecuteScalar("SELECT COUNT(*) FROM yubin", True) IsNot Nothing
     End Function
@@ -24,7 +24,7 @@ Public NotInheritable Class AddressService
     ''' <summary>
     ''' The records of a postal code, typed with or without its hyphen; Nothing when there are none.
     ''' </summary>
-    Public Function se(ByVal zipCode As String) As AddressRecord()
+    Public Function FindByZipCode(ByVal zipCode As String) As AddressRecord()
         Dim table As DataTable = Find("SELECT zip_code, pref, city, town, address, other FROM yubin WHERE zip_code = @zip_code ORDER BY town, address", "@zip_code", zipCode.Trim().Replace("-", String.Empty))
         Return ToRecords(table.Select())
     End Function
@@ -34,7 +34,7 @@ Public NotInheritable Class AddressService
     ''' text (a part typed gives every town under it) and those whose address the text begins with
     ''' (a text that goes on with block and lot gives its town). Nothing when there are none.
     ''' </summary>
-    Public Function sf(ByVal address As String) As AddressRecord()
+    Public Function FindByAddress(ByVal address As String) As AddressRecord()
         ' The prefecture is found first, so only its rows are read and compared here.
         Dim prefecture As String = String.Empty
         For Each row As DataRow In Find("SELECT DISTINCT pref FROM yubin", String.Empty, String.Empty).Rows
@@ -61,7 +61,7 @@ Public NotInheritable Class AddressService
     ''' The address to keep after a lookup by address: what was typed when it begins with the found
     ''' address (so block and lot typed after it stay), else the found address.
     ''' </summary>
-    Public Function se(ByVal typedAddress As String, ByVal foundAddress As String) As String
+    Public Function MergeAddress(ByVal typedAddress As String, ByVal foundAddress As String) As String
         If typedAddress.Trim().StartsWith(foundAddress, StringComparison.Ordinal) Then
             Return typedAddress.Trim()
         End If
@@ -105,18 +105,6 @@ Public NotInheritable Class AddressService
             records(i) = New AddressRecord(rows(i)("zip_code").ToString(), rows(i)("pref").ToString(), rows(i)("city").ToString(), rows(i)("town").ToString(), rows(i)("address").ToString(), rows(i)("other").ToString())
         Next
         Return records
-    End Function
-
-    Public Function je(ByVal zipCode As String) As AddressRecord()
-        Return se(zipCode)
-    End Function
-
-    Public Function jf(ByVal address As String) As AddressRecord()
-        Return sf(address)
-    End Function
-
-    Public Function je(ByVal typedAddress As String, ByVal foundAddress As String) As String
-        Return se(typedAddress, foundAddress)
     End Function
 
 End Class

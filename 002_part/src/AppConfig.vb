@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Application state shared by every form: the settings and their XML file, the current
-''' connection, the postal-code database files and the master data of the open database. The short
-''' names are the same members under the names some callers use.
+''' connection, the postal-code database files and the master data of the open database. DbType,
+''' DbConn and DbPath are the same members under the names some callers use.
 ''' </summary>
 Public NotInheritable Class AppConfig
 
@@ -31,32 +31,14 @@ Public NotInheritable Class AppConfig
     Public Shared ReadOnly DatabaseFile As String = Path.Combine(Application.StartupPath, "yubin.csv")
 
     ''' <summary>
-    ''' Every table of the open database, loaded by alb and reloaded by uj().
+    ''' Every table of the open database, loaded by LoadMasterData and reloaded by ReloadMasterData.
     ''' </summary>
-    Public Shared uh As DataSet
+    Public Shared MasterData As DataSet
     Private Shared _masterDataSource As String
-
-    Public Shared ReadOnly Property tx As AppSettings
-        Get
-            Return Settings
-        End Get
-    End Property
-
-    Public Shared ReadOnly Property ty As Connection
-        Get
-            Return ConnectionType
-        End Get
-    End Property
 
     Public Shared ReadOnly Property DbType As Connection
         Get
             Return ConnectionType
-        End Get
-    End Property
-
-    Public Shared ReadOnly Property uc As String
-        Get
-            Return ConnectionString
         End Get
     End Property
 
@@ -69,30 +51,6 @@ Public NotInheritable Class AppConfig
     Public Shared ReadOnly Property DbPath As String
         Get
             Return ConnectionString
-        End Get
-    End Property
-
-    Public Shared ReadOnly Property ud As String
-        Get
-            Return YubinConnectionString
-        End Get
-    End Property
-
-    Public Shared ReadOnly Property tz As String
-        Get
-            Return YubinFileSqlite
-        End Get
-    End Property
-
-    Public Shared ReadOnly Property ua As String
-        Get
-            Return YubinFileSqlce
-        End Get
-    End Property
-
-    Public Shared ReadOnly Property ub As String
-        Get
-            Return YubinFileJet
         End Get
     End Property
 
@@ -114,16 +72,16 @@ Public NotInheritable Class AppConfig
     ''' <summary>
     ''' Loads the master data unless it is already loaded from the current connection.
     ''' </summary>
-    Public Shared Sub alb()
-        If uh Is Nothing OrElse _masterDataSource <> ConnectionString Then
-            uj()
+    Public Shared Sub LoadMasterData()
+        If MasterData Is Nothing OrElse _masterDataSource <> ConnectionString Then
+            ReloadMasterData()
         End If
     End Sub
 
     ''' <summary>
-    ''' Reloads every table of the open database into uh; with no connection uh is empty.
+    ''' Reloads every table of the open database into MasterData; with no connection MasterData is empty.
     ''' </summary>
-    Public Shared Sub uj()
+    Public Shared Sub ReloadMasterData()
         Dim data As New DataSet()
         If ConnectionString <> String.Empty Then
             Dim tables As New DataTable()
@@ -146,21 +104,21 @@ Public NotInheritable Class AppConfig
             Next
             query.Close()
         End If
-        uh = data
+        MasterData = data
         _masterDataSource = ConnectionString
     End Sub
 
     Public Shared Sub ReloadParameters()
-        uj()
+        ReloadMasterData()
     End Sub
 
     ''' <summary>
     ''' The columns of a master table that an edit may write: all but the key column.
     ''' </summary>
-    Public Shared Function uj(ByVal tableName As String, ByVal keyName As String) As String()
+    Public Shared Function GetFieldNames(ByVal tableName As String, ByVal keyName As String) As String()
         Dim names As New List(Of String)
-        If uh IsNot Nothing AndAlso uh.Tables.Contains(tableName) Then
-            For Each column As DataColumn In uh.Tables(tableName).Columns
+        If MasterData IsNot Nothing AndAlso MasterData.Tables.Contains(tableName) Then
+            For Each column As DataColumn In MasterData.Tables(tableName).Columns
                 If column.ColumnName <> keyName Then
                     names.Add(column.ColumnName)
                 End If
@@ -183,7 +141,7 @@ Public NotInheritable Class AppConfig
     ''' <summary>
     ''' A time stamp as stored in the database, to the second; Convert.ToDateTime reads it back.
     ''' </summary>
-    Public Shared Function uj(ByVal value As Date) As String
+    Public Shared Function FormatDateTime(ByVal value As Date) As String
         Return value.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
     End Function
 

@@ -20,14 +20,14 @@ Public NotInheritable Class CandidateSelectionDialog
         Dim i As Integer
         For i = 0 To candidateWords.Length - 1
             Dim includeAnotherSpelling As String = [String].Empty
-            If candidateWords(i).tr() <> [String].Empty Then
-                includeAnotherSpelling = " 異記(" & candidateWords(i).tr() & ")"
+            If candidateWords(i).GetOther() <> [String].Empty Then
+                includeAnotherSpelling = " 異記(" & candidateWords(i).GetOther() & ")"
             End If
             Me.listCandidate.Items.Add( _
-                candidateWords(i).tj() & _
-                candidateWords(i).tk() & _
-                candidateWords(i).tl() & _
-                candidateWords(i).tm() & _
+                candidateWords(i).GetPref() & _
+                candidateWords(i).GetCity() & _
+                candidateWords(i).GetTown() & _
+                candidateWords(i).GetAddress() & _
                 includeAnotherSpelling)
         Next
     End Sub
@@ -52,9 +52,5 @@ Public NotInheritable Class CandidateSelectionDialog
     Private Sub button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonOk.Click
         Me._selectedIndex = Me.listCandidate.SelectedIndex
     End Sub
-
-    Public Function xf() As Integer
-        Return GetSelectedIndex()
-    End Function
 
 End Class

@@ -209,8 +209,8 @@ Partial Class DataBrowserForm
         Me.awDbNavigate1.Location = New System.Drawing.Point(0, 0)
         Me.awDbNavigate1.Name = "awDbNavigate1"
         Me.awDbNavigate1.SetListBox(Nothing)
-        Me.awDbNavigate1.SetCountText(StringTable.age(-1499412800))
-        Me.awDbNavigate1.SetRowNumberText(StringTable.age(-1499412800))
+        Me.awDbNavigate1.SetCountText(StringTable.GetString(-1499412800))
+        Me.awDbNavigate1.SetRowNumberText(StringTable.GetString(-1499412800))
         Me.awDbNavigate1.SetBaseFilter(String.Empty)
         Me.awDbNavigate1.SetSearchText(String.Empty)
         Me.awDbNavigate1.Size = New System.Drawing.Size(592, 25)

@@ -26,64 +26,64 @@ Public NotInheritable Class DataBrowserForm
     End Sub
 
     Private Sub InitializeData()
-        AppConfig.alb()
+        AppConfig.LoadMasterData()
 
-        Dim strFilter As String = StringTable.age(-1499400872)
-        strFilter += StringTable.age(-1499400933)
-        strFilter += StringTable.age(-1499400913)
+        Dim strFilter As String = StringTable.GetString(-1499400872)
+        strFilter += StringTable.GetString(-1499400933)
+        strFilter += StringTable.GetString(-1499400913)
         ' Single quotes are doubled so the section value stays inside its SQL string literal.
-        strFilter = strFilter + StringTable.age(-1499400459) + Replace(Me.m_ismStrGuid, "'", "''") + StringTable.age(-1499400555)
-        strFilter += StringTable.age(-1499400599)
+        strFilter = strFilter + StringTable.GetString(-1499400459) + Replace(Me.m_ismStrGuid, "'", "''") + StringTable.GetString(-1499400555)
+        strFilter += StringTable.GetString(-1499400599)
 
-        Dim aryJoinBy() As String = AppConfig.uj(StringTable.age(-1499401595), StringTable.age(-1499401705))
+        Dim aryJoinBy() As String = AppConfig.GetFieldNames(StringTable.GetString(-1499401595), StringTable.GetString(-1499401705))
 
-        Me.awDbNavigate1.Open(AppConfig.ty, AppConfig.uc, StringTable.age(-1499401595), aryJoinBy, strFilter)
+        Me.awDbNavigate1.Open(AppConfig.ConnectionType, AppConfig.ConnectionString, StringTable.GetString(-1499401595), aryJoinBy, strFilter)
 
         Me.m_aryDataView = Me.awDbNavigate1.GetDataView()
 
         Dim aColumnA As New DataColumn
-        aColumnA.ColumnName = StringTable.age(-1499400677)
+        aColumnA.ColumnName = StringTable.GetString(-1499400677)
         aColumnA.DataType = GetType(String)
-        Dim strExpression As String = StringTable.age(-1499401807)
-        strExpression += StringTable.age(-1499400664)
-        strExpression += StringTable.age(-1499400649)
-        strExpression += StringTable.age(-1499400225)
+        Dim strExpression As String = StringTable.GetString(-1499401807)
+        strExpression += StringTable.GetString(-1499400664)
+        strExpression += StringTable.GetString(-1499400649)
+        strExpression += StringTable.GetString(-1499400225)
         aColumnA.Expression = strExpression
         Me.m_aryDataView.Table.Columns.Add(aColumnA)
         ' New rows start with empty strings in these columns instead of DBNull.
-        Me.m_aryDataView.Table.Columns(StringTable.age(-1499401823)).DefaultValue = String.Empty
-        Me.m_aryDataView.Table.Columns(StringTable.age(-1499400197)).DefaultValue = String.Empty
-        Me.m_aryDataView.Table.Columns(StringTable.age(-1499400309)).DefaultValue = String.Empty
-        Me.m_aryDataView.Table.Columns(StringTable.age(-1499400316)).DefaultValue = String.Empty
+        Me.m_aryDataView.Table.Columns(StringTable.GetString(-1499401823)).DefaultValue = String.Empty
+        Me.m_aryDataView.Table.Columns(StringTable.GetString(-1499400197)).DefaultValue = String.Empty
+        Me.m_aryDataView.Table.Columns(StringTable.GetString(-1499400309)).DefaultValue = String.Empty
+        Me.m_aryDataView.Table.Columns(StringTable.GetString(-1499400316)).DefaultValue = String.Empty
 
-        Me.awDbNavigate1.SetBaseFilter(StringTable.age(-1499400677))
+        Me.awDbNavigate1.SetBaseFilter(StringTable.GetString(-1499400677))
 
-        Me.awDbNavigate1.SetSortExpression(StringTable.age(-1499400280))
+        Me.awDbNavigate1.SetSortExpression(StringTable.GetString(-1499400280))
         Me.awDbNavigate1.SetListBox(Me.awListBoxCaptions)
         Me.awListBoxCaptions.DataSource = Me.m_aryDataView
-        Me.awListBoxCaptions.DisplayMember = StringTable.age(-1499401823)
+        Me.awListBoxCaptions.DisplayMember = StringTable.GetString(-1499401823)
 
         'テキスト変更でビュー上のソートが掛かるため、データバインドはここで行う
-        Me.awTextBoxDescription.DataBindings.Add(StringTable.age(-1499400371) _
+        Me.awTextBoxDescription.DataBindings.Add(StringTable.GetString(-1499400371) _
                     , m_aryDataView _
-                    , StringTable.age(-1499401807))
-        Me.awTextBoxCaption.DataBindings.Add(StringTable.age(-1499400371) _
+                    , StringTable.GetString(-1499401807))
+        Me.awTextBoxCaption.DataBindings.Add(StringTable.GetString(-1499400371) _
                     , m_aryDataView _
-                    , StringTable.age(-1499401823))
-        Me.awTextBoxId.DataBindings.Add(StringTable.age(-1499400371) _
+                    , StringTable.GetString(-1499401823))
+        Me.awTextBoxId.DataBindings.Add(StringTable.GetString(-1499400371) _
                     , m_aryDataView _
-                    , StringTable.age(-1499400309))
-        Me.awTextBoxCheckDate.DataBindings.Add(StringTable.age(-1499400371) _
+                    , StringTable.GetString(-1499400309))
+        Me.awTextBoxCheckDate.DataBindings.Add(StringTable.GetString(-1499400371) _
                     , m_aryDataView _
-                    , StringTable.age(-1499400358))
-        Me.awComboBoxEvidenceDelivery.DataBindings.Add(StringTable.age(-1499400338) _
+                    , StringTable.GetString(-1499400358))
+        Me.awComboBoxEvidenceDelivery.DataBindings.Add(StringTable.GetString(-1499400338) _
                     , m_aryDataView _
-                    , StringTable.age(-1499400316))
+                    , StringTable.GetString(-1499400316))
 
-        Dim aDvm As New DataViewManager(AppConfig.uh)
-        Me.awComboBoxEvidenceDelivery.DataSource = aDvm.CreateDataView(AppConfig.uh.Tables(StringTable.age(-1499403363)))
-        Me.awComboBoxEvidenceDelivery.ValueMember = StringTable.age(-1499401807)
-        Me.awComboBoxEvidenceDelivery.DisplayMember = StringTable.age(-1499401823)
+        Dim aDvm As New DataViewManager(AppConfig.MasterData)
+        Me.awComboBoxEvidenceDelivery.DataSource = aDvm.CreateDataView(AppConfig.MasterData.Tables(StringTable.GetString(-1499403363)))
+        Me.awComboBoxEvidenceDelivery.ValueMember = StringTable.GetString(-1499401807)
+        Me.awComboBoxEvidenceDelivery.DisplayMember = StringTable.GetString(-1499401823)
 
     End Sub
 
@@ -95,29 +95,29 @@ Public NotInheritable Class DataBrowserForm
         ' Returns the section's highest number plus one, formatted with the same format string on
         ' every path. For example, a stored maximum of 7 gives 8. When no row exists (DBNull) or
         ' the maximum is below 1, the result is 1. A value that cannot convert to Integer throws.
-        Dim adbNextno As New ReportQuery(AppConfig.ty, AppConfig.uc)
+        Dim adbNextno As New ReportQuery(AppConfig.ConnectionType, AppConfig.ConnectionString)
         Dim intMaxNo As Integer
         Const intMinNo As Integer = 1
 
-        Dim strSql As String = StringTable.age(-1499400334)
-        strSql += StringTable.age(-1499400417)
-        strSql = strSql + StringTable.age(-1499400404) + Replace(m_ismStrGuid, "'", "''") + StringTable.age(-1499414215)
-        Dim vntRet As Object = adbNextno.aho(strSql, True)
+        Dim strSql As String = StringTable.GetString(-1499400334)
+        strSql += StringTable.GetString(-1499400417)
+        strSql = strSql + StringTable.GetString(-1499400404) + Replace(m_ismStrGuid, "'", "''") + StringTable.GetString(-1499414215)
+        Dim vntRet As Object = adbNextno.ExecuteScalar(strSql, True)
 
         If vntRet Is System.DBNull.Value Then
-            GetNextNo = intMinNo.ToString(StringTable.age(-1499400396))
+            GetNextNo = intMinNo.ToString(StringTable.GetString(-1499400396))
             Exit Function
         End If
         intMaxNo = Convert.ToInt32(vntRet)
 
         If intMaxNo < intMinNo Then
 
-            GetNextNo = intMinNo.ToString(StringTable.age(-1499400396))
+            GetNextNo = intMinNo.ToString(StringTable.GetString(-1499400396))
             Exit Function
 
         End If
         intMaxNo += 1
-        GetNextNo = intMaxNo.ToString(StringTable.age(-1499400396))
+        GetNextNo = intMaxNo.ToString(StringTable.GetString(-1499400396))
 
     End Function
 
@@ -128,7 +128,7 @@ Public NotInheritable Class DataBrowserForm
     Private Function ExistedData() As Boolean
         ' Returns True only when the count query yields 0. A Nothing result returns False without
         ' a message. Any other count shows the message and returns False.
-        Dim aAdb As New ReportQuery(AppConfig.ty, AppConfig.uc)
+        Dim aAdb As New ReportQuery(AppConfig.ConnectionType, AppConfig.ConnectionString)
         'ｶｰｿﾙ移動中(DbNull)であればFalse
         Dim aDrvCurrent As DataRowView = Me.awDbNavigate1.GetCurrentRow()
         If aDrvCurrent Is Nothing Then
@@ -139,23 +139,23 @@ Public NotInheritable Class DataBrowserForm
         Dim strMasterNo As String
 
         Select Case Me.m_ismStrGuid
-            Case StringTable.age(-1499400000)
-                strColumnName = StringTable.age(-1499401837)
-            Case StringTable.age(-1499399970)
-                strColumnName = StringTable.age(-1499401890)
-            Case StringTable.age(-1499399980)
-                strColumnName = StringTable.age(-1499401857)
+            Case StringTable.GetString(-1499400000)
+                strColumnName = StringTable.GetString(-1499401837)
+            Case StringTable.GetString(-1499399970)
+                strColumnName = StringTable.GetString(-1499401890)
+            Case StringTable.GetString(-1499399980)
+                strColumnName = StringTable.GetString(-1499401857)
         End Select
-        strMasterNo = aDrvCurrent.Item(StringTable.age(-1499401807)).ToString
+        strMasterNo = aDrvCurrent.Item(StringTable.GetString(-1499401807)).ToString
 
         'UPDATE AS INSERTのためNoが重ならないかチェック
         Dim aStrSql As String _
-            = StringTable.age(-1499399966) _
+            = StringTable.GetString(-1499399966) _
             & strColumnName _
-            & StringTable.age(-1499400039) _
+            & StringTable.GetString(-1499400039) _
             & Replace(strMasterNo, "'", "''") _
-            & StringTable.age(-1499414215)
-        Dim vntRet As Object = aAdb.aho(aStrSql, True)
+            & StringTable.GetString(-1499414215)
+        Dim vntRet As Object = aAdb.ExecuteScalar(aStrSql, True)
         'レコードが取得出来なければNothing
         'レコードの取得に失敗しても例外は発生しない
         If vntRet Is Nothing Then
@@ -167,8 +167,8 @@ Public NotInheritable Class DataBrowserForm
             End If
         End If
         'ダイアログを発生
-        Dim strMsg As String = StringTable.age(-1499400042)
-        MessageBox.Show(strMsg, StringTable.age(-1499411605),
+        Dim strMsg As String = StringTable.GetString(-1499400042)
+        MessageBox.Show(strMsg, StringTable.GetString(-1499411605),
             System.Windows.Forms.MessageBoxButtons.OK,
             System.Windows.Forms.MessageBoxIcon.Information)
         Return False
@@ -211,12 +211,12 @@ Public NotInheritable Class DataBrowserForm
     Private Sub XZ_NewForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Select Case Me.m_ismStrGuid
-            Case StringTable.age(-1499400000)
-                Text = StringTable.age(-1499401856)
-            Case StringTable.age(-1499399970)
-                Text = StringTable.age(-1499401917)
-            Case StringTable.age(-1499399980)
-                Text = StringTable.age(-1499401876)
+            Case StringTable.GetString(-1499400000)
+                Text = StringTable.GetString(-1499401856)
+            Case StringTable.GetString(-1499399970)
+                Text = StringTable.GetString(-1499401917)
+            Case StringTable.GetString(-1499399980)
+                Text = StringTable.GetString(-1499401876)
         End Select
 
         ' The title is set by section before the data is loaded. An unmatched section keeps the
@@ -233,7 +233,7 @@ Public NotInheritable Class DataBrowserForm
         ' rejects, is swallowed and the designer distance stays.
         Try
             Me.awSplitContainer1.SplitterDistance = Integer.Parse(
-                iniCtrlStatus.ReadValue(Me.Name, StringTable.age(-1499400111) _
+                iniCtrlStatus.ReadValue(Me.Name, StringTable.GetString(-1499400111) _
                     , Me.awSplitContainer1.SplitterDistance.ToString))
         Catch ex As Exception
 
@@ -262,7 +262,7 @@ Public NotInheritable Class DataBrowserForm
         ' The splitter is stored only in the normal state, so a maximized layout never overwrites
         ' it.
         If Me.WindowState = FormWindowState.Normal Then
-            iniCtrlStatus.WriteValue(Me.Name, StringTable.age(-1499400111) _
+            iniCtrlStatus.WriteValue(Me.Name, StringTable.GetString(-1499400111) _
             , awSplitContainer1.SplitterDistance.ToString)
         End If
 
@@ -293,21 +293,21 @@ Public NotInheritable Class DataBrowserForm
 
         ' The editor and timestamp are set for every action. Insert then adds the section, the
         ' next number, the editor and the timestamp as columns.
-        e.SetNames(New String() {StringTable.age(-1499400316), StringTable.age(-1499400358)})
-        e.SetValues(New Object() {AppConfig.tx.EditorId, System.Convert.ToDateTime(AppConfig.uj(System.DateTime.Now))})
+        e.SetNames(New String() {StringTable.GetString(-1499400316), StringTable.GetString(-1499400358)})
+        e.SetValues(New Object() {AppConfig.Settings.EditorId, System.Convert.ToDateTime(AppConfig.FormatDateTime(System.DateTime.Now))})
 
         Select Case e.GetSource()
 
             Case ActionKind.Insert
                 '挿入時のみ主キーに採番
-                Dim aryColumns() As String = New String() {StringTable.age(-1499400070) _
-                    , StringTable.age(-1499401807) _
-                    , StringTable.age(-1499400316) _
-                    , StringTable.age(-1499400358)}
+                Dim aryColumns() As String = New String() {StringTable.GetString(-1499400070) _
+                    , StringTable.GetString(-1499401807) _
+                    , StringTable.GetString(-1499400316) _
+                    , StringTable.GetString(-1499400358)}
                 Dim aryValues() As Object = New Object() {Me.m_ismStrGuid _
                     , Me.GetNextNo() _
-                    , AppConfig.tx.EditorId _
-                    , System.Convert.ToDateTime(AppConfig.uj(System.DateTime.Now))}
+                    , AppConfig.Settings.EditorId _
+                    , System.Convert.ToDateTime(AppConfig.FormatDateTime(System.DateTime.Now))}
                 e.SetColumnNames(aryColumns)
                 e.SetColumnValues(aryValues)
             Case ActionKind.Update
@@ -331,14 +331,14 @@ Public NotInheritable Class DataBrowserForm
 
         ControleControls()
 
-        Dim aenuAction As ActionKind = e.el()
+        Dim aenuAction As ActionKind = e.GetAction()
         ' After an insert, focus goes to the caption box so the new record can be typed at once.
         If aenuAction = ActionKind.Insert Then
             awTextBoxCaption.Focus()
         End If
 
-        If e.ahq() = EditMode.None Then
-            AppConfig.uj()
+        If e.GetEditMode() = EditMode.None Then
+            AppConfig.ReloadMasterData()
         End If
 
     End Sub

@@ -98,20 +98,4 @@ Public NotInheritable Class DatabaseFactory
         Return CreateProvider(sysConnectionString, connectionString)
     End Function
 
-    Public Shared Function gm(ByVal kind As Connection) As DbConnection
-        Return CreateConnection(kind)
-    End Function
-
-    Public Shared Function wi(ByVal kind As Connection) As DbCommand
-        Return CreateCommand(kind)
-    End Function
-
-    Public Shared Function wh(ByVal kind As Connection) As DbDataAdapter
-        Return CreateDataAdapter(kind)
-    End Function
-
-    Public Shared Function wj(ByVal kind As Connection) As DbParameter
-        Return CreateParameter(kind)
-    End Function
-
 End Class

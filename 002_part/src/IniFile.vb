@@ -91,12 +91,4 @@ Public NotInheritable Class IniFile
         End If
     End Sub
 
-    Public Function im(ByVal section As String, ByVal key As String, ByVal defaultValue As String) As String
-        Return ReadValue(section, key, defaultValue)
-    End Function
-
-    Public Sub xe(ByVal section As String, ByVal key As String, ByVal value As String)
-        WriteValue(section, key, value)
-    End Sub
-
 End Class

@@ -100,8 +100,4 @@ Public NotInheritable Class ReportQuery
         End Try
     End Function
 
-    Public Function aho(ByVal sql As String, ByVal selfOpen As Boolean) As Object
-        Return ExecuteScalar(sql, selfOpen)
-    End Function
-
 End Class

@@ -15,8 +15,4 @@ Public NotInheritable Class StringTable
         Return [Get](key)
     End Function
 
-    Public Shared Function age(ByVal key As Integer) As String
-        Return [Get](key)
-    End Function
-
 End Class

@@ -68,22 +68,6 @@ Public NotInheritable Class WindowLayoutSettings
         End If
     End Sub
 
-    Public Sub GetMaximazedChild(ByVal targetForm As System.Windows.Forms.Form)
-        RestoreWindowPosition(targetForm)
-    End Sub
-
-    Public Sub GetParentActiveChild(ByVal targetForm As System.Windows.Forms.Form)
-        RestoreWindowSize(targetForm)
-    End Sub
-
-    Public Sub RestoreMaximazedChild(ByVal targetForm As System.Windows.Forms.Form)
-        SaveWindowPosition(targetForm)
-    End Sub
-
-    Public Sub ActivateParentActiveChild(ByVal targetForm As System.Windows.Forms.Form)
-        SaveWindowSize(targetForm)
-    End Sub
-
     Public Sub RestoreLocation(ByVal targetForm As System.Windows.Forms.Form)
         RestoreWindowPosition(targetForm)
     End Sub
@@ -97,22 +81,6 @@ Public NotInheritable Class WindowLayoutSettings
     End Sub
 
     Public Sub SaveSize(ByVal targetForm As System.Windows.Forms.Form)
-        SaveWindowSize(targetForm)
-    End Sub
-
-    Public Sub hn(ByVal targetForm As System.Windows.Forms.Form)
-        RestoreWindowPosition(targetForm)
-    End Sub
-
-    Public Sub hp(ByVal targetForm As System.Windows.Forms.Form)
-        RestoreWindowSize(targetForm)
-    End Sub
-
-    Public Sub hm(ByVal targetForm As System.Windows.Forms.Form)
-        SaveWindowPosition(targetForm)
-    End Sub
-
-    Public Sub ho(ByVal targetForm As System.Windows.Forms.Form)
         SaveWindowSize(targetForm)
     End Sub
 

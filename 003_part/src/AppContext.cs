@@ -30,21 +30,21 @@ public static class AppContext
     public static AppSettings CurrentUser { get { return AppConfig.Settings; } }
     public static AppSettings kl { get { return AppConfig.Settings; } }
 
-    public static DataSet MasterData { get { return AppConfig.uh; } }
-    public static DataSet kv { get { return AppConfig.uh; } }
-    public static void EnsureLoaded() { AppConfig.alb(); }
-    public static void xi() { AppConfig.alb(); }
-    public static void ReloadData() { AppConfig.uj(); }
-    public static void kx() { AppConfig.uj(); }
-    public static string[] ToArray(string tableName, string keyName) { return AppConfig.uj(tableName, keyName); }
-    public static string[] kx(string tableName, string keyName) { return AppConfig.uj(tableName, keyName); }
-    public static string NormalizeDateTime(DateTime value) { return AppConfig.uj(value); }
-    public static string kx(DateTime value) { return AppConfig.uj(value); }
+    public static DataSet MasterData { get { return AppConfig.MasterData; } }
+    public static DataSet kv { get { return AppConfig.MasterData; } }
+    public static void EnsureLoaded() { AppConfig.LoadMasterData(); }
+    public static void xi() { AppConfig.LoadMasterData(); }
+    public static void ReloadData() { AppConfig.ReloadMasterData(); }
+    public static void kx() { AppConfig.ReloadMasterData(); }
+    public static string[] ToArray(string tableName, string keyName) { return AppConfig.GetFieldNames(tableName, keyName); }
+    public static string[] kx(string tableName, string keyName) { return AppConfig.GetFieldNames(tableName, keyName); }
+    public static string NormalizeDateTime(DateTime value) { return AppConfig.FormatDateTime(value); }
+    public static string kx(DateTime value) { return AppConfig.FormatDateTime(value); }
     public static string FormatDate(DateTime value) { return AppConfig.CreateProcessId(value); }
 
     /// <summary>
     /// The lookup file and its connection are the postal-code database's.
     /// </summary>
-    public static string kn { get { return AppConfig.tz; } }
-    public static string kr { get { return AppConfig.ud; } }
+    public static string kn { get { return AppConfig.YubinFileSqlite; } }
+    public static string kr { get { return AppConfig.YubinConnectionString; } }
 }

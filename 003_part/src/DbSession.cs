@@ -16,9 +16,9 @@ public sealed class DbSession
 	/// </summary>
 	public DbSession(DataContainer container, string connectionString)
 	{
-		this.connection = DbFactory.gm(container);
-		this.command = DbFactory.wi(container);
-		this.adapter = DbFactory.wh(container);
+		this.connection = DbFactory.CreateConnection(container);
+		this.command = DbFactory.CreateCommand(container);
+		this.adapter = DbFactory.CreateDataAdapter(container);
 		this.connectionString = connectionString;
 		this.container = container;
 		this.connection.ConnectionString = this.connectionString;

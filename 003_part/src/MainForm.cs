@@ -1236,8 +1236,8 @@ public sealed class MainForm : Form
         UpdateMenus();
         UpdateStatus();
         WindowLayoutStore service = new WindowLayoutStore();
-        service.GetMaximazedChild(this);
-        service.GetParentActiveChild(this);
+        service.RestoreWindowPosition(this);
+        service.RestoreWindowSize(this);
     }
     #endregion
     #region Private Method EventClosing
@@ -1246,8 +1246,8 @@ public sealed class MainForm : Form
         // Settings are written on every close, whether or not they changed.
         AppContext.SettingsFile.PrintXml(AppContext.Settings);
         WindowLayoutStore service = new WindowLayoutStore();
-        service.RestoreMaximazedChild(this);
-        service.ActivateParentActiveChild(this);
+        service.SaveWindowPosition(this);
+        service.SaveWindowSize(this);
     }
     #endregion
     #region Private Event Main Menu

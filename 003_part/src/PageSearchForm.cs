@@ -423,19 +423,19 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 			if (results.Length == 1)
 			{
 				// 各テキストボックスに表示
-				codeTextBox.Text = results[0].jy();
+				codeTextBox.Text = results[0].GetZipCode();
 				// The term is the concatenation of three parts. A fourth part, kc, is added only
 				// when kh() is not empty.
-				string term = results[0].jz() + results[0].ka() + results[0].kb();
-				if (results[0].kh() != string.Empty)
+				string term = results[0].GetPref() + results[0].GetCity() + results[0].GetTown();
+				if (results[0].GetOther() != string.Empty)
 				{
-					term += results[0].kc();
+					term += results[0].GetAddress();
 				}
 				// Merging with the current term text happens only when merge is requested and kh()
 				// is empty. Otherwise the term replaces the box text.
-				if (merge && results[0].kh() == string.Empty)
+				if (merge && results[0].GetOther() == string.Empty)
 				{
-					termTextBox.Text = pageLookup.je(termTextBox.Text, term);
+					termTextBox.Text = pageLookup.MergeAddress(termTextBox.Text, term);
 				}
 				else
 				{
@@ -458,16 +458,16 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 				if (dialog.DialogResult == System.Windows.Forms.DialogResult.OK)
 				{
 					// xf() gives an index into results, so it must be within the array bounds.
-					int index = dialog.xf();
-					codeTextBox.Text = results[index].jy();
-					string term = results[index].jz() + results[index].ka() + results[index].kb();
-					if (results[index].kh() != string.Empty)
+					int index = dialog.GetSelectedIndex();
+					codeTextBox.Text = results[index].GetZipCode();
+					string term = results[index].GetPref() + results[index].GetCity() + results[index].GetTown();
+					if (results[index].GetOther() != string.Empty)
 					{
-						term += results[index].kc();
+						term += results[index].GetAddress();
 					}
-					if (merge && results[index].kh() == string.Empty)
+					if (merge && results[index].GetOther() == string.Empty)
 					{
-						termTextBox.Text = pageLookup.je(termTextBox.Text, term);
+						termTextBox.Text = pageLookup.MergeAddress(termTextBox.Text, term);
 					}
 					else
 					{
@@ -598,8 +598,8 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 
 		// ウィンドウ情報取得
 		WindowLayoutStore layout = new WindowLayoutStore();
-		layout.hn(this);
-		layout.hp(this);
+		layout.RestoreWindowPosition(this);
+		layout.RestoreWindowSize(this);
 
 		// 分割位置の取得
 		SettingsStore settings = new SettingsStore();
@@ -607,7 +607,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		// distance of 203 is kept.
 		try
 		{
-			splitContainer.SplitterDistance = int.Parse(settings.im(this.Name, StringResolver.tm(-1511819975), splitContainer.SplitterDistance.ToString()));
+			splitContainer.SplitterDistance = int.Parse(settings.ReadValue(this.Name, StringResolver.tm(-1511819975), splitContainer.SplitterDistance.ToString()));
 		}
 		catch
 		{
@@ -641,15 +641,15 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		// ウィンドウ情報の保存
 		WindowLayoutStore layout = new WindowLayoutStore();
 		// 位置情報
-		layout.hm(this);
+		layout.SaveWindowPosition(this);
 		// サイズ情報
-		layout.ho(this);
+		layout.SaveWindowSize(this);
 
 		SettingsStore settings = new SettingsStore();
 		// 通常表示ならば
 		if (WindowState == FormWindowState.Normal)
 		{
-			settings.xe(this.Name, StringResolver.tm(-1511819975), splitContainer.SplitterDistance.ToString());
+			settings.WriteValue(this.Name, StringResolver.tm(-1511819975), splitContainer.SplitterDistance.ToString());
 		}
 		changeTracker.Detach();
 	}
@@ -836,7 +836,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		Cursor.Current = Cursors.WaitCursor;
 
 		// 検索
-		SearchResult[] results = pageLookup.jf(termTextBox.Text.Trim());
+		SearchResult[] results = pageLookup.FindByAddress(termTextBox.Text.Trim());
 
 		// 検索結果の反映処理
 		ApplySearchResults(results, true);
@@ -859,7 +859,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		Cursor.Current = Cursors.WaitCursor;
 
 		// 検索
-		SearchResult[] results = pageLookup.je(codeTextBox.Text);
+		SearchResult[] results = pageLookup.FindByZipCode(codeTextBox.Text);
 
 		// 検索結果の反映処理
 		ApplySearchResults(results, false);

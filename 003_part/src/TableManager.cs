@@ -59,14 +59,14 @@ public sealed class TableManager
 	public TableManager(DataContainer container, string connectionString, string tableName)
 	{
 		this.container = container;
-		this.connection = DbFactory.gm(container);
-		this.adapter = DbFactory.wh(container);
-		this.selectCommand = DbFactory.wi(container);
-		this.updateCommand = DbFactory.wi(container);
-		this.insertCommand = DbFactory.wi(container);
-		this.deleteCommand = DbFactory.wi(container);
-		this.schemaAdapter = DbFactory.wh(container);
-		this.queryCommand = DbFactory.wi(container);
+		this.connection = DbFactory.CreateConnection(container);
+		this.adapter = DbFactory.CreateDataAdapter(container);
+		this.selectCommand = DbFactory.CreateCommand(container);
+		this.updateCommand = DbFactory.CreateCommand(container);
+		this.insertCommand = DbFactory.CreateCommand(container);
+		this.deleteCommand = DbFactory.CreateCommand(container);
+		this.schemaAdapter = DbFactory.CreateDataAdapter(container);
+		this.queryCommand = DbFactory.CreateCommand(container);
 		this.connectionString = connectionString;
 		this.tableName = tableName;
 		this.connection.ConnectionString = this.connectionString;
@@ -502,7 +502,7 @@ public sealed class TableManager
 			TableManager.ColumnInfo column = array3[i];
 			if (column.IsKey)
 			{
-				System.Data.Common.DbParameter keyParameter = DbFactory.wj(this.container);
+				System.Data.Common.DbParameter keyParameter = DbFactory.CreateParameter(this.container);
 				keyParameter.ParameterName = StringResolver.tm(-1511822198) + column.ColumnName;
 				keyParameter.DbType = column.DbType;
 				// The original key finds the database row even when the key itself was edited.
@@ -754,7 +754,7 @@ public sealed class TableManager
 			TableManager.ColumnInfo column = array[i];
 			if (column.IsKey)
 			{
-				System.Data.Common.DbParameter keyParameter = DbFactory.wj(this.container);
+				System.Data.Common.DbParameter keyParameter = DbFactory.CreateParameter(this.container);
 				keyParameter.ParameterName = StringResolver.tm(-1511822198) + column.ColumnName;
 				keyParameter.DbType = column.DbType;
 				keyParameter.Value = dataRow[column.ColumnName];
@@ -1032,7 +1032,7 @@ public sealed class TableManager
 		for (int i = 0; i < array.Length; i++)
 		{
 			TableManager.ColumnInfo column = array[i];
-			System.Data.Common.DbParameter dbParameter = DbFactory.wj(this.container);
+			System.Data.Common.DbParameter dbParameter = DbFactory.CreateParameter(this.container);
 			if (column.IsUpdatable)
 			{
 				dbParameter.ParameterName = StringResolver.tm(-1511822107) + column.ColumnName;
@@ -1046,7 +1046,7 @@ public sealed class TableManager
 		for (int i = 0; i < array.Length; i++)
 		{
 			TableManager.ColumnInfo column = array[i];
-			System.Data.Common.DbParameter dbParameter2 = DbFactory.wj(this.container);
+			System.Data.Common.DbParameter dbParameter2 = DbFactory.CreateParameter(this.container);
 			if (column.IsKey)
 			{
 				dbParameter2.ParameterName = StringResolver.tm(-1511822098) + column.ColumnName;
@@ -1135,7 +1135,7 @@ public sealed class TableManager
 		for (int i = 0; i < array.Length; i++)
 		{
 			TableManager.ColumnInfo column = array[i];
-			System.Data.Common.DbParameter dbParameter = DbFactory.wj(this.container);
+			System.Data.Common.DbParameter dbParameter = DbFactory.CreateParameter(this.container);
 			if (column.IsKey || column.IsUpdatable)
 			{
 				dbParameter.ParameterName = StringResolver.tm(-1511822198) + column.ColumnName;
@@ -1208,7 +1208,7 @@ public sealed class TableManager
 		for (int i = 0; i < array.Length; i++)
 		{
 			TableManager.ColumnInfo column = array[i];
-			System.Data.Common.DbParameter dbParameter = DbFactory.wj(this.container);
+			System.Data.Common.DbParameter dbParameter = DbFactory.CreateParameter(this.container);
 			if (column.IsKey)
 			{
 				dbParameter.ParameterName = StringResolver.tm(-1511822198) + column.ColumnName;
