@@ -57,7 +57,7 @@ public sealed partial class AboutForm
 		{ }
 	}
 
-	private void cm()
+	private void InitializeComponent()
 	{
 		this.components = new System.ComponentModel.Container();
 		this.iconPictureBox = new System.Windows.Forms.PictureBox();

@@ -32,7 +32,7 @@ public sealed partial class AboutForm : System.Windows.Forms.Form
 	/// </summary>
 	public AboutForm(System.Reflection.Assembly assembly)
 	{
-		this.cm();
+		this.InitializeComponent();
 		this.assembly = assembly;
 	}
 
@@ -41,7 +41,7 @@ public sealed partial class AboutForm : System.Windows.Forms.Form
 	/// </summary>
 	public AboutForm()
 	{
-		this.cm();
+		this.InitializeComponent();
 		this.assembly = System.Reflection.Assembly.GetExecutingAssembly();
 	}
 

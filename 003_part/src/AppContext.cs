@@ -4,8 +4,7 @@ using System.Reflection;
 
 /// <summary>
 /// Application state shared by every form. It is AppConfig's state: each member hands on to the
-/// AppConfig member of the same role, and the short names are the same members under the names
-/// some callers use.
+/// AppConfig member of the same role.
 /// </summary>
 public static class AppContext
 {
@@ -15,9 +14,7 @@ public static class AppContext
 
     public static DataContainer Container { get { return AppConfig.ConnectionType; } set { AppConfig.ConnectionType = value; } }
     public static DataContainer Database { get { return AppConfig.ConnectionType; } }
-    public static DataContainer km { get { return AppConfig.ConnectionType; } }
     public static string ConnectionString { get { return AppConfig.ConnectionString; } set { AppConfig.ConnectionString = value; } }
-    public static string kq { get { return AppConfig.ConnectionString; } }
 
     public static string ConnectionInfo { get { return AppConfig.ConnectionInfo; } set { AppConfig.ConnectionInfo = value; } }
     public static string DatabaseName { get { return AppConfig.DatabaseName; } }
@@ -28,23 +25,17 @@ public static class AppContext
     /// The current user is the editor the settings name.
     /// </summary>
     public static AppSettings CurrentUser { get { return AppConfig.Settings; } }
-    public static AppSettings kl { get { return AppConfig.Settings; } }
 
     public static DataSet MasterData { get { return AppConfig.MasterData; } }
-    public static DataSet kv { get { return AppConfig.MasterData; } }
     public static void EnsureLoaded() { AppConfig.LoadMasterData(); }
-    public static void xi() { AppConfig.LoadMasterData(); }
     public static void ReloadData() { AppConfig.ReloadMasterData(); }
-    public static void kx() { AppConfig.ReloadMasterData(); }
-    public static string[] ToArray(string tableName, string keyName) { return AppConfig.GetFieldNames(tableName, keyName); }
-    public static string[] kx(string tableName, string keyName) { return AppConfig.GetFieldNames(tableName, keyName); }
+    public static string[] GetFieldNames(string tableName, string keyName) { return AppConfig.GetFieldNames(tableName, keyName); }
     public static string NormalizeDateTime(DateTime value) { return AppConfig.FormatDateTime(value); }
-    public static string kx(DateTime value) { return AppConfig.FormatDateTime(value); }
     public static string FormatDate(DateTime value) { return AppConfig.CreateProcessId(value); }
 
     /// <summary>
     /// The lookup file and its connection are the postal-code database's.
     /// </summary>
-    public static string kn { get { return AppConfig.YubinFileSqlite; } }
-    public static string kr { get { return AppConfig.YubinConnectionString; } }
+    public static string SqlitePostalPath { get { return AppConfig.YubinFileSqlite; } }
+    public static string PostalConnectionString { get { return AppConfig.YubinConnectionString; } }
 }

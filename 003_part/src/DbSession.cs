@@ -147,11 +147,6 @@ public sealed class DbSession
 		return this.ExecuteScalar(sql, selfOpen);
 	}
 
-	public object ut(string sql, bool selfOpen)
-	{
-		return this.ExecuteScalar(sql, selfOpen);
-	}
-
 	public string GetDatabase()
 	{
 		return this.connection.Database;

@@ -246,7 +246,7 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         sql = sql + " FROM " + tableName + " AS A";
         // Rows come back ordered by controller ID, so the list reads in ID order.
         sql = sql + " ORDER BY A.CONTROLLER_ID;";
-        string[] checkColumns = AppContext.ToArray(tableName, StringResolver.GetString(-1511818599));
+        string[] checkColumns = AppContext.GetFieldNames(tableName, StringResolver.GetString(-1511818599));
 
         navigator.Bind(AppContext.Database, AppContext.ConnectionString, tableName, checkColumns, sql);
         this.dataView = navigator.GetDataView();

@@ -53,7 +53,7 @@ public sealed class FileDialogs
 		}
 		else
 		{
-			openFileDialog.Filter = StringResolver.tm(-1511824002);
+			openFileDialog.Filter = StringResolver.Resolve(-1511824002);
 		}
 		System.Windows.Forms.DialogResult dialogResult;
 		if (owner != null)
@@ -94,7 +94,7 @@ public sealed class FileDialogs
 		}
 		else
 		{
-			openFileDialog.Filter = StringResolver.tm(-1511824002);
+			openFileDialog.Filter = StringResolver.Resolve(-1511824002);
 		}
 		openFileDialog.Multiselect = true;
 		try
@@ -115,8 +115,8 @@ public sealed class FileDialogs
 		}
 		catch (System.Exception ex)
 		{
-			string text = ex.Message + StringResolver.tm(-1511824063);
-			System.Windows.Forms.MessageBox.Show(text, StringResolver.tm(-1511822796), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);
+			string text = ex.Message + StringResolver.Resolve(-1511824063);
+			System.Windows.Forms.MessageBox.Show(text, StringResolver.Resolve(-1511822796), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);
 		}
 		openFileDialog.Dispose();
 		return result;
@@ -148,7 +148,7 @@ public sealed class FileDialogs
 		}
 		else
 		{
-			saveFileDialog.Filter = StringResolver.tm(-1511824002);
+			saveFileDialog.Filter = StringResolver.Resolve(-1511824002);
 		}
 		System.Windows.Forms.DialogResult dialogResult;
 		if (owner != null)

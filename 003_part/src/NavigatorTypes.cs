@@ -197,13 +197,6 @@ public sealed class DataEventArgs : EventArgs
     {
         return this.confirmDelete;
     }
-
-    public NavigationAction ih() { return this.GetAction(); }
-    public void ih(string[] columns) { this.SetAuditColumns(columns); }
-    public void ih(object[] values) { this.SetAuditValues(values); }
-    public void ii(string[] columns) { this.SetDefaultColumns(columns); }
-    public void ii(object[] values) { this.SetDefaultValues(values); }
-    public void ii(bool cancel) { this.SetCancel(cancel); }
 }
 
 /// <summary>
@@ -230,9 +223,6 @@ public sealed class NavigatedEventArgs : EventArgs
     {
         return this.result;
     }
-
-    public NavigationAction hf() { return this.GetAction(); }
-    public ChangeState wp() { return this.GetResult(); }
 }
 
 public delegate void DataEventHandler(object sender, DataEventArgs e);

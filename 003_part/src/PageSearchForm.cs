@@ -92,7 +92,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 	public PageSearchForm()
 	{
 		// Only builds the controls. Data binding waits for Form_Load, because it reads shared data
-		// that AppContext.xi() loads first.
+		// that AppContext.EnsureLoaded() loads first.
 		InitializeComponent();
 	}
 
@@ -102,26 +102,26 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 	private void InitializeData()
 	{
 		// データセット
-		AppContext.xi();
+		AppContext.EnsureLoaded();
 
 		string columns;
-		columns = StringResolver.tm(-1511820026);
-		columns += StringResolver.tm(-1511819778);
-		columns += StringResolver.tm(-1511820678);
-		columns += StringResolver.tm(-1511820719);
-		columns += StringResolver.tm(-1511820785);
-		columns += StringResolver.tm(-1511820635);
-		columns += StringResolver.tm(-1511820461);
-		columns += StringResolver.tm(-1511820533);
-		columns += StringResolver.tm(-1511821200);
+		columns = StringResolver.Resolve(-1511820026);
+		columns += StringResolver.Resolve(-1511819778);
+		columns += StringResolver.Resolve(-1511820678);
+		columns += StringResolver.Resolve(-1511820719);
+		columns += StringResolver.Resolve(-1511820785);
+		columns += StringResolver.Resolve(-1511820635);
+		columns += StringResolver.Resolve(-1511820461);
+		columns += StringResolver.Resolve(-1511820533);
+		columns += StringResolver.Resolve(-1511821200);
 		// バインド
 		string[] keys;
-		keys = AppContext.kx(StringResolver.tm(-1511821242), StringResolver.tm(-1511821237));
+		keys = AppContext.GetFieldNames(StringResolver.Resolve(-1511821242), StringResolver.Resolve(-1511821237));
 		// Bind must run before GetDataView, and the calculated columns below are added to the
 		// table this returns. Doing it in the other order leaves no table to extend.
-		navigator.Bind(AppContext.km,
-			  AppContext.kq,
-			  StringResolver.tm(-1511821242),
+		navigator.Bind(AppContext.Container,
+			  AppContext.ConnectionString,
+			  StringResolver.Resolve(-1511821242),
 			  keys,
 			  columns);
 
@@ -132,120 +132,120 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		// 計算列を追加
 		//--------------------------------------------------
 		System.Data.DataColumn column1 = new System.Data.DataColumn();
-		column1.ColumnName = StringResolver.tm(-1511821250);
+		column1.ColumnName = StringResolver.Resolve(-1511821250);
 		column1.DataType = typeof(string);
-		string expression1 = StringResolver.tm(-1511821267);
+		string expression1 = StringResolver.Resolve(-1511821267);
 		column1.Expression = expression1;
 		dataView.Table.Columns.Add(column1);
 
 		System.Data.DataColumn column2 = new System.Data.DataColumn();
-		column2.ColumnName = StringResolver.tm(-1511821309);
+		column2.ColumnName = StringResolver.Resolve(-1511821309);
 		column2.DataType = typeof(string);
-		string expression2 = StringResolver.tm(-1511821057);
+		string expression2 = StringResolver.Resolve(-1511821057);
 		column2.Expression = expression2;
 		dataView.Table.Columns.Add(column2);
 
 		System.Data.DataColumn column3 = new System.Data.DataColumn();
-		column3.ColumnName = StringResolver.tm(-1511821095);
+		column3.ColumnName = StringResolver.Resolve(-1511821095);
 		column3.DataType = typeof(string);
 		string expression3;
 		// This expression begins with the name given to column1, so column1 must be added to the
 		// table before column3. Otherwise assigning the expression fails on an unknown column.
-		expression3 = StringResolver.tm(-1511821250);
-		expression3 += StringResolver.tm(-1511821132);
-		expression3 += StringResolver.tm(-1511821139);
-		expression3 += StringResolver.tm(-1511821178);
-		expression3 += StringResolver.tm(-1511820931);
-		expression3 += StringResolver.tm(-1511820975);
-		expression3 += StringResolver.tm(-1511821003);
-		expression3 += StringResolver.tm(-1511821009);
-		expression3 += StringResolver.tm(-1511821055);
-		expression3 += StringResolver.tm(-1511820805);
-		expression3 += StringResolver.tm(-1511820836);
-		expression3 += StringResolver.tm(-1511820875);
-		expression3 += StringResolver.tm(-1511820888);
-		expression3 += StringResolver.tm(-1511820926);
-		expression3 += StringResolver.tm(-1511829916);
-		expression3 += StringResolver.tm(-1511829922);
-		expression3 += StringResolver.tm(-1511829961);
+		expression3 = StringResolver.Resolve(-1511821250);
+		expression3 += StringResolver.Resolve(-1511821132);
+		expression3 += StringResolver.Resolve(-1511821139);
+		expression3 += StringResolver.Resolve(-1511821178);
+		expression3 += StringResolver.Resolve(-1511820931);
+		expression3 += StringResolver.Resolve(-1511820975);
+		expression3 += StringResolver.Resolve(-1511821003);
+		expression3 += StringResolver.Resolve(-1511821009);
+		expression3 += StringResolver.Resolve(-1511821055);
+		expression3 += StringResolver.Resolve(-1511820805);
+		expression3 += StringResolver.Resolve(-1511820836);
+		expression3 += StringResolver.Resolve(-1511820875);
+		expression3 += StringResolver.Resolve(-1511820888);
+		expression3 += StringResolver.Resolve(-1511820926);
+		expression3 += StringResolver.Resolve(-1511829916);
+		expression3 += StringResolver.Resolve(-1511829922);
+		expression3 += StringResolver.Resolve(-1511829961);
 		// Assigning the expression is checked against the columns already in the table, so each
 		// column referenced must exist by now.
 		column3.Expression = expression3;
 		dataView.Table.Columns.Add(column3);
 
 		// デフォルト設定
-		dataView.Table.Columns[StringResolver.tm(-1511829973)].DefaultValue = string.Empty;
-		dataView.Table.Columns[StringResolver.tm(-1511829989)].DefaultValue = string.Empty;
-		dataView.Table.Columns[StringResolver.tm(-1511830005)].DefaultValue = string.Empty;
-		dataView.Table.Columns[StringResolver.tm(-1511829767)].DefaultValue = string.Empty;
-		dataView.Table.Columns[StringResolver.tm(-1511829804)].DefaultValue = string.Empty;
-		dataView.Table.Columns[StringResolver.tm(-1511829817)].DefaultValue = string.Empty;
-		dataView.Table.Columns[StringResolver.tm(-1511829840)].DefaultValue = string.Empty;
-		dataView.Table.Columns[StringResolver.tm(-1511829855)].DefaultValue = string.Empty;
-		dataView.Table.Columns[StringResolver.tm(-1511829870)].DefaultValue = string.Empty;
-		dataView.Table.Columns[StringResolver.tm(-1511829886)].DefaultValue = string.Empty;
-		dataView.Table.Columns[StringResolver.tm(-1511829646)].DefaultValue = string.Empty;
-		dataView.Table.Columns[StringResolver.tm(-1511820277)].DefaultValue = StringResolver.tm(-1511822409);
-		dataView.Table.Columns[StringResolver.tm(-1511820059)].DefaultValue = StringResolver.tm(-1511822409);
-		dataView.Table.Columns[StringResolver.tm(-1511820073)].DefaultValue = StringResolver.tm(-1511822409);
-		dataView.Table.Columns[StringResolver.tm(-1511829652)].DefaultValue = string.Empty;
-		dataView.Table.Columns[StringResolver.tm(-1511829668)].DefaultValue = string.Empty;
+		dataView.Table.Columns[StringResolver.Resolve(-1511829973)].DefaultValue = string.Empty;
+		dataView.Table.Columns[StringResolver.Resolve(-1511829989)].DefaultValue = string.Empty;
+		dataView.Table.Columns[StringResolver.Resolve(-1511830005)].DefaultValue = string.Empty;
+		dataView.Table.Columns[StringResolver.Resolve(-1511829767)].DefaultValue = string.Empty;
+		dataView.Table.Columns[StringResolver.Resolve(-1511829804)].DefaultValue = string.Empty;
+		dataView.Table.Columns[StringResolver.Resolve(-1511829817)].DefaultValue = string.Empty;
+		dataView.Table.Columns[StringResolver.Resolve(-1511829840)].DefaultValue = string.Empty;
+		dataView.Table.Columns[StringResolver.Resolve(-1511829855)].DefaultValue = string.Empty;
+		dataView.Table.Columns[StringResolver.Resolve(-1511829870)].DefaultValue = string.Empty;
+		dataView.Table.Columns[StringResolver.Resolve(-1511829886)].DefaultValue = string.Empty;
+		dataView.Table.Columns[StringResolver.Resolve(-1511829646)].DefaultValue = string.Empty;
+		dataView.Table.Columns[StringResolver.Resolve(-1511820277)].DefaultValue = StringResolver.Resolve(-1511822409);
+		dataView.Table.Columns[StringResolver.Resolve(-1511820059)].DefaultValue = StringResolver.Resolve(-1511822409);
+		dataView.Table.Columns[StringResolver.Resolve(-1511820073)].DefaultValue = StringResolver.Resolve(-1511822409);
+		dataView.Table.Columns[StringResolver.Resolve(-1511829652)].DefaultValue = string.Empty;
+		dataView.Table.Columns[StringResolver.Resolve(-1511829668)].DefaultValue = string.Empty;
 
 		// The base filter names column3, so it can only be set after column3 exists in the table.
-		navigator.SetBaseFilter(StringResolver.tm(-1511821095));
+		navigator.SetBaseFilter(StringResolver.Resolve(-1511821095));
 
 		// 並び順を設定
-		navigator.SetSortExpression(StringResolver.tm(-1511829688));
+		navigator.SetSortExpression(StringResolver.Resolve(-1511829688));
 
 		// 一覧にバインド
 		navigator.SetRecordList(recordListBox);
 		// DataView
 		recordListBox.DataSource = dataView;
 		// 表示メンバ
-		recordListBox.DisplayMember = StringResolver.tm(-1511829973);
+		recordListBox.DisplayMember = StringResolver.Resolve(-1511829973);
 
 		//--------------------------------------------------
 		// 個々のコントロールと DataView をバインド
 		//--------------------------------------------------
-		keyTextBox.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511821250));
+		keyTextBox.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511821250));
 
-		nameTextBox.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511829973));
-		nameKanaTextBox.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511829989));
-		codeTextBox.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511830005));
-		termTextBox.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511829767));
-		subTermTextBox.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511829804));
-		extraTextBox1.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511829817));
-		extraTextBox2.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511829840));
-		extraTextBox3.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511829855));
-		locationTextBox.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511829870));
-		mapTextBox.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511829886));
-		urlTextBox.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511829646));
+		nameTextBox.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511829973));
+		nameKanaTextBox.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511829989));
+		codeTextBox.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511830005));
+		termTextBox.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511829767));
+		subTermTextBox.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511829804));
+		extraTextBox1.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511829817));
+		extraTextBox2.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511829840));
+		extraTextBox3.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511829855));
+		locationTextBox.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511829870));
+		mapTextBox.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511829886));
+		urlTextBox.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511829646));
 
 		// updatedTextBox is ReadOnly. Its column is filled by navigator_NavigateRequested, not by
 		// the user.
-		noteTextBox.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511829652));
-		updatedTextBox.DataBindings.Add(StringResolver.tm(-1511819352), dataView, StringResolver.tm(-1511829739));
+		noteTextBox.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511829652));
+		updatedTextBox.DataBindings.Add(StringResolver.Resolve(-1511819352), dataView, StringResolver.Resolve(-1511829739));
 
 		// 各コンボボックス
-		categoryComboBox1.DataBindings.Add(StringResolver.tm(-1511819377), dataView, StringResolver.tm(-1511820277));
-		categoryComboBox2.DataBindings.Add(StringResolver.tm(-1511819377), dataView, StringResolver.tm(-1511820059));
-		categoryComboBox3.DataBindings.Add(StringResolver.tm(-1511819377), dataView, StringResolver.tm(-1511820073));
-		editorComboBox.DataBindings.Add(StringResolver.tm(-1511819377), dataView, StringResolver.tm(-1511829668));
+		categoryComboBox1.DataBindings.Add(StringResolver.Resolve(-1511819377), dataView, StringResolver.Resolve(-1511820277));
+		categoryComboBox2.DataBindings.Add(StringResolver.Resolve(-1511819377), dataView, StringResolver.Resolve(-1511820059));
+		categoryComboBox3.DataBindings.Add(StringResolver.Resolve(-1511819377), dataView, StringResolver.Resolve(-1511820073));
+		editorComboBox.DataBindings.Add(StringResolver.Resolve(-1511819377), dataView, StringResolver.Resolve(-1511829668));
 
 		// 各コンボボックスの定義
-		DataViewManager viewManager = new DataViewManager(AppContext.kv);
-		categoryComboBox1.DataSource = viewManager.CreateDataView(AppContext.kv.Tables[StringResolver.tm(-1511817336)]);
-		categoryComboBox1.ValueMember = StringResolver.tm(-1511818612);
-		categoryComboBox1.DisplayMember = StringResolver.tm(-1511818373);
-		categoryComboBox2.DataSource = viewManager.CreateDataView(AppContext.kv.Tables[StringResolver.tm(-1511818177)]);
-		categoryComboBox2.ValueMember = StringResolver.tm(-1511818612);
-		categoryComboBox2.DisplayMember = StringResolver.tm(-1511818373);
-		categoryComboBox3.DataSource = viewManager.CreateDataView(AppContext.kv.Tables[StringResolver.tm(-1511818002)]);
-		categoryComboBox3.ValueMember = StringResolver.tm(-1511818612);
-		categoryComboBox3.DisplayMember = StringResolver.tm(-1511818373);
-		editorComboBox.DataSource = viewManager.CreateDataView(AppContext.kv.Tables[StringResolver.tm(-1511818083)]);
-		editorComboBox.ValueMember = StringResolver.tm(-1511818612);
-		editorComboBox.DisplayMember = StringResolver.tm(-1511818373);
+		DataViewManager viewManager = new DataViewManager(AppContext.MasterData);
+		categoryComboBox1.DataSource = viewManager.CreateDataView(AppContext.MasterData.Tables[StringResolver.Resolve(-1511817336)]);
+		categoryComboBox1.ValueMember = StringResolver.Resolve(-1511818612);
+		categoryComboBox1.DisplayMember = StringResolver.Resolve(-1511818373);
+		categoryComboBox2.DataSource = viewManager.CreateDataView(AppContext.MasterData.Tables[StringResolver.Resolve(-1511818177)]);
+		categoryComboBox2.ValueMember = StringResolver.Resolve(-1511818612);
+		categoryComboBox2.DisplayMember = StringResolver.Resolve(-1511818373);
+		categoryComboBox3.DataSource = viewManager.CreateDataView(AppContext.MasterData.Tables[StringResolver.Resolve(-1511818002)]);
+		categoryComboBox3.ValueMember = StringResolver.Resolve(-1511818612);
+		categoryComboBox3.DisplayMember = StringResolver.Resolve(-1511818373);
+		editorComboBox.DataSource = viewManager.CreateDataView(AppContext.MasterData.Tables[StringResolver.Resolve(-1511818083)]);
+		editorComboBox.ValueMember = StringResolver.Resolve(-1511818612);
+		editorComboBox.DisplayMember = StringResolver.Resolve(-1511818373);
 	}
 
 	// --------------------------------------------------------------------------
@@ -256,7 +256,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 	private string GetNextNumber()
 	{
 		// DB アクセス
-		DbSession session = new DbSession(AppContext.km, AppContext.kq);
+		DbSession session = new DbSession(AppContext.Container, AppContext.ConnectionString);
 		// 最小番号
 		int minNumber = 1;
 		// 最大番号
@@ -265,13 +265,13 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		int nextNumber;
 		// SQL
 		string sql;
-		sql = StringResolver.tm(-1511829759);
-		sql += StringResolver.tm(-1511829532);
+		sql = StringResolver.Resolve(-1511829759);
+		sql += StringResolver.Resolve(-1511829532);
 		// The editor id is joined into the SQL text, so the lookup only covers rows of
-		// AppContext.kl.EditorId.
-		sql = sql + StringResolver.tm(-1511829545) + AppContext.kl.EditorId.ToString() + StringResolver.tm(-1511821409);
+		// AppContext.CurrentUser.EditorId.
+		sql = sql + StringResolver.Resolve(-1511829545) + AppContext.CurrentUser.EditorId.ToString() + StringResolver.Resolve(-1511821409);
 		// MAX 取得
-		object result = session.ut(sql, true);
+		object result = session.ExecuteScalar(sql, true);
 		// NULL ならば
 		if (result == System.DBNull.Value)
 		{
@@ -293,7 +293,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 			}
 		}
 
-		return nextNumber.ToString(StringResolver.tm(-1511820255));
+		return nextNumber.ToString(StringResolver.Resolve(-1511820255));
 	}
 
 	// --------------------------------------------------------------------------
@@ -315,13 +315,13 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		if (dataView.Count == 0)
 		{
 			string message;
-			message = StringResolver.tm(-1511829553);
-			MessageBox.Show(message, StringResolver.tm(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			message = StringResolver.Resolve(-1511829553);
+			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			return;
 		}
 		// 保存場所
 		string path;
-		path = FileDialogs.ShowSaveFileDialog(StringResolver.tm(-1511829610), string.Empty, string.Empty, StringResolver.tm(-1511829629));
+		path = FileDialogs.ShowSaveFileDialog(StringResolver.Resolve(-1511829610), string.Empty, string.Empty, StringResolver.Resolve(-1511829629));
 		// キャンセルならば
 		if (path == string.Empty)
 		{
@@ -340,19 +340,19 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 			string header = headers[i];
 			// Each field is cleaned before quoting. Tabs become spaces so that a value never adds
 			// an extra column to a tab-separated line.
-			header = header.Replace(StringResolver.tm(-1511830434), StringResolver.tm(-1511822246));
+			header = header.Replace(StringResolver.Resolve(-1511830434), StringResolver.Resolve(-1511822246));
 			header = header.Replace('\t', ' ');
-			header = header.Replace(StringResolver.tm(-1511830457), StringResolver.tm(-1511830449));
+			header = header.Replace(StringResolver.Resolve(-1511830457), StringResolver.Resolve(-1511830449));
 
 			// The separator goes only between fields, so a line has no leading or trailing
 			// separator.
 			if (line != string.Empty)
 			{
-				line += StringResolver.tm(-1511830480);
+				line += StringResolver.Resolve(-1511830480);
 			}
 
 			// Every field, even an empty one, is wrapped in the quote string on both sides.
-			line = line + StringResolver.tm(-1511830457) + header + StringResolver.tm(-1511830457);
+			line = line + StringResolver.Resolve(-1511830457) + header + StringResolver.Resolve(-1511830457);
 		}
 
 		writer.WriteLine(line);
@@ -366,16 +366,16 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 			{
 				// ToString on DBNull gives "", so missing values export as empty quoted fields.
 				string value = dataView[row][columns[col]].ToString();
-				value = value.Replace(StringResolver.tm(-1511830434), StringResolver.tm(-1511822246));
+				value = value.Replace(StringResolver.Resolve(-1511830434), StringResolver.Resolve(-1511822246));
 				value = value.Replace('\t', ' ');
-				value = value.Replace(StringResolver.tm(-1511830457), StringResolver.tm(-1511830449));
+				value = value.Replace(StringResolver.Resolve(-1511830457), StringResolver.Resolve(-1511830449));
 
 				if (line != string.Empty)
 				{
-					line += StringResolver.tm(-1511830480);
+					line += StringResolver.Resolve(-1511830480);
 				}
 
-				line = line + StringResolver.tm(-1511830457) + value + StringResolver.tm(-1511830457);
+				line = line + StringResolver.Resolve(-1511830457) + value + StringResolver.Resolve(-1511830457);
 			}
 
 			writer.WriteLine(line);
@@ -386,8 +386,8 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		Cursor.Current = Cursors.Default;
 		// メッセージ
 		string doneMessage;
-		doneMessage = StringResolver.tm(-1511830472);
-		MessageBox.Show(doneMessage, StringResolver.tm(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+		doneMessage = StringResolver.Resolve(-1511830472);
+		MessageBox.Show(doneMessage, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 
 	}
 
@@ -397,9 +397,9 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 	private void LoadPageLookup()
 	{
 		// ファイル存在チェック
-		if (File.Exists(AppContext.kn))
+		if (File.Exists(AppContext.SqlitePostalPath))
 		{
-			pageLookup = new PageLookup(AppContext.km, AppContext.kr);
+			pageLookup = new PageLookup(AppContext.Container, AppContext.PostalConnectionString);
 		}
 		else
 		{
@@ -484,8 +484,8 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		else
 		{
 			string message;
-			message = StringResolver.tm(-1511830501);
-			MessageBox.Show(message, StringResolver.tm(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			message = StringResolver.Resolve(-1511830501);
+			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			succeeded = false;
 		}
 
@@ -534,7 +534,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		string mode = Captions.Text2;
 		// In the first mode every tool button and lookup or link button is off. The second mode
 		// only turns off the first two tool buttons.
-		if (mode == StringResolver.tm(-1511830316))
+		if (mode == StringResolver.Resolve(-1511830316))
 		{
 			// ツールボタンの使用可否設定
 			toolStripButton1.Enabled = false;
@@ -547,7 +547,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 			mapButton.Enabled = false;
 			urlButton.Enabled = false;
 		}
-		else if (mode == StringResolver.tm(-1511821747))
+		else if (mode == StringResolver.Resolve(-1511821747))
 		{
 			// ツールボタンの使用可否設定
 			toolStripButton1.Enabled = false;
@@ -588,7 +588,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 	private void Form_Load(object sender, EventArgs e)
 	{
 		// データセット
-		AppContext.xi();
+		AppContext.EnsureLoaded();
 
 		// 初期化処理
 		InitializeData();
@@ -607,7 +607,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		// distance of 203 is kept.
 		try
 		{
-			splitContainer.SplitterDistance = int.Parse(settings.ReadValue(this.Name, StringResolver.tm(-1511819975), splitContainer.SplitterDistance.ToString()));
+			splitContainer.SplitterDistance = int.Parse(settings.ReadValue(this.Name, StringResolver.Resolve(-1511819975), splitContainer.SplitterDistance.ToString()));
 		}
 		catch
 		{
@@ -649,7 +649,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		// 通常表示ならば
 		if (WindowState == FormWindowState.Normal)
 		{
-			settings.WriteValue(this.Name, StringResolver.tm(-1511819975), splitContainer.SplitterDistance.ToString());
+			settings.WriteValue(this.Name, StringResolver.Resolve(-1511819975), splitContainer.SplitterDistance.ToString());
 		}
 		changeTracker.Detach();
 	}
@@ -679,13 +679,13 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 	{
 		// 更新者・更新日時
 		string[] updateColumns;
-		updateColumns = new string[] {StringResolver.tm(-1511829668), StringResolver.tm(-1511829739),};
-		e.ih(updateColumns);
+		updateColumns = new string[] {StringResolver.Resolve(-1511829668), StringResolver.Resolve(-1511829739),};
+		e.SetAuditColumns(updateColumns);
 		object[] updateValues;
-		updateValues = new object[] {AppContext.kl.EditorId, Convert.ToDateTime(AppContext.kx(DateTime.Now)),};
-		e.ih(updateValues);
+		updateValues = new object[] {AppContext.CurrentUser.EditorId, Convert.ToDateTime(AppContext.NormalizeDateTime(DateTime.Now)),};
+		e.SetAuditValues(updateValues);
 
-		switch (e.ih())
+		switch (e.GetAction())
 		{
 			// 新規追加
 			case NavigationAction.AddNew:
@@ -693,17 +693,17 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 				object[] insertValues;
 				// A new row gets the editor id twice, the next number from GetNextNumber, and the
 				// current time. GetNextNumber queries the database on each add.
-				insertColumns = new string[] {StringResolver.tm(-1511830336), StringResolver.tm(-1511830346), StringResolver.tm(-1511829668), StringResolver.tm(-1511829739),};
-				insertValues = new object[] {AppContext.kl.EditorId, GetNextNumber(), AppContext.kl.EditorId, Convert.ToDateTime(AppContext.kx(DateTime.Now)),};
-				e.ii(insertColumns);
-				e.ii(insertValues);
+				insertColumns = new string[] {StringResolver.Resolve(-1511830336), StringResolver.Resolve(-1511830346), StringResolver.Resolve(-1511829668), StringResolver.Resolve(-1511829739),};
+				insertValues = new object[] {AppContext.CurrentUser.EditorId, GetNextNumber(), AppContext.CurrentUser.EditorId, Convert.ToDateTime(AppContext.NormalizeDateTime(DateTime.Now)),};
+				e.SetDefaultColumns(insertColumns);
+				e.SetDefaultValues(insertValues);
 				break;
 			// 入力チェック
 			case NavigationAction.Validate:
 				// Setting the flag to true on the event args stops the save when validation fails.
 				if (!ValidateInput())
 				{
-					e.ii(true);
+					e.SetCancel(true);
 				}
 				break;
 			// 編集確定
@@ -730,15 +730,15 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		// 表示状態設定
 		UpdateControlState();
 
-		NavigationAction action = e.hf();
+		NavigationAction action = e.GetAction();
 		if (action == NavigationAction.AddNew)
 		{
 			nameTextBox.Focus();
 		}
-		// AppContext.kx() is called only when wp() is 0.
-		if (e.wp() == 0)
+		// AppContext.ReloadData() is called only when wp() is 0.
+		if (e.GetResult() == 0)
 		{
-			AppContext.kx();
+			AppContext.ReloadData();
 		}
 	}
 
@@ -775,40 +775,40 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 			case 3:
 				// These 16 columns and the 16 headers below pair up by position.
 				string[] columns;
-				columns = new string[] {StringResolver.tm(-1511821250),
-								  StringResolver.tm(-1511829973),
-								  StringResolver.tm(-1511829989),
-								  StringResolver.tm(-1511830005),
-								  StringResolver.tm(-1511829767),
-								  StringResolver.tm(-1511829804),
-								  StringResolver.tm(-1511829817),
-								  StringResolver.tm(-1511829840),
-								  StringResolver.tm(-1511829855),
-								  StringResolver.tm(-1511829870),
-								  StringResolver.tm(-1511829886),
-								  StringResolver.tm(-1511829646),
-								  StringResolver.tm(-1511830364),
-								  StringResolver.tm(-1511830379),
-								  StringResolver.tm(-1511830394),
-								  StringResolver.tm(-1511829652),};
+				columns = new string[] {StringResolver.Resolve(-1511821250),
+								  StringResolver.Resolve(-1511829973),
+								  StringResolver.Resolve(-1511829989),
+								  StringResolver.Resolve(-1511830005),
+								  StringResolver.Resolve(-1511829767),
+								  StringResolver.Resolve(-1511829804),
+								  StringResolver.Resolve(-1511829817),
+								  StringResolver.Resolve(-1511829840),
+								  StringResolver.Resolve(-1511829855),
+								  StringResolver.Resolve(-1511829870),
+								  StringResolver.Resolve(-1511829886),
+								  StringResolver.Resolve(-1511829646),
+								  StringResolver.Resolve(-1511830364),
+								  StringResolver.Resolve(-1511830379),
+								  StringResolver.Resolve(-1511830394),
+								  StringResolver.Resolve(-1511829652),};
 
 				string[] headers;
-				headers = new string[] {StringResolver.tm(-1511818382),
-								   StringResolver.tm(-1511830153),
-								   StringResolver.tm(-1511830150),
-								   StringResolver.tm(-1511830167),
-								   StringResolver.tm(-1511830184),
-								   StringResolver.tm(-1511830195),
-								   StringResolver.tm(-1511830222),
-								   StringResolver.tm(-1511830237),
-								   StringResolver.tm(-1511830244),
-								   StringResolver.tm(-1511830259),
-								   StringResolver.tm(-1511830020),
-								   StringResolver.tm(-1511830045),
-								   StringResolver.tm(-1511819950),
-								   StringResolver.tm(-1511819961),
-								   StringResolver.tm(-1511819980),
-								   StringResolver.tm(-1511830059),};
+				headers = new string[] {StringResolver.Resolve(-1511818382),
+								   StringResolver.Resolve(-1511830153),
+								   StringResolver.Resolve(-1511830150),
+								   StringResolver.Resolve(-1511830167),
+								   StringResolver.Resolve(-1511830184),
+								   StringResolver.Resolve(-1511830195),
+								   StringResolver.Resolve(-1511830222),
+								   StringResolver.Resolve(-1511830237),
+								   StringResolver.Resolve(-1511830244),
+								   StringResolver.Resolve(-1511830259),
+								   StringResolver.Resolve(-1511830020),
+								   StringResolver.Resolve(-1511830045),
+								   StringResolver.Resolve(-1511819950),
+								   StringResolver.Resolve(-1511819961),
+								   StringResolver.Resolve(-1511819980),
+								   StringResolver.Resolve(-1511830059),};
 
 				SaveToFile(columns, headers);
 				break;
@@ -827,8 +827,8 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		string message;
 		if (termTextBox.Text.Trim() == string.Empty)
 		{
-			message = StringResolver.tm(-1511830076);
-			MessageBox.Show(message, StringResolver.tm(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			message = StringResolver.Resolve(-1511830076);
+			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			return;
 		}
 
@@ -850,8 +850,8 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		string message;
 		if (codeTextBox.Text.Trim() == string.Empty)
 		{
-			message = StringResolver.tm(-1511830099);
-			MessageBox.Show(message, StringResolver.tm(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			message = StringResolver.Resolve(-1511830099);
+			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			return;
 		}
 
@@ -874,8 +874,8 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		if (location == string.Empty)
 		{
 			string message;
-			message = StringResolver.tm(-1511830926);
-			MessageBox.Show(message, StringResolver.tm(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			message = StringResolver.Resolve(-1511830926);
+			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			return;
 		}
 		// カーソルの変更
@@ -886,7 +886,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		try
 		{
 			// The fixed prefix joined to the raw field text is handed to the shell.
-			System.Diagnostics.Process.Start(StringResolver.tm(-1511830963) + location);
+			System.Diagnostics.Process.Start(StringResolver.Resolve(-1511830963) + location);
 		}
 		catch
 		{
@@ -901,8 +901,8 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		if (map == string.Empty)
 		{
 			string message;
-			message = StringResolver.tm(-1511830926);
-			MessageBox.Show(message, StringResolver.tm(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			message = StringResolver.Resolve(-1511830926);
+			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			return;
 		}
 
@@ -911,7 +911,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		System.Threading.Thread.Sleep(200);
 		try
 		{
-			System.Diagnostics.Process.Start(StringResolver.tm(-1511830963) + map);
+			System.Diagnostics.Process.Start(StringResolver.Resolve(-1511830963) + map);
 		}
 		catch
 		{
@@ -926,14 +926,14 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		if (url == string.Empty)
 		{
 			string message;
-			message = StringResolver.tm(-1511830989);
-			MessageBox.Show(message, StringResolver.tm(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			message = StringResolver.Resolve(-1511830989);
+			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			return;
 		}
 		// 指定が無いならば先頭に付加する
-		if (url.IndexOf(StringResolver.tm(-1511830800)) < 0 && url.IndexOf(StringResolver.tm(-1511830809)) < 0)
+		if (url.IndexOf(StringResolver.Resolve(-1511830800)) < 0 && url.IndexOf(StringResolver.Resolve(-1511830809)) < 0)
 		{
-			url = StringResolver.tm(-1511830809) + url;
+			url = StringResolver.Resolve(-1511830809) + url;
 		}
 
 		// カーソルの変更
@@ -1032,7 +1032,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		this.recordListBox.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
 		this.recordListBox.ItemHeight = 12;
 		this.recordListBox.Location = new System.Drawing.Point(15, 15);
-		this.recordListBox.Name = StringResolver.tm(-1511819085);
+		this.recordListBox.Name = StringResolver.Resolve(-1511819085);
 		this.recordListBox.ScrollAlwaysVisible = true;
 		this.recordListBox.Size = new System.Drawing.Size(173, 436);
 		this.recordListBox.TabIndex = 0;
@@ -1044,7 +1044,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		this.splitContainer.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.splitContainer.IsSplitterFixed = true;
 		this.splitContainer.Location = new System.Drawing.Point(0, 25);
-		this.splitContainer.Name = StringResolver.tm(-1511819067);
+		this.splitContainer.Name = StringResolver.Resolve(-1511819067);
 		//
 		// splitContainer.Panel1
 		//
@@ -1103,88 +1103,88 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		//
 		this.urlLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.urlLabel.Location = new System.Drawing.Point(15, 265);
-		this.urlLabel.Name = StringResolver.tm(-1511830827);
+		this.urlLabel.Name = StringResolver.Resolve(-1511830827);
 		this.urlLabel.Size = new System.Drawing.Size(90, 19);
 		this.urlLabel.TabIndex = 25;
-		this.urlLabel.Text = StringResolver.tm(-1511830045);
+		this.urlLabel.Text = StringResolver.Resolve(-1511830045);
 		this.urlLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// mapLabel
 		//
 		this.mapLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.mapLabel.Location = new System.Drawing.Point(15, 240);
-		this.mapLabel.Name = StringResolver.tm(-1511830844);
+		this.mapLabel.Name = StringResolver.Resolve(-1511830844);
 		this.mapLabel.Size = new System.Drawing.Size(90, 19);
 		this.mapLabel.TabIndex = 22;
-		this.mapLabel.Text = StringResolver.tm(-1511830020);
+		this.mapLabel.Text = StringResolver.Resolve(-1511830020);
 		this.mapLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// locationLabel
 		//
 		this.locationLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.locationLabel.Location = new System.Drawing.Point(15, 215);
-		this.locationLabel.Name = StringResolver.tm(-1511830859);
+		this.locationLabel.Name = StringResolver.Resolve(-1511830859);
 		this.locationLabel.Size = new System.Drawing.Size(90, 19);
 		this.locationLabel.TabIndex = 19;
-		this.locationLabel.Text = StringResolver.tm(-1511830259);
+		this.locationLabel.Text = StringResolver.Resolve(-1511830259);
 		this.locationLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// nameKanaLabel
 		//
 		this.nameKanaLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.nameKanaLabel.Location = new System.Drawing.Point(265, 40);
-		this.nameKanaLabel.Name = StringResolver.tm(-1511830874);
+		this.nameKanaLabel.Name = StringResolver.Resolve(-1511830874);
 		this.nameKanaLabel.Size = new System.Drawing.Size(65, 19);
 		this.nameKanaLabel.TabIndex = 4;
-		this.nameKanaLabel.Text = StringResolver.tm(-1511830150);
+		this.nameKanaLabel.Text = StringResolver.Resolve(-1511830150);
 		this.nameKanaLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// termLabel
 		//
 		this.termLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.termLabel.Location = new System.Drawing.Point(16, 90);
-		this.termLabel.Name = StringResolver.tm(-1511830889);
+		this.termLabel.Name = StringResolver.Resolve(-1511830889);
 		this.termLabel.Size = new System.Drawing.Size(90, 44);
 		this.termLabel.TabIndex = 9;
-		this.termLabel.Text = StringResolver.tm(-1511830910);
+		this.termLabel.Text = StringResolver.Resolve(-1511830910);
 		this.termLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// codeLabel
 		//
 		this.codeLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.codeLabel.Location = new System.Drawing.Point(16, 65);
-		this.codeLabel.Name = StringResolver.tm(-1511830667);
+		this.codeLabel.Name = StringResolver.Resolve(-1511830667);
 		this.codeLabel.Size = new System.Drawing.Size(90, 19);
 		this.codeLabel.TabIndex = 6;
-		this.codeLabel.Text = StringResolver.tm(-1511830167);
+		this.codeLabel.Text = StringResolver.Resolve(-1511830167);
 		this.codeLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// termLookupButton
 		//
 		this.termLookupButton.FlatStyle = System.Windows.Forms.FlatStyle.System;
 		this.termLookupButton.Location = new System.Drawing.Point(263, 64);
-		this.termLookupButton.Name = StringResolver.tm(-1511830684);
+		this.termLookupButton.Name = StringResolver.Resolve(-1511830684);
 		this.termLookupButton.Size = new System.Drawing.Size(60, 21);
 		this.termLookupButton.TabIndex = 8;
 		this.termLookupButton.TabStop = false;
-		this.termLookupButton.Text = StringResolver.tm(-1511830703);
-		this.toolTip.SetToolTip(this.termLookupButton, StringResolver.tm(-1511830716));
+		this.termLookupButton.Text = StringResolver.Resolve(-1511830703);
+		this.toolTip.SetToolTip(this.termLookupButton, StringResolver.Resolve(-1511830716));
 		this.termLookupButton.Click += new System.EventHandler(this.termLookupButton_Click);
 		//
 		// keyLabel
 		//
 		this.keyLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.keyLabel.Location = new System.Drawing.Point(15, 15);
-		this.keyLabel.Name = StringResolver.tm(-1511818768);
+		this.keyLabel.Name = StringResolver.Resolve(-1511818768);
 		this.keyLabel.Size = new System.Drawing.Size(90, 19);
 		this.keyLabel.TabIndex = 0;
-		this.keyLabel.Text = StringResolver.tm(-1511818382);
+		this.keyLabel.Text = StringResolver.Resolve(-1511818382);
 		this.keyLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// codeTextBox
 		//
 		this.codeTextBox.Location = new System.Drawing.Point(109, 65);
-		this.codeTextBox.Name = StringResolver.tm(-1511830745);
+		this.codeTextBox.Name = StringResolver.Resolve(-1511830745);
 		this.codeTextBox.Size = new System.Drawing.Size(150, 19);
 		this.codeTextBox.TabIndex = 7;
 		//
@@ -1192,17 +1192,17 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		//
 		this.categoryLabel2.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.categoryLabel2.Location = new System.Drawing.Point(15, 316);
-		this.categoryLabel2.Name = StringResolver.tm(-1511830761);
+		this.categoryLabel2.Name = StringResolver.Resolve(-1511830761);
 		this.categoryLabel2.Size = new System.Drawing.Size(90, 18);
 		this.categoryLabel2.TabIndex = 30;
-		this.categoryLabel2.Text = StringResolver.tm(-1511830784);
+		this.categoryLabel2.Text = StringResolver.Resolve(-1511830784);
 		this.categoryLabel2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// categoryComboBox1
 		//
 		this.categoryComboBox1.Location = new System.Drawing.Point(109, 290);
 		this.categoryComboBox1.MaxDropDownItems = 20;
-		this.categoryComboBox1.Name = StringResolver.tm(-1511830537);
+		this.categoryComboBox1.Name = StringResolver.Resolve(-1511830537);
 		this.categoryComboBox1.Size = new System.Drawing.Size(150, 20);
 		this.categoryComboBox1.TabIndex = 29;
 		this.categoryComboBox1.Leave += new System.EventHandler(this.comboBox_Leave);
@@ -1211,26 +1211,26 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		//
 		this.categoryLabel3.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.categoryLabel3.Location = new System.Drawing.Point(15, 341);
-		this.categoryLabel3.Name = StringResolver.tm(-1511830560);
+		this.categoryLabel3.Name = StringResolver.Resolve(-1511830560);
 		this.categoryLabel3.Size = new System.Drawing.Size(90, 19);
 		this.categoryLabel3.TabIndex = 32;
-		this.categoryLabel3.Text = StringResolver.tm(-1511830575);
+		this.categoryLabel3.Text = StringResolver.Resolve(-1511830575);
 		this.categoryLabel3.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// noteLabel
 		//
 		this.noteLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.noteLabel.Location = new System.Drawing.Point(15, 365);
-		this.noteLabel.Name = StringResolver.tm(-1511830592);
+		this.noteLabel.Name = StringResolver.Resolve(-1511830592);
 		this.noteLabel.Size = new System.Drawing.Size(90, 60);
 		this.noteLabel.TabIndex = 34;
-		this.noteLabel.Text = StringResolver.tm(-1511830059);
+		this.noteLabel.Text = StringResolver.Resolve(-1511830059);
 		this.noteLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// nameTextBox
 		//
 		this.nameTextBox.Location = new System.Drawing.Point(109, 40);
-		this.nameTextBox.Name = StringResolver.tm(-1511830607);
+		this.nameTextBox.Name = StringResolver.Resolve(-1511830607);
 		this.nameTextBox.Size = new System.Drawing.Size(150, 19);
 		this.nameTextBox.TabIndex = 3;
 		this.nameTextBox.Tag = string.Empty;
@@ -1239,7 +1239,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		//
 		this.noteTextBox.Location = new System.Drawing.Point(109, 365);
 		this.noteTextBox.Multiline = true;
-		this.noteTextBox.Name = StringResolver.tm(-1511830623);
+		this.noteTextBox.Name = StringResolver.Resolve(-1511830623);
 		this.noteTextBox.ScrollBars = System.Windows.Forms.ScrollBars.Vertical;
 		this.noteTextBox.Size = new System.Drawing.Size(375, 60);
 		this.noteTextBox.TabIndex = 35;
@@ -1248,16 +1248,16 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		//
 		this.updatedLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.updatedLabel.Location = new System.Drawing.Point(265, 432);
-		this.updatedLabel.Name = StringResolver.tm(-1511819112);
+		this.updatedLabel.Name = StringResolver.Resolve(-1511819112);
 		this.updatedLabel.Size = new System.Drawing.Size(90, 19);
 		this.updatedLabel.TabIndex = 38;
-		this.updatedLabel.Text = StringResolver.tm(-1511818891);
+		this.updatedLabel.Text = StringResolver.Resolve(-1511818891);
 		this.updatedLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// nameKanaTextBox
 		//
 		this.nameKanaTextBox.Location = new System.Drawing.Point(333, 40);
-		this.nameKanaTextBox.Name = StringResolver.tm(-1511830639);
+		this.nameKanaTextBox.Name = StringResolver.Resolve(-1511830639);
 		this.nameKanaTextBox.Size = new System.Drawing.Size(150, 19);
 		this.nameKanaTextBox.TabIndex = 5;
 		this.nameKanaTextBox.Tag = string.Empty;
@@ -1266,7 +1266,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		//
 		this.keyTextBox.BackColor = System.Drawing.SystemColors.Window;
 		this.keyTextBox.Location = new System.Drawing.Point(109, 15);
-		this.keyTextBox.Name = StringResolver.tm(-1511818937);
+		this.keyTextBox.Name = StringResolver.Resolve(-1511818937);
 		this.keyTextBox.ReadOnly = true;
 		this.keyTextBox.Size = new System.Drawing.Size(150, 19);
 		this.keyTextBox.TabIndex = 1;
@@ -1277,10 +1277,10 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		//
 		this.nameLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.nameLabel.Location = new System.Drawing.Point(15, 40);
-		this.nameLabel.Name = StringResolver.tm(-1511830655);
+		this.nameLabel.Name = StringResolver.Resolve(-1511830655);
 		this.nameLabel.Size = new System.Drawing.Size(90, 19);
 		this.nameLabel.TabIndex = 2;
-		this.nameLabel.Text = StringResolver.tm(-1511830153);
+		this.nameLabel.Text = StringResolver.Resolve(-1511830153);
 		this.nameLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// updatedTextBox
@@ -1288,7 +1288,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		this.updatedTextBox.BackColor = System.Drawing.SystemColors.Window;
 		this.updatedTextBox.ForeColor = System.Drawing.SystemColors.WindowText;
 		this.updatedTextBox.Location = new System.Drawing.Point(358, 432);
-		this.updatedTextBox.Name = StringResolver.tm(-1511818908);
+		this.updatedTextBox.Name = StringResolver.Resolve(-1511818908);
 		this.updatedTextBox.ReadOnly = true;
 		this.updatedTextBox.Size = new System.Drawing.Size(125, 19);
 		this.updatedTextBox.TabIndex = 39;
@@ -1300,7 +1300,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		this.editorComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.Simple;
 		this.editorComboBox.ForeColor = System.Drawing.SystemColors.WindowText;
 		this.editorComboBox.Location = new System.Drawing.Point(109, 431);
-		this.editorComboBox.Name = StringResolver.tm(-1511817742);
+		this.editorComboBox.Name = StringResolver.Resolve(-1511817742);
 		this.editorComboBox.Size = new System.Drawing.Size(150, 20);
 		this.editorComboBox.TabIndex = 37;
 		this.editorComboBox.TabStop = false;
@@ -1309,16 +1309,16 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		//
 		this.editorLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.editorLabel.Location = new System.Drawing.Point(15, 432);
-		this.editorLabel.Name = StringResolver.tm(-1511819090);
+		this.editorLabel.Name = StringResolver.Resolve(-1511819090);
 		this.editorLabel.Size = new System.Drawing.Size(90, 19);
 		this.editorLabel.TabIndex = 36;
-		this.editorLabel.Text = StringResolver.tm(-1511817846);
+		this.editorLabel.Text = StringResolver.Resolve(-1511817846);
 		this.editorLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// termTextBox
 		//
 		this.termTextBox.Location = new System.Drawing.Point(109, 90);
-		this.termTextBox.Name = StringResolver.tm(-1511831438);
+		this.termTextBox.Name = StringResolver.Resolve(-1511831438);
 		this.termTextBox.Size = new System.Drawing.Size(310, 19);
 		this.termTextBox.TabIndex = 10;
 		//
@@ -1326,7 +1326,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		//
 		this.categoryComboBox2.Location = new System.Drawing.Point(109, 315);
 		this.categoryComboBox2.MaxDropDownItems = 20;
-		this.categoryComboBox2.Name = StringResolver.tm(-1511831443);
+		this.categoryComboBox2.Name = StringResolver.Resolve(-1511831443);
 		this.categoryComboBox2.Size = new System.Drawing.Size(150, 20);
 		this.categoryComboBox2.TabIndex = 31;
 		this.categoryComboBox2.Leave += new System.EventHandler(this.comboBox_Leave);
@@ -1335,7 +1335,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		//
 		this.categoryComboBox3.Location = new System.Drawing.Point(109, 340);
 		this.categoryComboBox3.MaxDropDownItems = 20;
-		this.categoryComboBox3.Name = StringResolver.tm(-1511831458);
+		this.categoryComboBox3.Name = StringResolver.Resolve(-1511831458);
 		this.categoryComboBox3.Size = new System.Drawing.Size(150, 20);
 		this.categoryComboBox3.TabIndex = 33;
 		this.categoryComboBox3.Leave += new System.EventHandler(this.comboBox_Leave);
@@ -1343,42 +1343,42 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		// extraTextBox1
 		//
 		this.extraTextBox1.Location = new System.Drawing.Point(109, 140);
-		this.extraTextBox1.Name = StringResolver.tm(-1511831473);
+		this.extraTextBox1.Name = StringResolver.Resolve(-1511831473);
 		this.extraTextBox1.Size = new System.Drawing.Size(150, 19);
 		this.extraTextBox1.TabIndex = 14;
 		//
 		// extraTextBox2
 		//
 		this.extraTextBox2.Location = new System.Drawing.Point(109, 165);
-		this.extraTextBox2.Name = StringResolver.tm(-1511831516);
+		this.extraTextBox2.Name = StringResolver.Resolve(-1511831516);
 		this.extraTextBox2.Size = new System.Drawing.Size(150, 19);
 		this.extraTextBox2.TabIndex = 16;
 		//
 		// extraTextBox3
 		//
 		this.extraTextBox3.Location = new System.Drawing.Point(109, 190);
-		this.extraTextBox3.Name = StringResolver.tm(-1511831535);
+		this.extraTextBox3.Name = StringResolver.Resolve(-1511831535);
 		this.extraTextBox3.Size = new System.Drawing.Size(150, 19);
 		this.extraTextBox3.TabIndex = 18;
 		//
 		// locationTextBox
 		//
 		this.locationTextBox.Location = new System.Drawing.Point(109, 215);
-		this.locationTextBox.Name = StringResolver.tm(-1511831538);
+		this.locationTextBox.Name = StringResolver.Resolve(-1511831538);
 		this.locationTextBox.Size = new System.Drawing.Size(310, 19);
 		this.locationTextBox.TabIndex = 20;
 		//
 		// mapTextBox
 		//
 		this.mapTextBox.Location = new System.Drawing.Point(109, 240);
-		this.mapTextBox.Name = StringResolver.tm(-1511831298);
+		this.mapTextBox.Name = StringResolver.Resolve(-1511831298);
 		this.mapTextBox.Size = new System.Drawing.Size(310, 19);
 		this.mapTextBox.TabIndex = 23;
 		//
 		// urlTextBox
 		//
 		this.urlTextBox.Location = new System.Drawing.Point(109, 265);
-		this.urlTextBox.Name = StringResolver.tm(-1511831314);
+		this.urlTextBox.Name = StringResolver.Resolve(-1511831314);
 		this.urlTextBox.Size = new System.Drawing.Size(310, 19);
 		this.urlTextBox.TabIndex = 26;
 		//
@@ -1386,94 +1386,94 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		//
 		this.codeLookupButton.FlatStyle = System.Windows.Forms.FlatStyle.System;
 		this.codeLookupButton.Location = new System.Drawing.Point(423, 89);
-		this.codeLookupButton.Name = StringResolver.tm(-1511831332);
+		this.codeLookupButton.Name = StringResolver.Resolve(-1511831332);
 		this.codeLookupButton.Size = new System.Drawing.Size(60, 44);
 		this.codeLookupButton.TabIndex = 12;
 		this.codeLookupButton.TabStop = false;
-		this.codeLookupButton.Text = StringResolver.tm(-1511830703);
-		this.toolTip.SetToolTip(this.codeLookupButton, StringResolver.tm(-1511831349));
+		this.codeLookupButton.Text = StringResolver.Resolve(-1511830703);
+		this.toolTip.SetToolTip(this.codeLookupButton, StringResolver.Resolve(-1511831349));
 		this.codeLookupButton.Click += new System.EventHandler(this.codeLookupButton_Click);
 		//
 		// locationButton
 		//
 		this.locationButton.FlatStyle = System.Windows.Forms.FlatStyle.System;
 		this.locationButton.Location = new System.Drawing.Point(423, 213);
-		this.locationButton.Name = StringResolver.tm(-1511831402);
+		this.locationButton.Name = StringResolver.Resolve(-1511831402);
 		this.locationButton.Size = new System.Drawing.Size(60, 21);
 		this.locationButton.TabIndex = 21;
 		this.locationButton.TabStop = false;
-		this.locationButton.Text = StringResolver.tm(-1511831424);
-		this.toolTip.SetToolTip(this.locationButton, StringResolver.tm(-1511831177));
+		this.locationButton.Text = StringResolver.Resolve(-1511831424);
+		this.toolTip.SetToolTip(this.locationButton, StringResolver.Resolve(-1511831177));
 		this.locationButton.Click += new System.EventHandler(this.locationButton_Click);
 		//
 		// mapButton
 		//
 		this.mapButton.FlatStyle = System.Windows.Forms.FlatStyle.System;
 		this.mapButton.Location = new System.Drawing.Point(423, 238);
-		this.mapButton.Name = StringResolver.tm(-1511831188);
+		this.mapButton.Name = StringResolver.Resolve(-1511831188);
 		this.mapButton.Size = new System.Drawing.Size(60, 21);
 		this.mapButton.TabIndex = 24;
 		this.mapButton.TabStop = false;
-		this.mapButton.Text = StringResolver.tm(-1511831424);
-		this.toolTip.SetToolTip(this.mapButton, StringResolver.tm(-1511831177));
+		this.mapButton.Text = StringResolver.Resolve(-1511831424);
+		this.toolTip.SetToolTip(this.mapButton, StringResolver.Resolve(-1511831177));
 		this.mapButton.Click += new System.EventHandler(this.mapButton_Click);
 		//
 		// urlButton
 		//
 		this.urlButton.FlatStyle = System.Windows.Forms.FlatStyle.System;
 		this.urlButton.Location = new System.Drawing.Point(423, 263);
-		this.urlButton.Name = StringResolver.tm(-1511831202);
+		this.urlButton.Name = StringResolver.Resolve(-1511831202);
 		this.urlButton.Size = new System.Drawing.Size(60, 21);
 		this.urlButton.TabIndex = 27;
 		this.urlButton.TabStop = false;
-		this.urlButton.Text = StringResolver.tm(-1511831218);
-		this.toolTip.SetToolTip(this.urlButton, StringResolver.tm(-1511831235));
+		this.urlButton.Text = StringResolver.Resolve(-1511831218);
+		this.toolTip.SetToolTip(this.urlButton, StringResolver.Resolve(-1511831235));
 		this.urlButton.Click += new System.EventHandler(this.urlButton_Click);
 		//
 		// extraLabel1
 		//
 		this.extraLabel1.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.extraLabel1.Location = new System.Drawing.Point(15, 140);
-		this.extraLabel1.Name = StringResolver.tm(-1511831254);
+		this.extraLabel1.Name = StringResolver.Resolve(-1511831254);
 		this.extraLabel1.Size = new System.Drawing.Size(90, 19);
 		this.extraLabel1.TabIndex = 13;
-		this.extraLabel1.Text = StringResolver.tm(-1511831296);
+		this.extraLabel1.Text = StringResolver.Resolve(-1511831296);
 		this.extraLabel1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// categoryLabel1
 		//
 		this.categoryLabel1.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.categoryLabel1.Location = new System.Drawing.Point(15, 291);
-		this.categoryLabel1.Name = StringResolver.tm(-1511831053);
+		this.categoryLabel1.Name = StringResolver.Resolve(-1511831053);
 		this.categoryLabel1.Size = new System.Drawing.Size(90, 18);
 		this.categoryLabel1.TabIndex = 28;
-		this.categoryLabel1.Text = StringResolver.tm(-1511831060);
+		this.categoryLabel1.Text = StringResolver.Resolve(-1511831060);
 		this.categoryLabel1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// extraLabel2
 		//
 		this.extraLabel2.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.extraLabel2.Location = new System.Drawing.Point(15, 165);
-		this.extraLabel2.Name = StringResolver.tm(-1511831085);
+		this.extraLabel2.Name = StringResolver.Resolve(-1511831085);
 		this.extraLabel2.Size = new System.Drawing.Size(90, 19);
 		this.extraLabel2.TabIndex = 15;
-		this.extraLabel2.Text = StringResolver.tm(-1511831095);
+		this.extraLabel2.Text = StringResolver.Resolve(-1511831095);
 		this.extraLabel2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// extraLabel3
 		//
 		this.extraLabel3.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.extraLabel3.Location = new System.Drawing.Point(15, 190);
-		this.extraLabel3.Name = StringResolver.tm(-1511831132);
+		this.extraLabel3.Name = StringResolver.Resolve(-1511831132);
 		this.extraLabel3.Size = new System.Drawing.Size(90, 19);
 		this.extraLabel3.TabIndex = 17;
-		this.extraLabel3.Text = StringResolver.tm(-1511831150);
+		this.extraLabel3.Text = StringResolver.Resolve(-1511831150);
 		this.extraLabel3.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
 		//
 		// subTermTextBox
 		//
 		this.subTermTextBox.Location = new System.Drawing.Point(109, 115);
-		this.subTermTextBox.Name = StringResolver.tm(-1511831155);
+		this.subTermTextBox.Name = StringResolver.Resolve(-1511831155);
 		this.subTermTextBox.Size = new System.Drawing.Size(310, 19);
 		this.subTermTextBox.TabIndex = 11;
 		//
@@ -1487,26 +1487,26 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 															  this.toolStripSplitButton1,
 															  this.toolStripButton2});
 		this.toolStrip.Location = new System.Drawing.Point(487, 0);
-		this.toolStrip.Name = StringResolver.tm(-1511823315);
+		this.toolStrip.Name = StringResolver.Resolve(-1511823315);
 		this.toolStrip.RenderMode = System.Windows.Forms.ToolStripRenderMode.System;
 		this.toolStrip.Size = new System.Drawing.Size(87, 25);
 		this.toolStrip.TabIndex = 1;
-		this.toolStrip.Text = StringResolver.tm(-1511823315);
+		this.toolStrip.Text = StringResolver.Resolve(-1511823315);
 		this.toolStrip.ItemClicked += new System.Windows.Forms.ToolStripItemClickedEventHandler(this.toolStrip_ItemClicked);
 		//
 		// toolStripSeparator1
 		//
-		this.toolStripSeparator1.Name = StringResolver.tm(-1511823768);
+		this.toolStripSeparator1.Name = StringResolver.Resolve(-1511823768);
 		this.toolStripSeparator1.Size = new System.Drawing.Size(6, 25);
 		//
 		// toolStripButton1
 		//
 		this.toolStripButton1.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-		this.toolStripButton1.Image = ((System.Drawing.Image)(resources.GetObject(StringResolver.tm(-1511831944))));
+		this.toolStripButton1.Image = ((System.Drawing.Image)(resources.GetObject(StringResolver.Resolve(-1511831944))));
 		this.toolStripButton1.ImageTransparentColor = System.Drawing.Color.Magenta;
-		this.toolStripButton1.Name = StringResolver.tm(-1511831974);
+		this.toolStripButton1.Name = StringResolver.Resolve(-1511831974);
 		this.toolStripButton1.Size = new System.Drawing.Size(23, 22);
-		this.toolStripButton1.ToolTipText = StringResolver.tm(-1511832002);
+		this.toolStripButton1.ToolTipText = StringResolver.Resolve(-1511832002);
 		//
 		// toolStripSplitButton1
 		//
@@ -1516,58 +1516,58 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 																	  this.menuItem2,
 																	  this.menuItem3,
 																	  this.menuItem4});
-		this.toolStripSplitButton1.Image = ((System.Drawing.Image)(resources.GetObject(StringResolver.tm(-1511832017))));
+		this.toolStripSplitButton1.Image = ((System.Drawing.Image)(resources.GetObject(StringResolver.Resolve(-1511832017))));
 		this.toolStripSplitButton1.ImageTransparentColor = System.Drawing.Color.Magenta;
-		this.toolStripSplitButton1.Name = StringResolver.tm(-1511831817);
+		this.toolStripSplitButton1.Name = StringResolver.Resolve(-1511831817);
 		this.toolStripSplitButton1.Size = new System.Drawing.Size(32, 22);
-		this.toolStripSplitButton1.ToolTipText = StringResolver.tm(-1511831855);
+		this.toolStripSplitButton1.ToolTipText = StringResolver.Resolve(-1511831855);
 		this.toolStripSplitButton1.DropDownItemClicked += new System.Windows.Forms.ToolStripItemClickedEventHandler(this.toolStripSplitButton1_DropDownItemClicked);
 		//
 		// menuItem1
 		//
 		this.menuItem1.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text;
-		this.menuItem1.Name = StringResolver.tm(-1511831870);
+		this.menuItem1.Name = StringResolver.Resolve(-1511831870);
 		this.menuItem1.Size = new System.Drawing.Size(455, 22);
-		this.menuItem1.Text = StringResolver.tm(-1511831874);
+		this.menuItem1.Text = StringResolver.Resolve(-1511831874);
 		//
 		// menuItem2
 		//
 		this.menuItem2.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text;
-		this.menuItem2.Name = StringResolver.tm(-1511831917);
+		this.menuItem2.Name = StringResolver.Resolve(-1511831917);
 		this.menuItem2.Size = new System.Drawing.Size(455, 22);
-		this.menuItem2.Text = StringResolver.tm(-1511831921);
+		this.menuItem2.Text = StringResolver.Resolve(-1511831921);
 		//
 		// menuItem3
 		//
 		this.menuItem3.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text;
-		this.menuItem3.Name = StringResolver.tm(-1511831710);
+		this.menuItem3.Name = StringResolver.Resolve(-1511831710);
 		this.menuItem3.Size = new System.Drawing.Size(455, 22);
-		this.menuItem3.Text = StringResolver.tm(-1511831714);
+		this.menuItem3.Text = StringResolver.Resolve(-1511831714);
 		//
 		// menuItem4
 		//
 		this.menuItem4.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text;
-		this.menuItem4.Name = StringResolver.tm(-1511831759);
+		this.menuItem4.Name = StringResolver.Resolve(-1511831759);
 		this.menuItem4.Size = new System.Drawing.Size(455, 22);
-		this.menuItem4.Text = StringResolver.tm(-1511831763);
+		this.menuItem4.Text = StringResolver.Resolve(-1511831763);
 		//
 		// toolStripButton2
 		//
 		this.toolStripButton2.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image;
-		this.toolStripButton2.Image = ((System.Drawing.Image)(resources.GetObject(StringResolver.tm(-1511831808))));
+		this.toolStripButton2.Image = ((System.Drawing.Image)(resources.GetObject(StringResolver.Resolve(-1511831808))));
 		this.toolStripButton2.ImageTransparentColor = System.Drawing.Color.Magenta;
-		this.toolStripButton2.Name = StringResolver.tm(-1511831577);
+		this.toolStripButton2.Name = StringResolver.Resolve(-1511831577);
 		this.toolStripButton2.Size = new System.Drawing.Size(23, 22);
-		this.toolStripButton2.ToolTipText = StringResolver.tm(-1511831592);
+		this.toolStripButton2.ToolTipText = StringResolver.Resolve(-1511831592);
 		//
 		// navigator
 		//
 		this.navigator.SetPosition(-1);
 		this.navigator.Location = new System.Drawing.Point(0, 0);
-		this.navigator.Name = StringResolver.tm(-1511818795);
+		this.navigator.Name = StringResolver.Resolve(-1511818795);
 		this.navigator.SetRecordList(null);
-		this.navigator.SetCountText(StringResolver.tm(-1511822409));
-		this.navigator.SetPositionText(StringResolver.tm(-1511822409));
+		this.navigator.SetCountText(StringResolver.Resolve(-1511822409));
+		this.navigator.SetPositionText(StringResolver.Resolve(-1511822409));
 		this.navigator.SetBaseFilter(string.Empty);
 		this.navigator.SetFilterText(string.Empty);
 		this.navigator.Size = new System.Drawing.Size(704, 25);
@@ -1585,13 +1585,13 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		this.Controls.Add(this.navigator);
 		this.Controls.Add(this.splitContainer);
 		this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle;
-		this.Icon = ((System.Drawing.Icon)(resources.GetObject(StringResolver.tm(-1511818815))));
+		this.Icon = ((System.Drawing.Icon)(resources.GetObject(StringResolver.Resolve(-1511818815))));
 		this.KeyPreview = true;
 		this.MaximizeBox = false;
-		this.Name = StringResolver.tm(-1511831607);
+		this.Name = StringResolver.Resolve(-1511831607);
 		this.ShowInTaskbar = false;
 		this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
-		this.Text = StringResolver.tm(-1511831621);
+		this.Text = StringResolver.Resolve(-1511831621);
 		this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.Form_FormClosing);
 		this.Load += new System.EventHandler(this.Form_Load);
 		this.Resize += new System.EventHandler(this.Form_Resize);

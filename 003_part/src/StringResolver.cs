@@ -4,11 +4,6 @@
 /// </summary>
 public static class StringResolver
 {
-    public static string tm(int key)
-    {
-        return StringTable.Get(key);
-    }
-
     public static string Resolve(int key)
     {
         return StringTable.Get(key);

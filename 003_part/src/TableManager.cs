@@ -400,7 +400,7 @@ public sealed class TableManager
 		RowStatus result;
 		if (keyValues.Length != this.keyColumns.Length)
 		{
-			string error = StringResolver.tm(-1511821362);
+			string error = StringResolver.Resolve(-1511821362);
 			throw new System.Exception(error);
 		}
 		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
@@ -446,7 +446,7 @@ public sealed class TableManager
 	{
 		if (keyValues.Length != this.keyColumns.Length)
 		{
-			string error = StringResolver.tm(-1511821362);
+			string error = StringResolver.Resolve(-1511821362);
 			throw new System.Exception(error);
 		}
 		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
@@ -503,7 +503,7 @@ public sealed class TableManager
 			if (column.IsKey)
 			{
 				System.Data.Common.DbParameter keyParameter = DbFactory.CreateParameter(this.container);
-				keyParameter.ParameterName = StringResolver.tm(-1511822198) + column.ColumnName;
+				keyParameter.ParameterName = StringResolver.Resolve(-1511822198) + column.ColumnName;
 				keyParameter.DbType = column.DbType;
 				// The original key finds the database row even when the key itself was edited.
 				keyParameter.Value = dataRow[column.ColumnName, System.Data.DataRowVersion.Original];
@@ -514,17 +514,17 @@ public sealed class TableManager
 				// appear in the text.
 				if (this.container == DataContainer.DataConnectOleDb || this.container == DataContainer.DataConnectOdbc)
 				{
-					placeholder = StringResolver.tm(-1511822121);
+					placeholder = StringResolver.Resolve(-1511822121);
 				}
 				if (text != string.Empty)
 				{
-					text += StringResolver.tm(-1511822217);
+					text += StringResolver.Resolve(-1511822217);
 				}
-				text = text + column.ColumnName + StringResolver.tm(-1511822213) + placeholder;
+				text = text + column.ColumnName + StringResolver.Resolve(-1511822213) + placeholder;
 			}
 		}
-		string text4 = StringResolver.tm(-1511822227) + this.tableName + StringResolver.tm(-1511822246);
-		text4 = text4 + StringResolver.tm(-1511822270) + text;
+		string text4 = StringResolver.Resolve(-1511822227) + this.tableName + StringResolver.Resolve(-1511822246);
+		text4 = text4 + StringResolver.Resolve(-1511822270) + text;
 		this.queryCommand.CommandText = text4;
 		System.Data.Common.DbDataReader dbDataReader;
 		bool hasRow;
@@ -594,7 +594,7 @@ public sealed class TableManager
 	{
 		if (columnNames.Length != values.Length)
 		{
-			string error = StringResolver.tm(-1511821362);
+			string error = StringResolver.Resolve(-1511821362);
 			throw new System.Exception(error);
 		}
 		bool result;
@@ -636,7 +636,7 @@ public sealed class TableManager
 	{
 		if (keyValues.Length != this.keyColumns.Length)
 		{
-			string error = StringResolver.tm(-1511821362);
+			string error = StringResolver.Resolve(-1511821362);
 			throw new System.Exception(error);
 		}
 		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
@@ -685,7 +685,7 @@ public sealed class TableManager
 	{
 		if (keyValues.Length != this.keyColumns.Length)
 		{
-			string error = StringResolver.tm(-1511821362);
+			string error = StringResolver.Resolve(-1511821362);
 			throw new System.Exception(error);
 		}
 		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
@@ -736,7 +736,7 @@ public sealed class TableManager
 		ConflictChoice result;
 		if (keyValues.Length != this.keyColumns.Length)
 		{
-			string error = StringResolver.tm(-1511821362);
+			string error = StringResolver.Resolve(-1511821362);
 			throw new System.Exception(error);
 		}
 		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
@@ -755,24 +755,24 @@ public sealed class TableManager
 			if (column.IsKey)
 			{
 				System.Data.Common.DbParameter keyParameter = DbFactory.CreateParameter(this.container);
-				keyParameter.ParameterName = StringResolver.tm(-1511822198) + column.ColumnName;
+				keyParameter.ParameterName = StringResolver.Resolve(-1511822198) + column.ColumnName;
 				keyParameter.DbType = column.DbType;
 				keyParameter.Value = dataRow[column.ColumnName];
 				this.queryCommand.Parameters.Add(keyParameter);
 				string placeholder = keyParameter.ParameterName;
 				if (this.container == DataContainer.DataConnectOleDb || this.container == DataContainer.DataConnectOdbc)
 				{
-					placeholder = StringResolver.tm(-1511822121);
+					placeholder = StringResolver.Resolve(-1511822121);
 				}
 				if (text2 != string.Empty)
 				{
-					text2 += StringResolver.tm(-1511822217);
+					text2 += StringResolver.Resolve(-1511822217);
 				}
-				text2 = text2 + column.ColumnName + StringResolver.tm(-1511822213) + placeholder;
+				text2 = text2 + column.ColumnName + StringResolver.Resolve(-1511822213) + placeholder;
 			}
 		}
-		text = text + StringResolver.tm(-1511822227) + this.tableName + StringResolver.tm(-1511822246);
-		text = text + StringResolver.tm(-1511822270) + text2;
+		text = text + StringResolver.Resolve(-1511822227) + this.tableName + StringResolver.Resolve(-1511822246);
+		text = text + StringResolver.Resolve(-1511822270) + text2;
 		this.queryCommand.CommandText = text;
 		ConflictChoice result2;
 		try
@@ -857,7 +857,7 @@ public sealed class TableManager
 	{
 		if (keyValues.Length != this.keyColumns.Length)
 		{
-			string error = StringResolver.tm(-1511821362);
+			string error = StringResolver.Resolve(-1511821362);
 			throw new System.Exception(error);
 		}
 		int result = -1;
@@ -886,7 +886,7 @@ public sealed class TableManager
 	/// </summary>
 	private void ReadSchema()
 	{
-		string text = StringResolver.tm(-1511822227) + this.tableName;
+		string text = StringResolver.Resolve(-1511822227) + this.tableName;
 		this.queryCommand.Parameters.Clear();
 		this.queryCommand.CommandText = text;
 		this.schemaAdapter.SelectCommand = this.queryCommand;
@@ -913,18 +913,18 @@ public sealed class TableManager
 		this.columns = new TableManager.ColumnInfo[fieldCount];
 		for (int i = 0; i < fieldCount; i++)
 		{
-			this.columns[i].ColumnName = schemaTable.Rows[i][StringResolver.tm(-1511822281)].ToString();
+			this.columns[i].ColumnName = schemaTable.Rows[i][StringResolver.Resolve(-1511822281)].ToString();
 			this.columns[i].Ordinal = i;
 			try
 			{
-				this.columns[i].Size = int.Parse(schemaTable.Rows[i][StringResolver.tm(-1511822304)].ToString());
+				this.columns[i].Size = int.Parse(schemaTable.Rows[i][StringResolver.Resolve(-1511822304)].ToString());
 			}
 			catch
 			{
 			}
 			try
 			{
-				this.columns[i].ClrType = System.Type.GetType(schemaTable.Rows[i][StringResolver.tm(-1511822319)].ToString(), true, true);
+				this.columns[i].ClrType = System.Type.GetType(schemaTable.Rows[i][StringResolver.Resolve(-1511822319)].ToString(), true, true);
 			}
 			catch
 			{
@@ -952,7 +952,7 @@ public sealed class TableManager
 				bool flag;
 				try
 				{
-					flag = bool.Parse(schemaTable.Rows[i][StringResolver.tm(-1511822336)].ToString());
+					flag = bool.Parse(schemaTable.Rows[i][StringResolver.Resolve(-1511822336)].ToString());
 				}
 				catch
 				{
@@ -965,7 +965,7 @@ public sealed class TableManager
 			try
 			{
 				// A key flag that cannot be parsed leaves IsKey false.
-				this.columns[i].IsKey = bool.Parse(schemaTable.Rows[i][StringResolver.tm(-1511822095)].ToString());
+				this.columns[i].IsKey = bool.Parse(schemaTable.Rows[i][StringResolver.Resolve(-1511822095)].ToString());
 			}
 			catch
 			{
@@ -1035,7 +1035,7 @@ public sealed class TableManager
 			System.Data.Common.DbParameter dbParameter = DbFactory.CreateParameter(this.container);
 			if (column.IsUpdatable)
 			{
-				dbParameter.ParameterName = StringResolver.tm(-1511822107) + column.ColumnName;
+				dbParameter.ParameterName = StringResolver.Resolve(-1511822107) + column.ColumnName;
 				dbParameter.SourceColumn = column.ColumnName;
 				dbParameter.DbType = column.DbType;
 				dbParameter.Size = column.Size;
@@ -1049,7 +1049,7 @@ public sealed class TableManager
 			System.Data.Common.DbParameter dbParameter2 = DbFactory.CreateParameter(this.container);
 			if (column.IsKey)
 			{
-				dbParameter2.ParameterName = StringResolver.tm(-1511822098) + column.ColumnName;
+				dbParameter2.ParameterName = StringResolver.Resolve(-1511822098) + column.ColumnName;
 				dbParameter2.SourceColumn = column.ColumnName;
 				dbParameter2.DbType = column.DbType;
 				dbParameter2.Size = column.Size;
@@ -1070,55 +1070,55 @@ public sealed class TableManager
 			case DataContainer.DataConnectSqLite:
 			case DataContainer.DataConnectSqlServer:
 			case DataContainer.DataConnectOracleDb:
-				text3 = StringResolver.tm(-1511822107) + column.ColumnName;
-				text4 = StringResolver.tm(-1511822098) + column.ColumnName;
+				text3 = StringResolver.Resolve(-1511822107) + column.ColumnName;
+				text4 = StringResolver.Resolve(-1511822098) + column.ColumnName;
 				break;
 			case DataContainer.DataConnectOleDb:
 			case DataContainer.DataConnectOdbc:
-				text3 = StringResolver.tm(-1511822121);
-				text4 = StringResolver.tm(-1511822121);
+				text3 = StringResolver.Resolve(-1511822121);
+				text4 = StringResolver.Resolve(-1511822121);
 				break;
 			}
 			if (column.IsUpdatable)
 			{
 				if (text != string.Empty)
 				{
-					text += StringResolver.tm(-1511822113);
+					text += StringResolver.Resolve(-1511822113);
 				}
 				text = string.Concat(new string[]
 				{
 					text,
-					StringResolver.tm(-1511822144),
+					StringResolver.Resolve(-1511822144),
 					column.ColumnName,
-					StringResolver.tm(-1511822136),
+					StringResolver.Resolve(-1511822136),
 					text3,
-					StringResolver.tm(-1511822246)
+					StringResolver.Resolve(-1511822246)
 				});
 			}
 			if (column.IsKey)
 			{
 				if (text2 != string.Empty)
 				{
-					text2 += StringResolver.tm(-1511822157);
+					text2 += StringResolver.Resolve(-1511822157);
 				}
 				text2 = string.Concat(new string[]
 				{
 					text2,
-					StringResolver.tm(-1511822170),
+					StringResolver.Resolve(-1511822170),
 					column.ColumnName,
-					StringResolver.tm(-1511822136),
+					StringResolver.Resolve(-1511822136),
 					text4,
-					StringResolver.tm(-1511822161)
+					StringResolver.Resolve(-1511822161)
 				});
 			}
 		}
 		string text5 = string.Concat(new string[]
 		{
-			StringResolver.tm(-1511822192),
+			StringResolver.Resolve(-1511822192),
 			this.tableName,
-			StringResolver.tm(-1511822202),
+			StringResolver.Resolve(-1511822202),
 			text,
-			StringResolver.tm(-1511822270),
+			StringResolver.Resolve(-1511822270),
 			text2
 		});
 		this.updateCommand.CommandText = text5;
@@ -1138,7 +1138,7 @@ public sealed class TableManager
 			System.Data.Common.DbParameter dbParameter = DbFactory.CreateParameter(this.container);
 			if (column.IsKey || column.IsUpdatable)
 			{
-				dbParameter.ParameterName = StringResolver.tm(-1511822198) + column.ColumnName;
+				dbParameter.ParameterName = StringResolver.Resolve(-1511822198) + column.ColumnName;
 				dbParameter.SourceColumn = column.ColumnName;
 				dbParameter.DbType = column.DbType;
 				dbParameter.Size = column.Size;
@@ -1157,42 +1157,42 @@ public sealed class TableManager
 			case DataContainer.DataConnectSqLite:
 			case DataContainer.DataConnectSqlServer:
 			case DataContainer.DataConnectOracleDb:
-				text3 = StringResolver.tm(-1511822198) + column.ColumnName;
+				text3 = StringResolver.Resolve(-1511822198) + column.ColumnName;
 				break;
 			case DataContainer.DataConnectOleDb:
 			case DataContainer.DataConnectOdbc:
-				text3 = StringResolver.tm(-1511822121);
+				text3 = StringResolver.Resolve(-1511822121);
 				break;
 			}
 			if (column.IsKey || column.IsUpdatable)
 			{
 				if (text != string.Empty)
 				{
-					text += StringResolver.tm(-1511822113);
+					text += StringResolver.Resolve(-1511822113);
 				}
 				text = string.Concat(new string[]
 				{
 					text,
-					StringResolver.tm(-1511822144),
+					StringResolver.Resolve(-1511822144),
 					column.ColumnName,
-					StringResolver.tm(-1511821966)
+					StringResolver.Resolve(-1511821966)
 				});
 				if (text2 != string.Empty)
 				{
-					text2 += StringResolver.tm(-1511822113);
+					text2 += StringResolver.Resolve(-1511822113);
 				}
-				text2 = text2 + text3 + StringResolver.tm(-1511822246);
+				text2 = text2 + text3 + StringResolver.Resolve(-1511822246);
 			}
 		}
 		string text4 = string.Concat(new string[]
 		{
-			StringResolver.tm(-1511821957),
+			StringResolver.Resolve(-1511821957),
 			this.tableName,
-			StringResolver.tm(-1511821994),
+			StringResolver.Resolve(-1511821994),
 			text,
-			StringResolver.tm(-1511821985),
+			StringResolver.Resolve(-1511821985),
 			text2,
-			StringResolver.tm(-1511822008)
+			StringResolver.Resolve(-1511822008)
 		});
 		this.insertCommand.CommandText = text4;
 	}
@@ -1211,7 +1211,7 @@ public sealed class TableManager
 			System.Data.Common.DbParameter dbParameter = DbFactory.CreateParameter(this.container);
 			if (column.IsKey)
 			{
-				dbParameter.ParameterName = StringResolver.tm(-1511822198) + column.ColumnName;
+				dbParameter.ParameterName = StringResolver.Resolve(-1511822198) + column.ColumnName;
 				dbParameter.SourceColumn = column.ColumnName;
 				dbParameter.DbType = column.DbType;
 				dbParameter.Size = column.Size;
@@ -1230,31 +1230,31 @@ public sealed class TableManager
 			case DataContainer.DataConnectSqLite:
 			case DataContainer.DataConnectSqlServer:
 			case DataContainer.DataConnectOracleDb:
-				text2 = StringResolver.tm(-1511822198) + column.ColumnName;
+				text2 = StringResolver.Resolve(-1511822198) + column.ColumnName;
 				break;
 			case DataContainer.DataConnectOleDb:
 			case DataContainer.DataConnectOdbc:
-				text2 = StringResolver.tm(-1511822121);
+				text2 = StringResolver.Resolve(-1511822121);
 				break;
 			}
 			if (column.IsKey)
 			{
 				if (text != string.Empty)
 				{
-					text += StringResolver.tm(-1511822157);
+					text += StringResolver.Resolve(-1511822157);
 				}
 				text = string.Concat(new string[]
 				{
 					text,
-					StringResolver.tm(-1511822170),
+					StringResolver.Resolve(-1511822170),
 					column.ColumnName,
-					StringResolver.tm(-1511822136),
+					StringResolver.Resolve(-1511822136),
 					text2,
-					StringResolver.tm(-1511822161)
+					StringResolver.Resolve(-1511822161)
 				});
 			}
 		}
-		string text3 = StringResolver.tm(-1511822032) + this.tableName + StringResolver.tm(-1511822045) + text;
+		string text3 = StringResolver.Resolve(-1511822032) + this.tableName + StringResolver.Resolve(-1511822045) + text;
 		this.deleteCommand.CommandText = text3;
 	}
 }
