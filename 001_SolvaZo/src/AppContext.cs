@@ -9,17 +9,13 @@ using System.Reflection;
 public static class AppContext
 {
     public static AppSettings Settings { get { return AppConfig.Settings; } set { AppConfig.Settings = value; } }
-    public static AppSettings tv { get { return AppConfig.Settings; } }
     public static AppSettings CurrentUser { get { return AppConfig.Settings; } }
     public static XmlStorage SettingsStore { get { return AppConfig.SettingsStream; } }
 
     public static string ConnectionString { get { return AppConfig.ConnectionString; } set { AppConfig.ConnectionString = value; } }
-    public static string ua { get { return AppConfig.ConnectionString; } }
     public static string DatabasePath { get { return AppConfig.ConnectionString; } }
     public static Connection Provider { get { return AppConfig.ConnectionType; } set { AppConfig.ConnectionType = value; } }
-    public static Connection tw { get { return AppConfig.ConnectionType; } }
     public static Connection DatabaseType { get { return AppConfig.ConnectionType; } }
-    public static Connection ConnectionStringEx { get { return AppConfig.ConnectionType; } }
 
     public static string PostalConnectionString { get { return AppConfig.YubinConnectionString; } set { AppConfig.YubinConnectionString = value; } }
     public static string YubinConnectionString { get { return AppConfig.YubinConnectionString; } }

@@ -118,7 +118,7 @@ public sealed class FilteredListForm : Form
 
     private bool LoadData()
     {
-        database = new DatabaseHelper(AppContext.tw, AppContext.ua);
+        database = new DatabaseHelper(AppContext.Provider, AppContext.ConnectionString);
         string sql = StringResources.DecodeString(938647133) +
                      StringResources.DecodeString(938646949) +
                      StringResources.DecodeString(938646817) +
@@ -361,7 +361,7 @@ public sealed class FilteredListForm : Form
         this.Text = StringResources.DecodeString(938655802);
 
         // Restores the hand mode saved at closing.
-        previewControl.SetHandMode(AppContext.tv.HandCursorEnabled);
+        previewControl.SetHandMode(AppContext.Settings.HandCursorEnabled);
 
         FormLayoutStore layout = new FormLayoutStore();
 
@@ -383,7 +383,7 @@ public sealed class FilteredListForm : Form
     void FilteredListForm_FormClosing(object sender, FormClosingEventArgs e)
     {
         // Saved so the next form Load restores the same hand mode.
-        AppContext.tv.HandCursorEnabled = previewControl.GetHandMode();
+        AppContext.Settings.HandCursorEnabled = previewControl.GetHandMode();
         FormLayoutStore layout = new FormLayoutStore();
         layout.SaveWindowPosition(this);
         layout.SaveWindowSize(this);

@@ -763,7 +763,7 @@ public sealed class MainForm : Form
 		strSort += "[privivan_t_rec_company].lngCompanyId";
 
 		string[] strFields = AppContext.GetFieldNames("privivan_t_rec_company", "lngCompanyId");
-		privivan.InitQuery(AppContext.ConnectionString, AppContext.ConnectionStringEx, "privivan_t_rec_company", strFields, strSort);
+		privivan.InitQuery(AppContext.ConnectionString, AppContext.Provider, "privivan_t_rec_company", strFields, strSort);
 		dvData = privivan.GetDataView();
 
 		DataColumn colPid = new DataColumn();
@@ -876,7 +876,7 @@ public sealed class MainForm : Form
 
 	string GetNewKey()
 	{
-		DatabaseHelper objUf = new DatabaseHelper(AppContext.ConnectionStringEx, AppContext.ConnectionString);
+		DatabaseHelper objUf = new DatabaseHelper(AppContext.Provider, AppContext.ConnectionString);
 		int intMinKey = 1;
 		int intKey;
 		int intNewkey;

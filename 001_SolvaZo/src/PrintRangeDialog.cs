@@ -168,107 +168,107 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 		switch (iStatus)
 		{
 			case 0:
-				sRet = StringResources.aft(938653617);
+				sRet = StringResources.DecodeString(938653617);
 				break;
 
 			case PRINTER_STATUS_PAUSED:
-				sRet = StringResources.aft(938653574);
+				sRet = StringResources.DecodeString(938653574);
 				break;
 
 			case PRINTER_STATUS_ERROR:
-				sRet = StringResources.aft(938653669);
+				sRet = StringResources.DecodeString(938653669);
 				break;
 
 			case PRINTER_STATUS_PENDING_DELETION:
-				sRet = StringResources.aft(938653661);
+				sRet = StringResources.DecodeString(938653661);
 				break;
 
 			case PRINTER_STATUS_PAPER_JAM:
-				sRet = StringResources.aft(938653497);
+				sRet = StringResources.DecodeString(938653497);
 				break;
 
 			case PRINTER_STATUS_PAPER_OUT:
-				sRet = StringResources.aft(938653463);
+				sRet = StringResources.DecodeString(938653463);
 				break;
 
 			case PRINTER_STATUS_MANUAL_FEED:
-				sRet = StringResources.aft(938653552);
+				sRet = StringResources.DecodeString(938653552);
 				break;
 
 			case PRINTER_STATUS_PAPER_PROBLEM:
-				sRet = StringResources.aft(938653351);
+				sRet = StringResources.DecodeString(938653351);
 				break;
 
 			case PRINTER_STATUS_OFFLINE:
-				sRet = StringResources.aft(938653340);
+				sRet = StringResources.DecodeString(938653340);
 				break;
 
 			case PRINTER_STATUS_IO_ACTIVE:
-				sRet = StringResources.aft(938653410);
+				sRet = StringResources.DecodeString(938653410);
 				break;
 
 			case PRINTER_STATUS_BUSY:
-				sRet = StringResources.aft(938653224);
+				sRet = StringResources.DecodeString(938653224);
 				break;
 
 			case PRINTER_STATUS_PRINTING:
-				sRet = StringResources.aft(938653197);
+				sRet = StringResources.DecodeString(938653197);
 				break;
 
 			case PRINTER_STATUS_OUTPUT_BIN_FULL:
-				sRet = StringResources.aft(938653202);
+				sRet = StringResources.DecodeString(938653202);
 				break;
 
 			case PRINTER_STATUS_NOT_AVAILABLE:
-				sRet = StringResources.aft(938653258);
+				sRet = StringResources.DecodeString(938653258);
 				break;
 
 			case PRINTER_STATUS_WAITING:
-				sRet = StringResources.aft(938653109);
+				sRet = StringResources.DecodeString(938653109);
 				break;
 
 			case PRINTER_STATUS_PROCESSING:
-				sRet = StringResources.aft(938653083);
+				sRet = StringResources.DecodeString(938653083);
 				break;
 
 			case PRINTER_STATUS_INITIALIZING:
-				sRet = StringResources.aft(938653134);
+				sRet = StringResources.DecodeString(938653134);
 				break;
 
 			case PRINTER_STATUS_WARMING_UP:
-				sRet = StringResources.aft(938652971);
+				sRet = StringResources.DecodeString(938652971);
 				break;
 
 			case PRINTER_STATUS_TONER_LOW:
-				sRet = StringResources.aft(938652938);
+				sRet = StringResources.DecodeString(938652938);
 				break;
 
 			case PRINTER_STATUS_NO_TONER:
-				sRet = StringResources.aft(938653031);
+				sRet = StringResources.DecodeString(938653031);
 				break;
 
 			case PRINTER_STATUS_PAGE_PUNT:
-				sRet = StringResources.aft(938652992);
+				sRet = StringResources.DecodeString(938652992);
 				break;
 
 			case PRINTER_STATUS_USER_INTERVENTION:
-				sRet = StringResources.aft(938652851);
+				sRet = StringResources.DecodeString(938652851);
 				break;
 
 			case PRINTER_STATUS_OUT_OF_MEMORY:
-				sRet = StringResources.aft(938652872);
+				sRet = StringResources.DecodeString(938652872);
 				break;
 
 			case PRINTER_STATUS_DOOR_OPEN:
-				sRet = StringResources.aft(938652707);
+				sRet = StringResources.DecodeString(938652707);
 				break;
 
 			case PRINTER_STATUS_SERVER_UNKNOWN:
-				sRet = StringResources.aft(938652675);
+				sRet = StringResources.DecodeString(938652675);
 				break;
 
 			case PRINTER_STATUS_POWER_SAVE:
-				sRet = StringResources.aft(938652798);
+				sRet = StringResources.DecodeString(938652798);
 				break;
 		}
 
@@ -303,7 +303,7 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 		printerSet = ps;
 		mMaxPageNumber = nMax;
 		mParaPageNumber = nEnd;
-		TextSelectFromPage.Text = StringResources.aft(938648703);
+		TextSelectFromPage.Text = StringResources.DecodeString(938648703);
 		TextSelectToPage.Text = nMax.ToString();
 	}
 
@@ -385,7 +385,7 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 		this.TextSelectToPage.Name = "TextSelectToPage";
 		this.TextSelectToPage.Size = new System.Drawing.Size(40, 19);
 		this.TextSelectToPage.TabIndex = 6;
-		this.TextSelectToPage.Text = StringResources.aft(938648703);
+		this.TextSelectToPage.Text = StringResources.DecodeString(938648703);
 		this.TextSelectToPage.TextChanged += new System.EventHandler(this.TextSelectToPage_TextChanged);
 		this.Label4.Location = new System.Drawing.Point(165, 52);
 		this.Label4.Name = "Label4";
@@ -399,7 +399,7 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 		this.TextSelectFromPage.Name = "TextSelectFromPage";
 		this.TextSelectFromPage.Size = new System.Drawing.Size(40, 19);
 		this.TextSelectFromPage.TabIndex = 3;
-		this.TextSelectFromPage.Text = StringResources.aft(938648703);
+		this.TextSelectFromPage.Text = StringResources.DecodeString(938648703);
 		this.TextSelectFromPage.TextChanged += new System.EventHandler(this.TextSelectFromPage_TextChanged);
 		this.RadioButtonSelectAll.Checked = true;
 		this.RadioButtonSelectAll.FlatStyle = System.Windows.Forms.FlatStyle.System;
@@ -681,7 +681,7 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 			// The stored value is the combo box index saved on the last accepted close, with the
 			// default printer's index as fallback. A non-numeric or out-of-range value throws, and
 			// the catch leaves the box unselected.
-			this.ComboBoxPrinterName.SelectedIndex = int.Parse(this._udService.ReadValue(Application.ProductName, StringResources.aft(938652753), nDefaultPrinterIndex.ToString()));
+			this.ComboBoxPrinterName.SelectedIndex = int.Parse(this._udService.ReadValue(Application.ProductName, StringResources.DecodeString(938652753), nDefaultPrinterIndex.ToString()));
 		}
 		catch
 		{
@@ -739,8 +739,8 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 
 		if (bPrintPage)
 		{
-			string alo = StringResources.aft(938654625);
-			MessageBox.Show(alo, StringResources.aft(938649030), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+			string alo = StringResources.DecodeString(938654625);
+			MessageBox.Show(alo, StringResources.DecodeString(938649030), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 			// Setting Cancel keeps the dialog open so the user can correct the entries.
 			e.Cancel = true;
 			return;
@@ -766,7 +766,7 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 		}
 
 		// The index is saved only after validation passes.
-		this._udService.WriteValue(Application.ProductName, StringResources.aft(938652753), this.ComboBoxPrinterName.SelectedIndex.ToString());
+		this._udService.WriteValue(Application.ProductName, StringResources.DecodeString(938652753), this.ComboBoxPrinterName.SelectedIndex.ToString());
 	}
 
 	private void ComboBoxPrinterName_SelectedIndexChanged(object sender, System.EventArgs e)
@@ -822,7 +822,7 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 	{
 		if (RadioButtonSelectAll.Checked)
 		{
-			this.TextSelectFromPage.Text = StringResources.aft(938648703);
+			this.TextSelectFromPage.Text = StringResources.DecodeString(938648703);
 			this.TextSelectToPage.Text = this.mMaxPageNumber.ToString();
 		}
 	}

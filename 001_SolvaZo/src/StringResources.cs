@@ -1,7 +1,7 @@
 /// <summary>
 /// Stand-in for the program's hidden string table. It decodes nothing: every key comes back as its
 /// own text (StringTable.Get), so a caller that needs the real string gets the key instead.
-/// DecodeString, GetString and aft are the same function under the names the windows use.
+/// DecodeString and GetString are the same function under the names the windows use.
 /// </summary>
 public static class StringResources
 {
@@ -11,11 +11,6 @@ public static class StringResources
     }
 
     public static string GetString(int key)
-    {
-        return DecodeString(key);
-    }
-
-    public static string aft(int key)
     {
         return DecodeString(key);
     }

@@ -745,7 +745,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 	private void comboBox_Leave(object sender, EventArgs e)
 	{
 		// comboEdited is set on every leave, even when the value did not change.
-		ComboBoxHelper.hk((ComboBox)sender);
+		ComboBoxHelper.AutoSelect((ComboBox)sender);
 		// コンボボックス編集後
 		comboEdited = true;
 	}

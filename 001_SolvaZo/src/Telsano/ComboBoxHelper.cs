@@ -20,6 +20,4 @@ public static class ComboBoxHelper
     }
 
     public static void AutoSelect(ComboBox comboBox) { AdjustSelection(comboBox); }
-
-    public static void hk(ComboBox comboBox) { AutoSelect(comboBox); }
 }
