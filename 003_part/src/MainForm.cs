@@ -1503,12 +1503,12 @@ public sealed class MainForm : Form
         message +=  UiText.AboutOperatingSystem;
         message += UiText.NewLine;
         message +=  Captions.Text4;
-        AboutForm dmb=new AboutForm();
-        dmb.SetTitle(Captions.Text1);
-        dmb.SetViewMode(ViewMode.About);
-        dmb.SetMessage(message);      
-        dmb.SetLink(UiText.HomepageUrl);
-            dmb.ShowDialog(this);
+        AboutForm aboutForm=new AboutForm();
+        aboutForm.SetTitle(Captions.Text1);
+        aboutForm.SetViewMode(ViewMode.About);
+        aboutForm.SetMessage(message);      
+        aboutForm.SetLink(UiText.HomepageUrl);
+            aboutForm.ShowDialog(this);
         #endregion
         #endregion
     }
