@@ -522,8 +522,7 @@ public sealed class MainForm : Form
         AppContext.PendingMessage = string.Empty;
         if (!IsValidDatabase(database))
         {
-            string mm3 = UiText.DatabaseNotRecognized;
-            MessageBox.Show(mm3, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            MessageBox.Show(UiText.DatabaseNotRecognized, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             return false;
         }
 
@@ -534,13 +533,11 @@ public sealed class MainForm : Form
         appAccessDao.EnableForeignKeys();
         System.Data.DataTable users = new DataTable();
 
-        string usersTable = UiText.UsersTable;
-        appAccessDao.FillDataTable(users, usersTable, false);
+        appAccessDao.FillDataTable(users, UiText.UsersTable, false);
         
         System.Data.DataTable defaults = new DataTable();
 
-        usersTable = UiText.DefaultsTable;
-        appAccessDao.FillDataTable(defaults, usersTable, false);
+        appAccessDao.FillDataTable(defaults, UiText.DefaultsTable, false);
         // Reads row 0 without checking the count. This relies on IsValidDatabase having already
         // required at least one row in the same table of the same file.
         string defaultAdmin = defaults.Rows[0][UiText.LoginColumn].ToString();
@@ -586,7 +583,6 @@ public sealed class MainForm : Form
 
         string library;
         string connectionString = String.Empty;
-        string database;
         DialogResult res;
         VerifierBase dbAdmin = null;
         int i, j;
@@ -622,8 +618,7 @@ public sealed class MainForm : Form
             switch (AppContext.Settings.DatabaseType)
             {
                 case AwDatabaseType.SqlServer:
-                    database = UiText.CreateDatabaseWarning;
-                    res = MessageBox.Show(database, UiText.MessageCaption, MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk);
+                    res = MessageBox.Show(UiText.CreateDatabaseWarning, UiText.MessageCaption, MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk);
                     if (res == DialogResult.No)
                     {
                         return false;
@@ -780,14 +775,12 @@ public sealed class MainForm : Form
         Cursor.Current = Cursors.Default;
         if (0 < service.GetErrorCount())
         {
-            string message = UiText.OperationFailed;
-            MessageBox.Show(message, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            MessageBox.Show(UiText.OperationFailed, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             return false;
         }
         else
         {
-            string msgT = UiText.OperationSucceeded;
-            MessageBox.Show(msgT, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            MessageBox.Show(UiText.OperationSucceeded, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             return true;
         }
     }
@@ -835,14 +828,12 @@ public sealed class MainForm : Form
         Cursor.Current = Cursors.Default;
         if (0 < service.GetErrorCount())
         {
-            string message = UiText.OperationFailed;
-            MessageBox.Show(message, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            MessageBox.Show(UiText.OperationFailed, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             return false;
         }
         else
         {
-            string msgT = UiText.ConnectionChecked;
-            MessageBox.Show(msgT, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            MessageBox.Show(UiText.ConnectionChecked, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             return true;
         }
     }
@@ -884,14 +875,12 @@ public sealed class MainForm : Form
 
             if (service.GetErrorCount() == 0)
             {
-                string mesT = UiText.OperationSucceeded;
-                MessageBox.Show(mesT, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBox.Show(UiText.OperationSucceeded, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 return true;
             }
             else
             {
-                string message = UiText.OperationFailed;
-                MessageBox.Show(message, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBox.Show(UiText.OperationFailed, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 return false;
             }
         }
@@ -1133,9 +1122,7 @@ public sealed class MainForm : Form
             }
             if (database != String.Empty)
             {
-                string data;
-                data = connectionStatus + UiText.StatusSeparator + database + UiText.UserSeparator + AppContext.UserName;
-                connectionStatus = data;
+                connectionStatus = connectionStatus + UiText.StatusSeparator + database + UiText.UserSeparator + AppContext.UserName;
             }
         }
         #endregion
@@ -1175,8 +1162,7 @@ public sealed class MainForm : Form
             catch
             {
                 form.Close();
-                String dbMode = UiText.OperationFailed;
-                MessageBox.Show(dbMode, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBox.Show(UiText.OperationFailed, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             }
         }
         Cursor.Current = Cursors.Default;
@@ -1270,14 +1256,12 @@ public sealed class MainForm : Form
             {
                 if (AppContext.Container == DataContainer.Jet)
                 {
-                    String dbMode000 = UiText.Only64Bit;
-                    MessageBox.Show(dbMode000, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                    MessageBox.Show(UiText.Only64Bit, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                     Close();
                 }
                 else
                 {
-                    String dbModeA = UiText.OperationFailed;
-                    MessageBox.Show(dbModeA, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                    MessageBox.Show(UiText.OperationFailed, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 }
             }
         UpdateMenus();
@@ -1309,14 +1293,12 @@ public sealed class MainForm : Form
         {
             if (AppContext.Container == DataContainer.Jet)
             {
-                String dbMode001 = UiText.Only64Bit;
-                MessageBox.Show(dbMode001, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBox.Show(UiText.Only64Bit, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 Close();
             }
             else
             {
-                String dbModeB = UiText.OperationFailed;
-                MessageBox.Show(dbModeB, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                MessageBox.Show(UiText.OperationFailed, UiText.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             }
         }
     }
@@ -1462,8 +1444,7 @@ public sealed class MainForm : Form
         }
         else
         {
-            String helpFile = UiText.HelpFileMissing;
-            MessageBox.Show(helpFile, UiText.MessageCaption, MessageBoxButtons.OK,
+            MessageBox.Show(UiText.HelpFileMissing, UiText.MessageCaption, MessageBoxButtons.OK,
                             MessageBoxIcon.Asterisk);
         }
             #endregion
