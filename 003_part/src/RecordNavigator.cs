@@ -33,7 +33,7 @@ public sealed partial class RecordNavigator : UserControl
     /// Remembered so that ControlForm_Load can apply it again once the control is placed on the
     /// form.
     /// </summary>
-    private DockStyle PreBorderStyle = DockStyle.Top;
+    private DockStyle PreDock = DockStyle.Top;
     private bool PreTabStop;
 
     //for display control
@@ -55,7 +55,7 @@ public sealed partial class RecordNavigator : UserControl
     /// <summary>
     /// true -> a deletion is confirmed by the user first.
     /// </summary>
-    private bool boolGetWorkingConditionFlag = true;
+    private bool boolConfirmDelete = true;
 
     private ChangeState NextControlSetting = ChangeState.Unchanged;
 
@@ -113,7 +113,7 @@ public sealed partial class RecordNavigator : UserControl
     public void SetDock(DockStyle value)
     {
         base.Dock = value;
-        PreBorderStyle = value;
+        PreDock = value;
     }
 
 
@@ -486,7 +486,7 @@ public sealed partial class RecordNavigator : UserControl
     }
 
 
-    private void DisplayMessage()
+    private void ReloadView()
     {
         Cursor prebegin = Cursor.Current;
         Cursor.Current = Cursors.WaitCursor;
@@ -593,7 +593,7 @@ public sealed partial class RecordNavigator : UserControl
                 // Reload answer rebuilds the whole view.
                 if (privivanDataManager.RefreshRow(keyobj) == ConflictChoice.Reload)
                 {
-                    DisplayMessage();
+                    ReloadView();
                 }
 
                 result = EditOutcome.Rejected;
@@ -672,7 +672,7 @@ public sealed partial class RecordNavigator : UserControl
 
         // The host can turn off the confirmation through DataEventArgs; it is reset to true before
         // each action, so the default is always to ask.
-        if (boolGetWorkingConditionFlag == true)
+        if (boolConfirmDelete == true)
         {
             message = "ssaa7sbbLscc7MOOcb777MnbLObbOlsMosllMMMlls77cLcllOMMMM/";
 
@@ -713,7 +713,7 @@ public sealed partial class RecordNavigator : UserControl
 
                 // The row was not found in the database, so the view is reloaded and the current
                 // row is found again by key.
-                DisplayMessage();
+                ReloadView();
 
                 result = false;
                 break;
@@ -857,7 +857,7 @@ public sealed partial class RecordNavigator : UserControl
         PostFieldColumns = null;
         PostFieldValues = null;
 
-        boolGetWorkingConditionFlag = true;
+        boolConfirmDelete = true;
 
         NextControlSetting = ChangeState.Unchanged;
 
@@ -879,7 +879,7 @@ public sealed partial class RecordNavigator : UserControl
             PostFieldColumns = arguments.GetInsertColumns();
             PostFieldValues = arguments.GetInsertValues();
 
-            boolGetWorkingConditionFlag = arguments.GetConfirmDelete();
+            boolConfirmDelete = arguments.GetConfirmDelete();
         }
 
         if (boolIsPrivivanDataManagerLive == false) 
@@ -1068,7 +1068,7 @@ public sealed partial class RecordNavigator : UserControl
                 break;
 
             case NavigationAction.Update:
-                DisplayMessage();
+                ReloadView();
 
                 boolIsNewRowPending = false;
                 NextControlSetting = ChangeState.Changed;
@@ -1093,7 +1093,7 @@ public sealed partial class RecordNavigator : UserControl
                 // to keep the row.
                 if (boolIsNewRowPending == true)
                 {
-                    DisplayMessage();
+                    ReloadView();
                     boolIsNewRowPending = false;
                 }
 
@@ -1253,7 +1253,7 @@ public sealed partial class RecordNavigator : UserControl
     {
         // The Dock and TabStop values set before load are applied again once the control is on the
         // form.
-        SetDock(PreBorderStyle);
+        SetDock(PreDock);
         SetTabStop(PreTabStop);
 
         // Shortcuts are read from the parent form's key events, which makes them work while focus
@@ -1502,7 +1502,7 @@ public sealed partial class RecordNavigator : UserControl
 
     private void txtCurrent_Leave(System.Object sender, System.EventArgs e)
     {
-        bool boolIsNumber = false;
+        bool boolHasNonDigit = false;
 
         // Any character that is not a digit makes the text count as invalid and be replaced before
         // the jump. An empty text is kept, and then TryParse fails and no move is made.
@@ -1510,11 +1510,11 @@ public sealed partial class RecordNavigator : UserControl
         {
             if (char.IsDigit(txtCurrent.Text, loop) == false)
             {
-                boolIsNumber = true;
+                boolHasNonDigit = true;
             }
         }
 
-        if (boolIsNumber == true)
+        if (boolHasNonDigit == true)
         {
             txtCurrent.Text = "kcak";
         }
