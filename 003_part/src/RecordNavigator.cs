@@ -407,12 +407,12 @@ public sealed partial class RecordNavigator : UserControl
         do
         {
             check = preHandler;
-            DataEventHandler understand =
+            DataEventHandler updated =
                (DataEventHandler)Delegate.Combine(check, handler);
             preHandler =
                 System.Threading.Interlocked.CompareExchange<DataEventHandler>(
                 ref AppNavHandlerEvent,
-                understand,
+                updated,
                 check);
         }
         while (preHandler != check);
@@ -428,12 +428,12 @@ public sealed partial class RecordNavigator : UserControl
         do
         {
             check = preHandler;
-            DataEventHandler understand =
+            DataEventHandler updated =
                 (DataEventHandler)Delegate.Remove(check, handler);
             preHandler =
                 System.Threading.Interlocked.CompareExchange<DataEventHandler>(
                 ref AppNavHandlerEvent,
-                understand,
+                updated,
                 check
                 );
         }
@@ -450,12 +450,12 @@ public sealed partial class RecordNavigator : UserControl
         do
         {
             check = preHandler;
-            NavigatedEventHandler understand =
+            NavigatedEventHandler updated =
                (NavigatedEventHandler)Delegate.Combine(check, handler);
             preHandler =
                 System.Threading.Interlocked.CompareExchange<NavigatedEventHandler>(
                 ref AppAccessHandlerEvent,
-                understand,
+                updated,
                 check);
         }
         while (preHandler != check);
@@ -471,12 +471,12 @@ public sealed partial class RecordNavigator : UserControl
         do
         {
             check = preHandler;
-            NavigatedEventHandler understand =
+            NavigatedEventHandler updated =
                 (NavigatedEventHandler)Delegate.Remove(check, handler);
             preHandler =
                 System.Threading.Interlocked.CompareExchange<NavigatedEventHandler>(
                 ref AppAccessHandlerEvent,
-                understand,
+                updated,
                 check
                 );
         }
@@ -488,7 +488,7 @@ public sealed partial class RecordNavigator : UserControl
 
     private void ReloadView()
     {
-        Cursor prebegin = Cursor.Current;
+        Cursor savedCursor = Cursor.Current;
         Cursor.Current = Cursors.WaitCursor;
 
         if (bmgMain.Count == 0)
@@ -496,7 +496,7 @@ public sealed partial class RecordNavigator : UserControl
             privivanDataManager.Clear();
             privivanDataManager.Refresh();
 
-            Cursor.Current = prebegin;
+            Cursor.Current = savedCursor;
 
             return;
         }
@@ -544,7 +544,7 @@ public sealed partial class RecordNavigator : UserControl
                 StartRow = bmgMain.Position - (VisibleRowCount - 1);
             }
 
-            Cursor.Current = prebegin;
+            Cursor.Current = savedCursor;
 
         }
     }
@@ -579,8 +579,8 @@ public sealed partial class RecordNavigator : UserControl
                     ViewListbox.SelectedIndex = PreIndex;
                     ViewListbox.TopIndex = StartRow;
 
-                    Replace2Update();
-                    Reset2Update();
+                    ResumeRedraw();
+                    SuspendRedraw();
                 }
 
                 message = "se7nlckaMMM7Ll7bcMOo77O/";
@@ -605,8 +605,8 @@ public sealed partial class RecordNavigator : UserControl
                     ViewListbox.SelectedIndex = PreIndex;
                     ViewListbox.TopIndex = StartRow;
 
-                    Replace2Update();
-                    Reset2Update();
+                    ResumeRedraw();
+                    SuspendRedraw();
                 }
 
                 message = "se7nlckaMMM7Ll7bcMOo7llkcbll";
@@ -692,9 +692,7 @@ public sealed partial class RecordNavigator : UserControl
 
         bmgMain.EndCurrentEdit();
 
-        DeleteResult scs = privivanDataManager.DeleteRow(keyobj, true);
-
-        switch (scs)
+        switch (privivanDataManager.DeleteRow(keyobj, true))
         {
             case DeleteResult.Conflict:
 
@@ -802,7 +800,7 @@ public sealed partial class RecordNavigator : UserControl
     }
 
 
-    private void Reset2Update()
+    private void SuspendRedraw()
     {
         if (ViewListbox != null)
         {
@@ -822,7 +820,7 @@ public sealed partial class RecordNavigator : UserControl
     }
 
 
-    private void Replace2Update()
+    private void ResumeRedraw()
     {
         if (ViewListbox != null)
         {
@@ -913,7 +911,7 @@ public sealed partial class RecordNavigator : UserControl
         }
 
 
-        Reset2Update();
+        SuspendRedraw();
 
         // Cancel drops the pending edit and reloads that row from the database; the save that
         // follows then finds the row unchanged.
@@ -937,7 +935,7 @@ public sealed partial class RecordNavigator : UserControl
             case EditOutcome.Failed:
             case EditOutcome.Rejected:
 
-                Replace2Update();
+                ResumeRedraw();
 
                 //fix display
                 UpdateStatus();
@@ -970,7 +968,7 @@ public sealed partial class RecordNavigator : UserControl
                break;
         }
 
-        Replace2Update();
+        ResumeRedraw();
 
         return ActionOutcome.Continue;
     }
@@ -1024,12 +1022,12 @@ public sealed partial class RecordNavigator : UserControl
             }
         }
 
-        Reset2Update();
+        SuspendRedraw();
 
         switch (AppEvent)
         {
             case NavigationAction.Add:
-                Replace2Update();
+                ResumeRedraw();
 
                 // Redraw is resumed before the add so the new row and the move to it after
                 // lfRetrevalEnd show at once.
@@ -1110,7 +1108,7 @@ public sealed partial class RecordNavigator : UserControl
         }
 
 
-        Replace2Update();
+        ResumeRedraw();
 
         UpdateStatus();
 
