@@ -886,9 +886,9 @@ public sealed class TableManager
 	/// </summary>
 	private void ReadSchema()
 	{
-		string text = StringResolver.Resolve(-1511822227) + this.tableName;
+		string query = StringResolver.Resolve(-1511822227) + this.tableName;
 		this.queryCommand.Parameters.Clear();
-		this.queryCommand.CommandText = text;
+		this.queryCommand.CommandText = query;
 		this.schemaAdapter.SelectCommand = this.queryCommand;
 		System.Data.Common.DbDataReader dbDataReader;
 		System.Data.DataTable schemaTable;
@@ -939,8 +939,8 @@ public sealed class TableManager
 				string[] array = this.updatableColumns;
 				for (int j = 0; j < array.Length; j++)
 				{
-					string text2 = array[j];
-					if (text2 == this.columns[i].ColumnName)
+					string name = array[j];
+					if (name == this.columns[i].ColumnName)
 					{
 						this.columns[i].IsUpdatable = true;
 						break;
@@ -949,18 +949,18 @@ public sealed class TableManager
 			}
 			else
 			{
-				bool flag;
+				bool readOnly;
 				try
 				{
-					flag = bool.Parse(schemaTable.Rows[i][StringResolver.Resolve(-1511822336)].ToString());
+					readOnly = bool.Parse(schemaTable.Rows[i][StringResolver.Resolve(-1511822336)].ToString());
 				}
 				catch
 				{
 					// A read-only flag that cannot be parsed counts as read-only, so such a column
 					// is never written.
-					flag = true;
+					readOnly = true;
 				}
-				this.columns[i].IsUpdatable = !flag;
+				this.columns[i].IsUpdatable = !readOnly;
 			}
 			try
 			{
@@ -971,25 +971,25 @@ public sealed class TableManager
 			{
 			}
 		}
-		System.Collections.ArrayList arrayList = new System.Collections.ArrayList();
-		System.Collections.ArrayList arrayList2 = new System.Collections.ArrayList();
+		System.Collections.ArrayList keyNames = new System.Collections.ArrayList();
+		System.Collections.ArrayList updatableNames = new System.Collections.ArrayList();
 		TableManager.ColumnInfo[] array2 = this.columns;
 		for (int i = 0; i < array2.Length; i++)
 		{
 			TableManager.ColumnInfo column = array2[i];
 			if (column.IsKey)
 			{
-				arrayList.Add(column.ColumnName);
+				keyNames.Add(column.ColumnName);
 			}
 			if (column.IsUpdatable)
 			{
-				arrayList2.Add(column.ColumnName);
+				updatableNames.Add(column.ColumnName);
 			}
 		}
-		this.keyColumns = (string[])arrayList.ToArray(typeof(string));
+		this.keyColumns = (string[])keyNames.ToArray(typeof(string));
 		// This replaces any list set by SetUpdatableColumns with the names actually matched in the
 		// result. Names that match no column are dropped.
-		this.updatableColumns = (string[])arrayList2.ToArray(typeof(string));
+		this.updatableColumns = (string[])updatableNames.ToArray(typeof(string));
 	}
 
 	/// <summary>
@@ -1046,15 +1046,15 @@ public sealed class TableManager
 		for (int i = 0; i < array.Length; i++)
 		{
 			TableManager.ColumnInfo column = array[i];
-			System.Data.Common.DbParameter dbParameter2 = DbFactory.CreateParameter(this.container);
+			System.Data.Common.DbParameter keyParameter = DbFactory.CreateParameter(this.container);
 			if (column.IsKey)
 			{
-				dbParameter2.ParameterName = StringResolver.Resolve(-1511822098) + column.ColumnName;
-				dbParameter2.SourceColumn = column.ColumnName;
-				dbParameter2.DbType = column.DbType;
-				dbParameter2.Size = column.Size;
-				dbParameter2.SourceVersion = System.Data.DataRowVersion.Original;
-				this.adapter.UpdateCommand.Parameters.Add(dbParameter2);
+				keyParameter.ParameterName = StringResolver.Resolve(-1511822098) + column.ColumnName;
+				keyParameter.SourceColumn = column.ColumnName;
+				keyParameter.DbType = column.DbType;
+				keyParameter.Size = column.Size;
+				keyParameter.SourceVersion = System.Data.DataRowVersion.Original;
+				this.adapter.UpdateCommand.Parameters.Add(keyParameter);
 			}
 		}
 		string text = string.Empty;
