@@ -494,7 +494,7 @@ public sealed class TableManager
 		// original, 2 when the row is gone, and 3 when a column could not be read or compared.
 		int state = 0;
 		System.Data.DataRow databaseRow = this.view.Table.NewRow();
-		string text = string.Empty;
+		string whereClause = string.Empty;
 		this.queryCommand.Parameters.Clear();
 		TableManager.ColumnInfo[] array3 = this.columns;
 		for (int i = 0; i < array3.Length; i++)
@@ -516,16 +516,16 @@ public sealed class TableManager
 				{
 					placeholder = StringResolver.Resolve(-1511822121);
 				}
-				if (text != string.Empty)
+				if (whereClause != string.Empty)
 				{
-					text += StringResolver.Resolve(-1511822217);
+					whereClause += StringResolver.Resolve(-1511822217);
 				}
-				text = text + column.ColumnName + StringResolver.Resolve(-1511822213) + placeholder;
+				whereClause = whereClause + column.ColumnName + StringResolver.Resolve(-1511822213) + placeholder;
 			}
 		}
-		string text4 = StringResolver.Resolve(-1511822227) + this.tableName + StringResolver.Resolve(-1511822246);
-		text4 = text4 + StringResolver.Resolve(-1511822270) + text;
-		this.queryCommand.CommandText = text4;
+		string query = StringResolver.Resolve(-1511822227) + this.tableName + StringResolver.Resolve(-1511822246);
+		query = query + StringResolver.Resolve(-1511822270) + whereClause;
+		this.queryCommand.CommandText = query;
 		System.Data.Common.DbDataReader dbDataReader;
 		bool hasRow;
 		try
@@ -745,8 +745,8 @@ public sealed class TableManager
 			result = ConflictChoice.DataSourceAccessSynchronizeFailEntryMissing;
 			return result;
 		}
-		string text = string.Empty;
-		string text2 = string.Empty;
+		string query = string.Empty;
+		string whereClause = string.Empty;
 		this.queryCommand.Parameters.Clear();
 		TableManager.ColumnInfo[] array = this.columns;
 		for (int i = 0; i < array.Length; i++)
@@ -764,16 +764,16 @@ public sealed class TableManager
 				{
 					placeholder = StringResolver.Resolve(-1511822121);
 				}
-				if (text2 != string.Empty)
+				if (whereClause != string.Empty)
 				{
-					text2 += StringResolver.Resolve(-1511822217);
+					whereClause += StringResolver.Resolve(-1511822217);
 				}
-				text2 = text2 + column.ColumnName + StringResolver.Resolve(-1511822213) + placeholder;
+				whereClause = whereClause + column.ColumnName + StringResolver.Resolve(-1511822213) + placeholder;
 			}
 		}
-		text = text + StringResolver.Resolve(-1511822227) + this.tableName + StringResolver.Resolve(-1511822246);
-		text = text + StringResolver.Resolve(-1511822270) + text2;
-		this.queryCommand.CommandText = text;
+		query = query + StringResolver.Resolve(-1511822227) + this.tableName + StringResolver.Resolve(-1511822246);
+		query = query + StringResolver.Resolve(-1511822270) + whereClause;
+		this.queryCommand.CommandText = query;
 		ConflictChoice result2;
 		try
 		{
@@ -1057,71 +1057,70 @@ public sealed class TableManager
 				this.adapter.UpdateCommand.Parameters.Add(keyParameter);
 			}
 		}
-		string text = string.Empty;
-		string text2 = string.Empty;
+		string setClause = string.Empty;
+		string whereClause = string.Empty;
 		array = this.columns;
 		for (int i = 0; i < array.Length; i++)
 		{
 			TableManager.ColumnInfo column = array[i];
-			string text3 = string.Empty;
-			string text4 = string.Empty;
+			string valuePlaceholder = string.Empty;
+			string keyPlaceholder = string.Empty;
 			switch (this.container)
 			{
 			case DataContainer.DataConnectSqLite:
 			case DataContainer.DataConnectSqlServer:
 			case DataContainer.DataConnectOracleDb:
-				text3 = StringResolver.Resolve(-1511822107) + column.ColumnName;
-				text4 = StringResolver.Resolve(-1511822098) + column.ColumnName;
+				valuePlaceholder = StringResolver.Resolve(-1511822107) + column.ColumnName;
+				keyPlaceholder = StringResolver.Resolve(-1511822098) + column.ColumnName;
 				break;
 			case DataContainer.DataConnectOleDb:
 			case DataContainer.DataConnectOdbc:
-				text3 = StringResolver.Resolve(-1511822121);
-				text4 = StringResolver.Resolve(-1511822121);
+				valuePlaceholder = StringResolver.Resolve(-1511822121);
+				keyPlaceholder = StringResolver.Resolve(-1511822121);
 				break;
 			}
 			if (column.IsUpdatable)
 			{
-				if (text != string.Empty)
+				if (setClause != string.Empty)
 				{
-					text += StringResolver.Resolve(-1511822113);
+					setClause += StringResolver.Resolve(-1511822113);
 				}
-				text = string.Concat(new string[]
+				setClause = string.Concat(new string[]
 				{
-					text,
+					setClause,
 					StringResolver.Resolve(-1511822144),
 					column.ColumnName,
 					StringResolver.Resolve(-1511822136),
-					text3,
+					valuePlaceholder,
 					StringResolver.Resolve(-1511822246)
 				});
 			}
 			if (column.IsKey)
 			{
-				if (text2 != string.Empty)
+				if (whereClause != string.Empty)
 				{
-					text2 += StringResolver.Resolve(-1511822157);
+					whereClause += StringResolver.Resolve(-1511822157);
 				}
-				text2 = string.Concat(new string[]
+				whereClause = string.Concat(new string[]
 				{
-					text2,
+					whereClause,
 					StringResolver.Resolve(-1511822170),
 					column.ColumnName,
 					StringResolver.Resolve(-1511822136),
-					text4,
+					keyPlaceholder,
 					StringResolver.Resolve(-1511822161)
 				});
 			}
 		}
-		string text5 = string.Concat(new string[]
+		this.updateCommand.CommandText = string.Concat(new string[]
 		{
 			StringResolver.Resolve(-1511822192),
 			this.tableName,
 			StringResolver.Resolve(-1511822202),
-			text,
+			setClause,
 			StringResolver.Resolve(-1511822270),
-			text2
+			whereClause
 		});
-		this.updateCommand.CommandText = text5;
 	}
 
 	/// <summary>
@@ -1145,56 +1144,55 @@ public sealed class TableManager
 				this.adapter.InsertCommand.Parameters.Add(dbParameter);
 			}
 		}
-		string text = string.Empty;
-		string text2 = string.Empty;
+		string columnList = string.Empty;
+		string valueList = string.Empty;
 		array = this.columns;
 		for (int i = 0; i < array.Length; i++)
 		{
 			TableManager.ColumnInfo column = array[i];
-			string text3 = string.Empty;
+			string placeholder = string.Empty;
 			switch (this.container)
 			{
 			case DataContainer.DataConnectSqLite:
 			case DataContainer.DataConnectSqlServer:
 			case DataContainer.DataConnectOracleDb:
-				text3 = StringResolver.Resolve(-1511822198) + column.ColumnName;
+				placeholder = StringResolver.Resolve(-1511822198) + column.ColumnName;
 				break;
 			case DataContainer.DataConnectOleDb:
 			case DataContainer.DataConnectOdbc:
-				text3 = StringResolver.Resolve(-1511822121);
+				placeholder = StringResolver.Resolve(-1511822121);
 				break;
 			}
 			if (column.IsKey || column.IsUpdatable)
 			{
-				if (text != string.Empty)
+				if (columnList != string.Empty)
 				{
-					text += StringResolver.Resolve(-1511822113);
+					columnList += StringResolver.Resolve(-1511822113);
 				}
-				text = string.Concat(new string[]
+				columnList = string.Concat(new string[]
 				{
-					text,
+					columnList,
 					StringResolver.Resolve(-1511822144),
 					column.ColumnName,
 					StringResolver.Resolve(-1511821966)
 				});
-				if (text2 != string.Empty)
+				if (valueList != string.Empty)
 				{
-					text2 += StringResolver.Resolve(-1511822113);
+					valueList += StringResolver.Resolve(-1511822113);
 				}
-				text2 = text2 + text3 + StringResolver.Resolve(-1511822246);
+				valueList = valueList + placeholder + StringResolver.Resolve(-1511822246);
 			}
 		}
-		string text4 = string.Concat(new string[]
+		this.insertCommand.CommandText = string.Concat(new string[]
 		{
 			StringResolver.Resolve(-1511821957),
 			this.tableName,
 			StringResolver.Resolve(-1511821994),
-			text,
+			columnList,
 			StringResolver.Resolve(-1511821985),
-			text2,
+			valueList,
 			StringResolver.Resolve(-1511822008)
 		});
-		this.insertCommand.CommandText = text4;
 	}
 
 	/// <summary>
@@ -1219,42 +1217,41 @@ public sealed class TableManager
 				this.adapter.DeleteCommand.Parameters.Add(dbParameter);
 			}
 		}
-		string text = string.Empty;
+		string whereClause = string.Empty;
 		array = this.columns;
 		for (int i = 0; i < array.Length; i++)
 		{
 			TableManager.ColumnInfo column = array[i];
-			string text2 = string.Empty;
+			string placeholder = string.Empty;
 			switch (this.container)
 			{
 			case DataContainer.DataConnectSqLite:
 			case DataContainer.DataConnectSqlServer:
 			case DataContainer.DataConnectOracleDb:
-				text2 = StringResolver.Resolve(-1511822198) + column.ColumnName;
+				placeholder = StringResolver.Resolve(-1511822198) + column.ColumnName;
 				break;
 			case DataContainer.DataConnectOleDb:
 			case DataContainer.DataConnectOdbc:
-				text2 = StringResolver.Resolve(-1511822121);
+				placeholder = StringResolver.Resolve(-1511822121);
 				break;
 			}
 			if (column.IsKey)
 			{
-				if (text != string.Empty)
+				if (whereClause != string.Empty)
 				{
-					text += StringResolver.Resolve(-1511822157);
+					whereClause += StringResolver.Resolve(-1511822157);
 				}
-				text = string.Concat(new string[]
+				whereClause = string.Concat(new string[]
 				{
-					text,
+					whereClause,
 					StringResolver.Resolve(-1511822170),
 					column.ColumnName,
 					StringResolver.Resolve(-1511822136),
-					text2,
+					placeholder,
 					StringResolver.Resolve(-1511822161)
 				});
 			}
 		}
-		string text3 = StringResolver.Resolve(-1511822032) + this.tableName + StringResolver.Resolve(-1511822045) + text;
-		this.deleteCommand.CommandText = text3;
+		this.deleteCommand.CommandText = StringResolver.Resolve(-1511822032) + this.tableName + StringResolver.Resolve(-1511822045) + whereClause;
 	}
 }
