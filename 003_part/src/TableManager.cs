@@ -400,8 +400,7 @@ public sealed class TableManager
 		RowStatus result;
 		if (keyValues.Length != this.keyColumns.Length)
 		{
-			string error = StringResolver.Resolve(-1511821362);
-			throw new System.Exception(error);
+			throw new System.Exception(StringResolver.Resolve(-1511821362));
 		}
 		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
 		if (dataRow == null)
@@ -446,8 +445,7 @@ public sealed class TableManager
 	{
 		if (keyValues.Length != this.keyColumns.Length)
 		{
-			string error = StringResolver.Resolve(-1511821362);
-			throw new System.Exception(error);
+			throw new System.Exception(StringResolver.Resolve(-1511821362));
 		}
 		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
 		if (dataRow == null)
@@ -594,8 +592,7 @@ public sealed class TableManager
 	{
 		if (columnNames.Length != values.Length)
 		{
-			string error = StringResolver.Resolve(-1511821362);
-			throw new System.Exception(error);
+			throw new System.Exception(StringResolver.Resolve(-1511821362));
 		}
 		bool result;
 		try
@@ -636,8 +633,7 @@ public sealed class TableManager
 	{
 		if (keyValues.Length != this.keyColumns.Length)
 		{
-			string error = StringResolver.Resolve(-1511821362);
-			throw new System.Exception(error);
+			throw new System.Exception(StringResolver.Resolve(-1511821362));
 		}
 		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
 		if (dataRow == null)
@@ -651,8 +647,7 @@ public sealed class TableManager
 			dataRow.Delete();
 			if (save)
 			{
-				bool flag = this.SaveDeleted();
-				if (flag)
+				if (this.SaveDeleted())
 				{
 					return DeleteResult.DataSourceAccessRemoveSucc;
 				}
@@ -685,8 +680,7 @@ public sealed class TableManager
 	{
 		if (keyValues.Length != this.keyColumns.Length)
 		{
-			string error = StringResolver.Resolve(-1511821362);
-			throw new System.Exception(error);
+			throw new System.Exception(StringResolver.Resolve(-1511821362));
 		}
 		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
 		if (dataRow == null)
@@ -736,8 +730,7 @@ public sealed class TableManager
 		ConflictChoice result;
 		if (keyValues.Length != this.keyColumns.Length)
 		{
-			string error = StringResolver.Resolve(-1511821362);
-			throw new System.Exception(error);
+			throw new System.Exception(StringResolver.Resolve(-1511821362));
 		}
 		System.Data.DataRow dataRow = this.table.Rows.Find(keyValues);
 		if (dataRow == null)
@@ -835,17 +828,17 @@ public sealed class TableManager
 	/// </summary>
 	public object[] GetKeyValues(int index)
 	{
-		int num = this.keyColumns.Length;
-		object[] array = new object[num];
+		int count = this.keyColumns.Length;
+		object[] keyValues = new object[count];
 		if (this.view[index] == null)
 		{
 			return null;
 		}
-		for (int i = 0; i < num; i++)
+		for (int i = 0; i < count; i++)
 		{
-			array[i] = this.view[index][this.keyColumns[i]];
+			keyValues[i] = this.view[index][this.keyColumns[i]];
 		}
-		return array;
+		return keyValues;
 	}
 
 	/// <summary>
@@ -857,21 +850,20 @@ public sealed class TableManager
 	{
 		if (keyValues.Length != this.keyColumns.Length)
 		{
-			string error = StringResolver.Resolve(-1511821362);
-			throw new System.Exception(error);
+			throw new System.Exception(StringResolver.Resolve(-1511821362));
 		}
 		int result = -1;
 		for (int i = 0; i < this.view.Count; i++)
 		{
-			int num = 0;
+			int matches = 0;
 			for (int j = 0; j < this.keyColumns.Length; j++)
 			{
 				if (this.view[i][this.keyColumns[j]].Equals(keyValues[j]))
 				{
-					num++;
+					matches++;
 				}
 			}
-			if (num == this.keyColumns.Length)
+			if (matches == this.keyColumns.Length)
 			{
 				result = i;
 				break;
