@@ -424,15 +424,15 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 			{
 				// 各テキストボックスに表示
 				codeTextBox.Text = results[0].GetZipCode();
-				// The term is the concatenation of three parts. A fourth part, kc, is added only
-				// when kh() is not empty.
+				// The term is the concatenation of three parts. A fourth part, GetAddress(), is added
+				// only when GetOther() is not empty.
 				string term = results[0].GetPref() + results[0].GetCity() + results[0].GetTown();
 				if (results[0].GetOther() != string.Empty)
 				{
 					term += results[0].GetAddress();
 				}
-				// Merging with the current term text happens only when merge is requested and kh()
-				// is empty. Otherwise the term replaces the box text.
+				// Merging with the current term text happens only when merge is requested and
+				// GetOther() is empty. Otherwise the term replaces the box text.
 				if (merge && results[0].GetOther() == string.Empty)
 				{
 					termTextBox.Text = pageLookup.MergeAddress(termTextBox.Text, term);
@@ -457,7 +457,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 
 				if (dialog.DialogResult == System.Windows.Forms.DialogResult.OK)
 				{
-					// xf() gives an index into results, so it must be within the array bounds.
+					// GetSelectedIndex() gives an index into results, so it must be within the array bounds.
 					int index = dialog.GetSelectedIndex();
 					codeTextBox.Text = results[index].GetZipCode();
 					string term = results[index].GetPref() + results[index].GetCity() + results[index].GetTown();
@@ -735,7 +735,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		{
 			nameTextBox.Focus();
 		}
-		// AppContext.ReloadData() is called only when wp() is 0.
+		// AppContext.ReloadData() is called only when GetResult() is 0.
 		if (e.GetResult() == 0)
 		{
 			AppContext.ReloadData();
