@@ -134,15 +134,13 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		System.Data.DataColumn column1 = new System.Data.DataColumn();
 		column1.ColumnName = StringResolver.Resolve(-1511821250);
 		column1.DataType = typeof(string);
-		string expression1 = StringResolver.Resolve(-1511821267);
-		column1.Expression = expression1;
+		column1.Expression = StringResolver.Resolve(-1511821267);
 		dataView.Table.Columns.Add(column1);
 
 		System.Data.DataColumn column2 = new System.Data.DataColumn();
 		column2.ColumnName = StringResolver.Resolve(-1511821309);
 		column2.DataType = typeof(string);
-		string expression2 = StringResolver.Resolve(-1511821057);
-		column2.Expression = expression2;
+		column2.Expression = StringResolver.Resolve(-1511821057);
 		dataView.Table.Columns.Add(column2);
 
 		System.Data.DataColumn column3 = new System.Data.DataColumn();
