@@ -194,7 +194,7 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         this.navigator.SetPosition(-1);
         this.navigator.Location = new System.Drawing.Point(0, 0);
         this.navigator.Name = "navigator";
-        this.navigator.SetRecordList((System.Windows.Forms.ListBox)null);
+        this.navigator.SetRecordList(null);
         this.navigator.SetCountText(StringResolver.GetString(-1511822409));
         this.navigator.SetPositionText(StringResolver.GetString(-1511822409));
         this.navigator.SetBaseFilter(string.Empty);
@@ -430,7 +430,7 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         SettingsStore settings = new SettingsStore();
         try
         {
-            this.splitContainer.SplitterDistance = System.Int32.Parse(settings.ReadValue(this.Name.ToString(), "SplitterDistance", this.splitContainer.SplitterDistance.ToString()));
+            this.splitContainer.SplitterDistance = System.Int32.Parse(settings.ReadValue(this.Name, "SplitterDistance", this.splitContainer.SplitterDistance.ToString()));
         }
         catch { ; }
 
@@ -460,7 +460,7 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         // restored into a normal window.
         if (this.WindowState == System.Windows.Forms.FormWindowState.Normal)
         {
-            settings.WriteValue(this.Name.ToString(), "SplitterDistance", this.splitContainer.SplitterDistance.ToString());
+            settings.WriteValue(this.Name, "SplitterDistance", this.splitContainer.SplitterDistance.ToString());
         }
         // A cancelled close keeps the form open, so the change tracker stays attached.
         if (!e.Cancel)
