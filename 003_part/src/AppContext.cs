@@ -13,7 +13,6 @@ public static class AppContext
     public static ProcessorArchitecture Architecture { get { return AppConfig.ProcessorArchitecture; } set { AppConfig.ProcessorArchitecture = value; } }
 
     public static DataContainer Container { get { return AppConfig.ConnectionType; } set { AppConfig.ConnectionType = value; } }
-    public static DataContainer Database { get { return AppConfig.ConnectionType; } }
     public static string ConnectionString { get { return AppConfig.ConnectionString; } set { AppConfig.ConnectionString = value; } }
 
     public static string ConnectionInfo { get { return AppConfig.ConnectionInfo; } set { AppConfig.ConnectionInfo = value; } }

@@ -248,7 +248,7 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         sql = sql + " ORDER BY A.CONTROLLER_ID;";
         string[] checkColumns = AppContext.GetFieldNames(tableName, StringResolver.GetString(-1511818599));
 
-        navigator.Bind(AppContext.Database, AppContext.ConnectionString, tableName, checkColumns, sql);
+        navigator.Bind(AppContext.Container, AppContext.ConnectionString, tableName, checkColumns, sql);
         this.dataView = navigator.GetDataView();
 
         // LIST_TEXT joins the user name, the creation time and the edit marker, each left out when
@@ -296,7 +296,7 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
     /// </summary>
     private System.String GetNextControllerId()
     {
-        DbSession session = new DbSession(AppContext.Database, AppContext.ConnectionString);
+        DbSession session = new DbSession(AppContext.Container, AppContext.ConnectionString);
         int firstId = 1;
         int maxId, nextId;
         string sql = "SELECT CONVERT(MAX(A.CONTROLLER_ID), 'System.Int64')";
@@ -331,7 +331,7 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
     /// </summary>
     private System.Boolean CanDelete()
     {
-        DbSession session = new DbSession(AppContext.Database, AppContext.ConnectionString);
+        DbSession session = new DbSession(AppContext.Container, AppContext.ConnectionString);
         System.Data.DataRowView row = navigator.GetCurrentRow();
         if (row == null)
         {
