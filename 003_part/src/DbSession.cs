@@ -90,7 +90,7 @@ public sealed class DbSession
 		return true;
 	}
 
-	public bool ExecuteTableSchema(string sql, bool selfOpen)
+	public bool ExecuteNonQuery(string sql, bool selfOpen)
 	{
 		try
 		{
@@ -140,11 +140,6 @@ public sealed class DbSession
 				this.connection.Close();
 			}
 		}
-	}
-
-	public object GetCatalog(string sql, bool selfOpen)
-	{
-		return this.ExecuteScalar(sql, selfOpen);
 	}
 
 	public string GetDatabase()

@@ -671,7 +671,7 @@ public sealed class MainForm : Form
                     master += StringResolver.Resolve(-1511825412);
                     master += StringResolver.Resolve(-1511825449);
                     master += StringResolver.Resolve(-1511822008);
-                    ok = appAccess.ExecuteTableSchema(master, false);
+                    ok = appAccess.ExecuteNonQuery(master, false);
                     service.SetIsOk(ok);
 
                     master = StringResolver.Resolve(-1511825463);
@@ -684,7 +684,7 @@ public sealed class MainForm : Form
                     master += StringResolver.Resolve(-1511826410);
                     master += StringResolver.Resolve(-1511826423);
                     master += StringResolver.Resolve(-1511822008);
-                    ok = appAccess.ExecuteTableSchema(master, false);
+                    ok = appAccess.ExecuteNonQuery(master, false);
                     service.SetIsOk(ok);
 
                     master = StringResolver.Resolve(-1511826218);
@@ -709,7 +709,7 @@ public sealed class MainForm : Form
                     master += StringResolver.Resolve(-1511826913);
                     master += StringResolver.Resolve(-1511826702);
                     master += StringResolver.Resolve(-1511822008);
-                    ok = appAccess.ExecuteTableSchema(master, false);
+                    ok = appAccess.ExecuteNonQuery(master, false);
                     service.SetIsOk(ok);
                     #endregion
                 }
@@ -731,10 +731,10 @@ public sealed class MainForm : Form
             StringResolver.Resolve(-1511826783) + Captions.Text5 +
             StringResolver.Resolve(-1511826773) + dateStart +
             StringResolver.Resolve(-1511826810);
-        ok = appAccess.ExecuteTableSchema(master, false);
+        ok = appAccess.ExecuteNonQuery(master, false);
         service.SetIsOk(ok);
         master = StringResolver.Resolve(-1511826801) + dateStart + StringResolver.Resolve(-1511826810);
-        ok = appAccess.ExecuteTableSchema(master, false);
+        ok = appAccess.ExecuteNonQuery(master, false);
         service.SetIsOk(ok);
         // Runs for j = 1 to 99, giving 99 statements. The "D" format adds no padding: 7 gives "7"
         // and 99 gives "99". The same text is inserted twice into each statement.
@@ -745,7 +745,7 @@ public sealed class MainForm : Form
                 StringResolver.Resolve(-1511826663) + col +
                 StringResolver.Resolve(-1511826442) + dateStart +
                 StringResolver.Resolve(-1511826810);
-            ok = appAccess.ExecuteTableSchema(master, false);
+            ok = appAccess.ExecuteNonQuery(master, false);
             service.SetIsOk(ok);
         }
         // Three statements, for i = 1, 2 and 3. col and i.ToString() give the same text here, e.g.
@@ -757,17 +757,17 @@ public sealed class MainForm : Form
                 StringResolver.Resolve(-1511826505) + i.ToString() +
                 StringResolver.Resolve(-1511826442) + dateStart +
                 StringResolver.Resolve(-1511826810);
-            ok = appAccess.ExecuteTableSchema(master, false);
+            ok = appAccess.ExecuteNonQuery(master, false);
             service.SetIsOk(ok);
         }
         master = StringResolver.Resolve(-1511826526) + dateStart + StringResolver.Resolve(-1511826810);
-        ok = appAccess.ExecuteTableSchema(master, false);
+        ok = appAccess.ExecuteNonQuery(master, false);
         service.SetIsOk(ok);
         master = StringResolver.Resolve(-1511827359) + dateStart + StringResolver.Resolve(-1511826810);
-        ok = appAccess.ExecuteTableSchema(master, false);
+        ok = appAccess.ExecuteNonQuery(master, false);
         service.SetIsOk(ok);
         master = StringResolver.Resolve(-1511827424) + dateStart + StringResolver.Resolve(-1511826810);
-        ok = appAccess.ExecuteTableSchema(master, false);
+        ok = appAccess.ExecuteNonQuery(master, false);
         service.SetIsOk(ok);
         ok = appAccess.FinishDatabase();
         service.SetIsOk(ok);
@@ -852,11 +852,9 @@ public sealed class MainForm : Form
         DbSession appAccessDao = new DbSession(AppContext.Container, AppContext.ConnectionString);
         appAccessDao.EnableForeignKeys();
         
-        string usersTable = UiText.PrimaryPasswordQuery;
-        string sourceCatalog = appAccessDao.GetCatalog(usersTable, false).ToString();
+        string sourceCatalog = appAccessDao.ExecuteScalar(UiText.PrimaryPasswordQuery, false).ToString();
 
-        usersTable = UiText.SecondaryPasswordQuery;
-        string initialCatalog = appAccessDao.GetCatalog(usersTable, false).ToString();
+        string initialCatalog = appAccessDao.ExecuteScalar(UiText.SecondaryPasswordQuery, false).ToString();
         appAccessDao.FinishDatabase();
         PasswordChangeForm dialog = new PasswordChangeForm(initialCatalog, sourceCatalog);
         dialog.ShowDialog(this);
@@ -865,11 +863,11 @@ public sealed class MainForm : Form
             appAccessDao.EnableForeignKeys();
             // The dialog's text is escaped before it is concatenated into the command.
             string command = UiText.SecondaryPasswordCommand + EscapeSqlText(dialog.GetSecondaryPassword()) + UiText.ConnectionSuffix;
-            bool ok = appAccessDao.ExecuteTableSchema(command, false);
+            bool ok = appAccessDao.ExecuteNonQuery(command, false);
             service.SetIsOk(ok);
 
             command = UiText.PrimaryPasswordCommand + EscapeSqlText(dialog.GetPrimaryPassword()) + UiText.ConnectionSuffix;
-            ok = appAccessDao.ExecuteTableSchema(command, false);
+            ok = appAccessDao.ExecuteNonQuery(command, false);
             service.SetIsOk(ok);
             appAccessDao.FinishDatabase();
 
