@@ -367,8 +367,7 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         {
             return true;
         }
-        string message = "The controller has roles assigned and cant be deleted";
-        System.Windows.Forms.MessageBox.Show(message, "Controller", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);
+        System.Windows.Forms.MessageBox.Show("The controller has roles assigned and cant be deleted", "Controller", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);
         return false;
     }
 

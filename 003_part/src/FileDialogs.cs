@@ -115,8 +115,7 @@ public sealed class FileDialogs
 		}
 		catch (System.Exception ex)
 		{
-			string text = ex.Message + StringResolver.Resolve(-1511824063);
-			System.Windows.Forms.MessageBox.Show(text, StringResolver.Resolve(-1511822796), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);
+			System.Windows.Forms.MessageBox.Show(ex.Message + StringResolver.Resolve(-1511824063), StringResolver.Resolve(-1511822796), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);
 		}
 		openFileDialog.Dispose();
 		return result;

@@ -312,9 +312,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		// データ行が無いならば
 		if (dataView.Count == 0)
 		{
-			string message;
-			message = StringResolver.Resolve(-1511829553);
-			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			MessageBox.Show(StringResolver.Resolve(-1511829553), StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			return;
 		}
 		// 保存場所
@@ -383,9 +381,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		// カーソルの変更
 		Cursor.Current = Cursors.Default;
 		// メッセージ
-		string doneMessage;
-		doneMessage = StringResolver.Resolve(-1511830472);
-		MessageBox.Show(doneMessage, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+		MessageBox.Show(StringResolver.Resolve(-1511830472), StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 
 	}
 
@@ -481,9 +477,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		}
 		else
 		{
-			string message;
-			message = StringResolver.Resolve(-1511830501);
-			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			MessageBox.Show(StringResolver.Resolve(-1511830501), StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			succeeded = false;
 		}
 
@@ -822,11 +816,9 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 
 	private void termLookupButton_Click(object sender, EventArgs e)
 	{
-		string message;
 		if (termTextBox.Text.Trim() == string.Empty)
 		{
-			message = StringResolver.Resolve(-1511830076);
-			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			MessageBox.Show(StringResolver.Resolve(-1511830076), StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			return;
 		}
 
@@ -845,11 +837,9 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 
 	private void codeLookupButton_Click(object sender, EventArgs e)
 	{
-		string message;
 		if (codeTextBox.Text.Trim() == string.Empty)
 		{
-			message = StringResolver.Resolve(-1511830099);
-			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			MessageBox.Show(StringResolver.Resolve(-1511830099), StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			return;
 		}
 
@@ -871,9 +861,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		string location = locationTextBox.Text;
 		if (location == string.Empty)
 		{
-			string message;
-			message = StringResolver.Resolve(-1511830926);
-			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			MessageBox.Show(StringResolver.Resolve(-1511830926), StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			return;
 		}
 		// カーソルの変更
@@ -898,9 +886,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		string map = mapTextBox.Text;
 		if (map == string.Empty)
 		{
-			string message;
-			message = StringResolver.Resolve(-1511830926);
-			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			MessageBox.Show(StringResolver.Resolve(-1511830926), StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			return;
 		}
 
@@ -923,9 +909,7 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		string url = urlTextBox.Text;
 		if (url == string.Empty)
 		{
-			string message;
-			message = StringResolver.Resolve(-1511830989);
-			MessageBox.Show(message, StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
+			MessageBox.Show(StringResolver.Resolve(-1511830989), StringResolver.Resolve(-1511822796), MessageBoxButtons.OK, MessageBoxIcon.Information);
 			return;
 		}
 		// 指定が無いならば先頭に付加する
