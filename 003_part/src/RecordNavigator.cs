@@ -16,8 +16,8 @@ public sealed partial class RecordNavigator : UserControl
 
 
     //member fields
-    private DataEventHandler AppNavHandlerEvent = null;
-    private NavigatedEventHandler AppAccessHandlerEvent = null;
+    private DataEventHandler NavigateRequestedHandler = null;
+    private NavigatedEventHandler NavigatedHandler = null;
 
     private TableManager privivanDataManager = null;
     private DataView dtvMain;
@@ -402,7 +402,7 @@ public sealed partial class RecordNavigator : UserControl
     {
         // Adds the handler without a lock: it retries the compare-exchange until no other thread
         // has changed the list in between.
-        DataEventHandler preHandler = this.AppNavHandlerEvent;
+        DataEventHandler preHandler = this.NavigateRequestedHandler;
         DataEventHandler check;
         do
         {
@@ -411,7 +411,7 @@ public sealed partial class RecordNavigator : UserControl
                (DataEventHandler)Delegate.Combine(check, handler);
             preHandler =
                 System.Threading.Interlocked.CompareExchange<DataEventHandler>(
-                ref AppNavHandlerEvent,
+                ref NavigateRequestedHandler,
                 updated,
                 check);
         }
@@ -423,7 +423,7 @@ public sealed partial class RecordNavigator : UserControl
 
     public void RemoveNavigateRequestedHandler(DataEventHandler handler)
     {
-        DataEventHandler preHandler = this.AppNavHandlerEvent;
+        DataEventHandler preHandler = this.NavigateRequestedHandler;
         DataEventHandler check;
         do
         {
@@ -432,7 +432,7 @@ public sealed partial class RecordNavigator : UserControl
                 (DataEventHandler)Delegate.Remove(check, handler);
             preHandler =
                 System.Threading.Interlocked.CompareExchange<DataEventHandler>(
-                ref AppNavHandlerEvent,
+                ref NavigateRequestedHandler,
                 updated,
                 check
                 );
@@ -445,7 +445,7 @@ public sealed partial class RecordNavigator : UserControl
 
     public void AddNavigatedEventHandler(NavigatedEventHandler handler)
     {
-        NavigatedEventHandler preHandler = this.AppAccessHandlerEvent;
+        NavigatedEventHandler preHandler = this.NavigatedHandler;
         NavigatedEventHandler check;
         do
         {
@@ -454,7 +454,7 @@ public sealed partial class RecordNavigator : UserControl
                (NavigatedEventHandler)Delegate.Combine(check, handler);
             preHandler =
                 System.Threading.Interlocked.CompareExchange<NavigatedEventHandler>(
-                ref AppAccessHandlerEvent,
+                ref NavigatedHandler,
                 updated,
                 check);
         }
@@ -466,7 +466,7 @@ public sealed partial class RecordNavigator : UserControl
 
     public void RemoveNavigatedEventHandler(NavigatedEventHandler handler)
     {
-        NavigatedEventHandler preHandler = this.AppAccessHandlerEvent;
+        NavigatedEventHandler preHandler = this.NavigatedHandler;
         NavigatedEventHandler check;
         do
         {
@@ -475,7 +475,7 @@ public sealed partial class RecordNavigator : UserControl
                 (NavigatedEventHandler)Delegate.Remove(check, handler);
             preHandler =
                 System.Threading.Interlocked.CompareExchange<NavigatedEventHandler>(
-                ref AppAccessHandlerEvent,
+                ref NavigatedHandler,
                 updated,
                 check
                 );
@@ -861,11 +861,11 @@ public sealed partial class RecordNavigator : UserControl
 
         DataEventArgs arguments;
 
-        if (AppNavHandlerEvent != null)
+        if (NavigateRequestedHandler != null)
         {
             arguments = new DataEventArgs(AppEvent);
 
-            AppNavHandlerEvent(this, arguments);
+            NavigateRequestedHandler(this, arguments);
 
             if (arguments.GetCancel() == true)
             {
@@ -947,9 +947,9 @@ public sealed partial class RecordNavigator : UserControl
                     btnFlOn.Checked = !btnFlOn.Checked;
                 }
 
-                if (AppAccessHandlerEvent != null)
+                if (NavigatedHandler != null)
                 {
-                    AppAccessHandlerEvent(this, 
+                    NavigatedHandler(this, 
                          new NavigatedEventArgs(AppEvent, 
                                                 ActionOutcome.Cancel, 
                                                 NextControlSetting));
@@ -976,7 +976,7 @@ public sealed partial class RecordNavigator : UserControl
 
 
     /// <summary>
-    /// It notifies AppAccessHandlerEvent of an interface to the application
+    /// It notifies NavigatedHandler of an interface to the application
     /// with the result of the action of Navigator.
     /// </summary>
     /// <param name="AppEvent"></param>
@@ -1112,9 +1112,9 @@ public sealed partial class RecordNavigator : UserControl
 
         UpdateStatus();
 
-        if (AppAccessHandlerEvent != null)
+        if (NavigatedHandler != null)
         {
-            AppAccessHandlerEvent(this, 
+            NavigatedHandler(this, 
                 new NavigatedEventArgs(AppEvent, 
                                        result, 
                                        NextControlSetting));
