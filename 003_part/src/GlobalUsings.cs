@@ -1,4 +1,4 @@
-// The gaps of this part whose twin is a class of App or Telsano under another name.
+// Names this part uses for classes of App or Telsano that go by another name there.
 global using DataContainer = Connection;
 global using DbFactory = DatabaseFactory;
 global using VerifierBase = DatabaseProvider;

@@ -24,7 +24,7 @@ using TableManager = part003::TableManager;
 /// <summary>
 /// The data jobs of 003's main window, each run from its menu on a database the test makes. Every
 /// grid and editor binds through TableManager, whose schema read is a hidden select
-/// (TableManager.cs:889); it fails, so LoadData answers false, no TableManager code throws and
+/// (TableManager.cs:881); it fails, so LoadData answers false, no TableManager code throws and
 /// those jobs stop in their Load, where they use the view they did not get.
 /// </summary>
 public class DataJobsTests : IDisposable
@@ -140,7 +140,7 @@ public class DataJobsTests : IDisposable
     }
 
     /// <summary>
-    /// The signature columns the check compares are hidden (MainForm.cs:935), so the file is
+    /// The signature columns the check compares are hidden (MainForm.cs:922), so the file is
     /// never recognized and the login is not reached.
     /// </summary>
     [Fact]
@@ -156,7 +156,7 @@ public class DataJobsTests : IDisposable
     /// <summary>
     /// The verifier takes the file from the quoted value of the connection text, so it creates
     /// the chosen file, not one named after a quoted word of the suffix in the working folder;
-    /// every table and row statement is hidden (MainForm.cs:672-776), so the run ends with the
+    /// every table and row statement is hidden (MainForm.cs:667-771), so the run ends with the
     /// failure message.
     /// </summary>
     [Fact]
@@ -184,7 +184,7 @@ public class DataJobsTests : IDisposable
 
     /// <summary>
     /// The check compacts the open SQLite file (VACUUM) and shows UiText.ConnectionChecked, whose
-    /// text reads "does not exist" although it is the success message (C2, left).
+    /// text reads "does not exist" although it is the success message.
     /// </summary>
     [Fact]
     public void CheckConnectionCompactsTheDatabase()
@@ -222,8 +222,8 @@ public class DataJobsTests : IDisposable
 
     /// <summary>
     /// With text the links go to Process.Start, which fails here and is passed over in silence;
-    /// the lookups and the export need what Load never made: the lookup (PageSearchForm.cs:839)
-    /// and the data view (PageSearchForm.cs:315, where the empty-list message would come).
+    /// the lookups and the export need what Load never made: the lookup (PageSearchForm.cs:829)
+    /// and the data view (PageSearchForm.cs:313, where the empty-list message would come).
     /// </summary>
     [Fact]
     public void PageSearchFilledFieldsStopWhereLoadStopped()
@@ -297,7 +297,7 @@ public class DataJobsTests : IDisposable
     /// <summary>
     /// Each button and the jump box hand their action to the editor; with no bound store the
     /// navigator then stops, so nothing moves, and the filter never reaches its garbled clause
-    /// (RecordNavigator.cs:789). A record list attached to the unbound navigator can be entered.
+    /// (RecordNavigator.cs:787). A record list attached to the unbound navigator can be entered.
     /// </summary>
     [Fact]
     public void NavigatorActionsReachTheEditorButMoveNothing()
@@ -352,7 +352,7 @@ public class DataJobsTests : IDisposable
 
     /// <summary>
     /// The current password is read with UiText.PrimaryPasswordQuery, "Datenbank existiert
-    /// nicht.", as SQL; it fails and its null is read (MainForm.cs:865), before the dialog.
+    /// nicht.", as SQL; it fails and its null is read (MainForm.cs:855), before the dialog.
     /// </summary>
     [Fact]
     public void ChangePasswordsStopsAtThePasswordQuery()
