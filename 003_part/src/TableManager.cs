@@ -152,12 +152,12 @@ public sealed class TableManager
 			// flagged whenever the counts differ.
 			if (this.table.PrimaryKey.Length != this.keyColumns.Length)
 			{
-				System.Data.DataColumn[] array = new System.Data.DataColumn[this.keyColumns.Length];
+				System.Data.DataColumn[] primaryKey = new System.Data.DataColumn[this.keyColumns.Length];
 				for (int i = 0; i < this.keyColumns.Length; i++)
 				{
-					array[i] = this.table.Columns[this.keyColumns[i]];
+					primaryKey[i] = this.table.Columns[this.keyColumns[i]];
 				}
-				this.table.PrimaryKey = array;
+				this.table.PrimaryKey = primaryKey;
 			}
 			for (int i = 0; i < this.updatableColumns.Length; i++)
 			{
@@ -460,10 +460,9 @@ public sealed class TableManager
 		// updatable column, an updatable key included.
 		System.Data.DataRow originalRow = this.view.Table.NewRow();
 		System.Data.DataRow currentRow = this.view.Table.NewRow();
-		TableManager.ColumnInfo[] array = this.columns;
-		for (int i = 0; i < array.Length; i++)
+		for (int i = 0; i < this.columns.Length; i++)
 		{
-			TableManager.ColumnInfo column = array[i];
+			TableManager.ColumnInfo column = this.columns[i];
 			if (column.IsUpdatable)
 			{
 				currentRow[column.ColumnName] = dataRow[column.ColumnName];
@@ -472,10 +471,9 @@ public sealed class TableManager
 		// RejectChanges brings back the original values so they can be read. The edits saved in
 		// currentRow are then applied again, which leaves the row modified with the user's values.
 		dataRow.RejectChanges();
-		TableManager.ColumnInfo[] array2 = this.columns;
-		for (int i = 0; i < array2.Length; i++)
+		for (int i = 0; i < this.columns.Length; i++)
 		{
-			TableManager.ColumnInfo column = array2[i];
+			TableManager.ColumnInfo column = this.columns[i];
 			if (column.IsUpdatable)
 			{
 				originalRow[column.ColumnName] = dataRow[column.ColumnName];
@@ -494,10 +492,9 @@ public sealed class TableManager
 		System.Data.DataRow databaseRow = this.view.Table.NewRow();
 		string whereClause = string.Empty;
 		this.queryCommand.Parameters.Clear();
-		TableManager.ColumnInfo[] array3 = this.columns;
-		for (int i = 0; i < array3.Length; i++)
+		for (int i = 0; i < this.columns.Length; i++)
 		{
-			TableManager.ColumnInfo column = array3[i];
+			TableManager.ColumnInfo column = this.columns[i];
 			if (column.IsKey)
 			{
 				System.Data.Common.DbParameter keyParameter = DbFactory.CreateParameter(this.container);
@@ -544,10 +541,9 @@ public sealed class TableManager
 		{
 			try
 			{
-				TableManager.ColumnInfo[] array4 = this.columns;
-				for (int i = 0; i < array4.Length; i++)
+				for (int i = 0; i < this.columns.Length; i++)
 				{
-					TableManager.ColumnInfo column = array4[i];
+					TableManager.ColumnInfo column = this.columns[i];
 					if (!column.IsKey)
 					{
 						if (column.IsUpdatable)
@@ -741,10 +737,9 @@ public sealed class TableManager
 		string query = string.Empty;
 		string whereClause = string.Empty;
 		this.queryCommand.Parameters.Clear();
-		TableManager.ColumnInfo[] array = this.columns;
-		for (int i = 0; i < array.Length; i++)
+		for (int i = 0; i < this.columns.Length; i++)
 		{
-			TableManager.ColumnInfo column = array[i];
+			TableManager.ColumnInfo column = this.columns[i];
 			if (column.IsKey)
 			{
 				System.Data.Common.DbParameter keyParameter = DbFactory.CreateParameter(this.container);
@@ -776,10 +771,9 @@ public sealed class TableManager
 			{
 				try
 				{
-					TableManager.ColumnInfo[] array2 = this.columns;
-					for (int i = 0; i < array2.Length; i++)
+					for (int i = 0; i < this.columns.Length; i++)
 					{
-						TableManager.ColumnInfo column = array2[i];
+						TableManager.ColumnInfo column = this.columns[i];
 						if (!column.IsKey)
 						{
 							if (column.IsUpdatable)
@@ -928,10 +922,9 @@ public sealed class TableManager
 			if (this.updatableColumns != null && this.updatableColumns.Length != 0)
 			{
 				this.columns[i].IsUpdatable = false;
-				string[] array = this.updatableColumns;
-				for (int j = 0; j < array.Length; j++)
+				for (int j = 0; j < this.updatableColumns.Length; j++)
 				{
-					string name = array[j];
+					string name = this.updatableColumns[j];
 					if (name == this.columns[i].ColumnName)
 					{
 						this.columns[i].IsUpdatable = true;
@@ -965,10 +958,9 @@ public sealed class TableManager
 		}
 		System.Collections.ArrayList keyNames = new System.Collections.ArrayList();
 		System.Collections.ArrayList updatableNames = new System.Collections.ArrayList();
-		TableManager.ColumnInfo[] array2 = this.columns;
-		for (int i = 0; i < array2.Length; i++)
+		for (int i = 0; i < this.columns.Length; i++)
 		{
-			TableManager.ColumnInfo column = array2[i];
+			TableManager.ColumnInfo column = this.columns[i];
 			if (column.IsKey)
 			{
 				keyNames.Add(column.ColumnName);
@@ -1020,10 +1012,9 @@ public sealed class TableManager
 	private void BuildUpdateCommand()
 	{
 		this.adapter.UpdateCommand.Parameters.Clear();
-		TableManager.ColumnInfo[] array = this.columns;
-		for (int i = 0; i < array.Length; i++)
+		for (int i = 0; i < this.columns.Length; i++)
 		{
-			TableManager.ColumnInfo column = array[i];
+			TableManager.ColumnInfo column = this.columns[i];
 			System.Data.Common.DbParameter dbParameter = DbFactory.CreateParameter(this.container);
 			if (column.IsUpdatable)
 			{
@@ -1034,10 +1025,9 @@ public sealed class TableManager
 				this.adapter.UpdateCommand.Parameters.Add(dbParameter);
 			}
 		}
-		array = this.columns;
-		for (int i = 0; i < array.Length; i++)
+		for (int i = 0; i < this.columns.Length; i++)
 		{
-			TableManager.ColumnInfo column = array[i];
+			TableManager.ColumnInfo column = this.columns[i];
 			System.Data.Common.DbParameter keyParameter = DbFactory.CreateParameter(this.container);
 			if (column.IsKey)
 			{
@@ -1051,10 +1041,9 @@ public sealed class TableManager
 		}
 		string setClause = string.Empty;
 		string whereClause = string.Empty;
-		array = this.columns;
-		for (int i = 0; i < array.Length; i++)
+		for (int i = 0; i < this.columns.Length; i++)
 		{
-			TableManager.ColumnInfo column = array[i];
+			TableManager.ColumnInfo column = this.columns[i];
 			string valuePlaceholder = string.Empty;
 			string keyPlaceholder = string.Empty;
 			switch (this.container)
@@ -1122,10 +1111,9 @@ public sealed class TableManager
 	private void BuildInsertCommand()
 	{
 		this.adapter.InsertCommand.Parameters.Clear();
-		TableManager.ColumnInfo[] array = this.columns;
-		for (int i = 0; i < array.Length; i++)
+		for (int i = 0; i < this.columns.Length; i++)
 		{
-			TableManager.ColumnInfo column = array[i];
+			TableManager.ColumnInfo column = this.columns[i];
 			System.Data.Common.DbParameter dbParameter = DbFactory.CreateParameter(this.container);
 			if (column.IsKey || column.IsUpdatable)
 			{
@@ -1138,10 +1126,9 @@ public sealed class TableManager
 		}
 		string columnList = string.Empty;
 		string valueList = string.Empty;
-		array = this.columns;
-		for (int i = 0; i < array.Length; i++)
+		for (int i = 0; i < this.columns.Length; i++)
 		{
-			TableManager.ColumnInfo column = array[i];
+			TableManager.ColumnInfo column = this.columns[i];
 			string placeholder = string.Empty;
 			switch (this.container)
 			{
@@ -1194,10 +1181,9 @@ public sealed class TableManager
 	private void BuildDeleteCommand()
 	{
 		this.adapter.DeleteCommand.Parameters.Clear();
-		TableManager.ColumnInfo[] array = this.columns;
-		for (int i = 0; i < array.Length; i++)
+		for (int i = 0; i < this.columns.Length; i++)
 		{
-			TableManager.ColumnInfo column = array[i];
+			TableManager.ColumnInfo column = this.columns[i];
 			System.Data.Common.DbParameter dbParameter = DbFactory.CreateParameter(this.container);
 			if (column.IsKey)
 			{
@@ -1210,10 +1196,9 @@ public sealed class TableManager
 			}
 		}
 		string whereClause = string.Empty;
-		array = this.columns;
-		for (int i = 0; i < array.Length; i++)
+		for (int i = 0; i < this.columns.Length; i++)
 		{
-			TableManager.ColumnInfo column = array[i];
+			TableManager.ColumnInfo column = this.columns[i];
 			string placeholder = string.Empty;
 			switch (this.container)
 			{

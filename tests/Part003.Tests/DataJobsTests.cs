@@ -24,7 +24,7 @@ using TableManager = part003::TableManager;
 /// <summary>
 /// The data jobs of 003's main window, each run from its menu on a database the test makes. Every
 /// grid and editor binds through TableManager, whose schema read is a hidden select
-/// (TableManager.cs:881); it fails, so LoadData answers false, no TableManager code throws and
+/// (TableManager.cs:875); it fails, so LoadData answers false, no TableManager code throws and
 /// those jobs stop in their Load, where they use the view they did not get.
 /// </summary>
 public class DataJobsTests : IDisposable
