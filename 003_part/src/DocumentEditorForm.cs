@@ -543,8 +543,8 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         {
             this.passwordTextBox.Focus();
         }
-        // A result of 0 reloads shared master data so other forms see the change.
-        if (e.GetResult() == 0)
+        // A Changed result reloads shared master data so other forms see the change.
+        if (e.GetResult() == ChangeState.Changed)
         {
             AppContext.ReloadData();
         }

@@ -727,8 +727,8 @@ public sealed class PageSearchForm : System.Windows.Forms.Form
 		{
 			nameTextBox.Focus();
 		}
-		// AppContext.ReloadData() is called only when GetResult() is 0.
-		if (e.GetResult() == 0)
+		// AppContext.ReloadData() is called only when GetResult() is Changed.
+		if (e.GetResult() == ChangeState.Changed)
 		{
 			AppContext.ReloadData();
 		}
