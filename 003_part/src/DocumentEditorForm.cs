@@ -195,8 +195,8 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         this.navigator.Location = new System.Drawing.Point(0, 0);
         this.navigator.Name = "navigator";
         this.navigator.SetRecordList(null);
-        this.navigator.SetCountText(StringResolver.GetString(-1511822409));
-        this.navigator.SetPositionText(StringResolver.GetString(-1511822409));
+        this.navigator.SetCountText(StringResolver.Resolve(-1511822409));
+        this.navigator.SetPositionText(StringResolver.Resolve(-1511822409));
         this.navigator.SetBaseFilter(string.Empty);
         this.navigator.SetFilterText(string.Empty);
         this.navigator.Size = new System.Drawing.Size(592, 25);
@@ -246,7 +246,7 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         sql = sql + " FROM " + tableName + " AS A";
         // Rows come back ordered by controller ID, so the list reads in ID order.
         sql = sql + " ORDER BY A.CONTROLLER_ID;";
-        string[] checkColumns = AppContext.GetFieldNames(tableName, StringResolver.GetString(-1511818599));
+        string[] checkColumns = AppContext.GetFieldNames(tableName, StringResolver.Resolve(-1511818599));
 
         navigator.Bind(AppContext.Container, AppContext.ConnectionString, tableName, checkColumns, sql);
         this.dataView = navigator.GetDataView();
@@ -300,7 +300,7 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         int firstId = 1;
         int maxId, nextId;
         string sql = "SELECT CONVERT(MAX(A.CONTROLLER_ID), 'System.Int64')";
-        sql = sql + StringResolver.GetString(-1511820194);
+        sql = sql + StringResolver.Resolve(-1511820194);
         sql = sql + " FROM " + tableName + " AS A;";
 
         // MAX over an empty table returns DBNull, so the first ID is 1.

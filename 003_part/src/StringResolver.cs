@@ -8,9 +8,4 @@ public static class StringResolver
     {
         return StringTable.Get(key);
     }
-
-    public static string GetString(int key)
-    {
-        return StringTable.Get(key);
-    }
 }
