@@ -515,11 +515,11 @@ public sealed partial class RecordNavigator : UserControl
             // Relocates the row by key after the reload, because the same row may sit at a
             // different index. If the key is gone, the old index is kept, clamped to the last row,
             // e.g. old position 9 with 7 rows left gives position 6.
-            int checkp = privivanDataManager.IndexOfKey(keyobj);
+            int keyIndex = privivanDataManager.IndexOfKey(keyobj);
 
-            if (0 <= checkp)
+            if (0 <= keyIndex)
             {
-                bmgMain.Position = checkp;
+                bmgMain.Position = keyIndex;
             }
             else
             {
@@ -744,11 +744,11 @@ public sealed partial class RecordNavigator : UserControl
                 dtvMain.Sort = string.Empty;
             }
 
-            int checkp = privivanDataManager.IndexOfKey(keyobj);
+            int keyIndex = privivanDataManager.IndexOfKey(keyobj);
 
-            if (0 <= checkp)
+            if (0 <= keyIndex)
             {
-                bmgMain.Position = checkp;
+                bmgMain.Position = keyIndex;
             }
             else
             {
@@ -1354,7 +1354,7 @@ public sealed partial class RecordNavigator : UserControl
 
     private void ControlBox_ItemClicked(object sender, ToolStripItemClickedEventArgs e)
     {
-        NavigationAction applevel;
+        NavigationAction action;
 
         // Dispatch is by index in the tool strip, so separators take 4, 8 and 10 and reordering
         // the designer items changes which action each button fires. The keyboard shortcuts route
@@ -1363,44 +1363,44 @@ public sealed partial class RecordNavigator : UserControl
         {
             case 0:
 
-                applevel = NavigationAction.First;
+                action = NavigationAction.First;
                 break;
 
             case 1:
 
-                applevel = NavigationAction.Previous;
+                action = NavigationAction.Previous;
                 break;
 
             case 2:
 
-                applevel = NavigationAction.Next;
+                action = NavigationAction.Next;
                 break;
 
             case 3:
 
-                applevel = NavigationAction.Last;
+                action = NavigationAction.Last;
                 break;
 
             // Index 4 and the other separators fall to the default and perform
             // NavigationAction.None, which still runs the save step in BeforeLocalEventAction.
             case 5:
 
-                applevel = NavigationAction.Add;
+                action = NavigationAction.Add;
                 break;
 
             case 6:
 
-                applevel = NavigationAction.Delete;
+                action = NavigationAction.Delete;
                 break;
 
             case 7:
 
-                applevel = NavigationAction.Update;
+                action = NavigationAction.Update;
                 break;
 
             case 9:
 
-                applevel = NavigationAction.Sort;
+                action = NavigationAction.Sort;
                 // The toggle is flipped before PerformAction, so DoSortExecute reads the new
                 // state: checked applies the sort expression, unchecked clears the sort.
                 btnFlOn.Checked = !btnFlOn.Checked;
@@ -1409,24 +1409,24 @@ public sealed partial class RecordNavigator : UserControl
 
             case 11:
 
-                applevel = NavigationAction.Filter;
+                action = NavigationAction.Filter;
                 break;
 
             case 12:
  
-                applevel = NavigationAction.ClearFilter;
+                action = NavigationAction.ClearFilter;
                 break;
 
             default:
 
-                applevel = NavigationAction.None;
+                action = NavigationAction.None;
                 break;
 
         }
 
 
 
-        PerformAction(applevel);
+        PerformAction(action);
     }
 
 
