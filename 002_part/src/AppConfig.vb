@@ -1,7 +1,6 @@
 ''' <summary>
 ''' Application state shared by every form: the settings and their XML file, the current
-''' connection, the postal-code database files and the master data of the open database. DbType,
-''' DbConn and DbPath are the same members under the names some callers use.
+''' connection, the postal-code database files and the master data of the open database.
 ''' </summary>
 Public NotInheritable Class AppConfig
 
@@ -35,39 +34,6 @@ Public NotInheritable Class AppConfig
     ''' </summary>
     Public Shared MasterData As DataSet
     Private Shared _masterDataSource As String
-
-    Public Shared ReadOnly Property DbType As Connection
-        Get
-            Return ConnectionType
-        End Get
-    End Property
-
-    Public Shared ReadOnly Property DbConn As String
-        Get
-            Return ConnectionString
-        End Get
-    End Property
-
-    Public Shared ReadOnly Property DbPath As String
-        Get
-            Return ConnectionString
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' The parameter list lives in the master database.
-    ''' </summary>
-    Public Shared ReadOnly Property ParaDbPath As Connection
-        Get
-            Return ConnectionType
-        End Get
-    End Property
-
-    Public Shared ReadOnly Property ParaDbOption As String
-        Get
-            Return ConnectionString
-        End Get
-    End Property
 
     ''' <summary>
     ''' Loads the master data unless it is already loaded from the current connection.

@@ -64,7 +64,7 @@ Public NotInheritable Class PageLayoutForm
     ''' </summary>
     Private Function Create_View() As Boolean
         '
-        Me.qzConvertor = New ReportQuery(AppConfig.DbType, AppConfig.DbPath)
+        Me.qzConvertor = New ReportQuery(AppConfig.ConnectionType, AppConfig.ConnectionString)
         ' Holds the select column list, not a condition. The last item joins two IDs as text under
         ' one alias, so 12 and 3 give "123".
         Dim where As String = "[" + Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.DepID

@@ -33,7 +33,7 @@ Public NotInheritable Class PrintPreviewForm
     Private mRefreshPrint As Boolean = True
 
     Private Function LoadPrintData() As Boolean
-        mFG = New ReportQuery(AppConfig.DbType, AppConfig.DbConn)
+        mFG = New ReportQuery(AppConfig.ConnectionType, AppConfig.ConnectionString)
         Dim xSelectCommand As String
         '
         ' Fill Print Data With Id & Last Name Grouped & Indexed

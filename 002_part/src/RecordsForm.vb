@@ -2,7 +2,7 @@ Partial Public NotInheritable Class RecordsForm
 
 #Region " パラメーター設定 "
 
-    Private io_Sql As TableAdapter = New TableAdapter(AppConfig.ParaDbPath, AppConfig.ParaDbOption, "ParamList")
+    Private io_Sql As TableAdapter = New TableAdapter(AppConfig.ConnectionType, AppConfig.ConnectionString, "ParamList")
     Private idv_ParamList As System.Data.DataView
 
     Public Sub New()
