@@ -103,12 +103,12 @@ Partial Public Class MainForm
         ' Get all editors
         editorsTable = New DataTable()
         dbQuery = StringTable.Get(-1499403297)
-        query.ExecuteQuery(editorsTable, dbQuery, False)
+        query.Fill(editorsTable, dbQuery, False)
 
         ' Get settings record
         settingsTable = New DataTable()
         dbQuery = StringTable.Get(-1499406297)
-        query.ExecuteQuery(settingsTable, dbQuery, False)
+        query.Fill(settingsTable, dbQuery, False)
 
         ' Get setting field values
         lastEditor = settingsTable.Rows(0)(StringTable.Get(-1499427339)).ToString()
@@ -624,7 +624,7 @@ Partial Public Class MainForm
         Dim isValid As Boolean
         Dim status As Boolean
         Dim dbQuery As String = StringTable.Get(-1499406297)
-        status = query.ExecuteQuery(settingsTable, dbQuery, True)
+        status = query.Fill(settingsTable, dbQuery, True)
         results.Record(status)
 
         If 0 < settingsTable.Rows.Count Then

@@ -78,7 +78,7 @@ Public NotInheritable Class PageLayoutForm
         where += "])+CStr([" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContRecID
         where += "]) AS [" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContID_R_ID + "]"
         '
-        If Me.qzConvertor.FillTable(Me.dt_Data, where, True) = False Then
+        If Me.qzConvertor.Fill(Me.dt_Data, where, True) = False Then
             Return False
         End If
         '

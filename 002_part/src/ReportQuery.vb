@@ -61,14 +61,6 @@ Public NotInheritable Class ReportQuery
         Return True
     End Function
 
-    Public Function ExecuteQuery(ByVal table As DataTable, ByVal sql As String, ByVal selfOpen As Boolean) As Boolean
-        Return Fill(table, sql, selfOpen)
-    End Function
-
-    Public Function FillTable(ByVal table As DataTable, ByVal sql As String, ByVal selfOpen As Boolean) As Boolean
-        Return Fill(table, sql, selfOpen)
-    End Function
-
     Public Function ExecuteNonQuery(ByVal sql As String, ByVal selfOpen As Boolean) As Boolean
         Try
             If selfOpen Then _connection.Open()
@@ -79,10 +71,6 @@ Public NotInheritable Class ReportQuery
             If selfOpen Then _connection.Close()
         End Try
         Return True
-    End Function
-
-    Public Function executeNonQuerySql(ByVal sql As String, ByVal selfOpen As Boolean) As Boolean
-        Return ExecuteNonQuery(sql, selfOpen)
     End Function
 
     Public Function Execute(ByVal sql As String, ByVal selfOpen As Boolean) As Boolean

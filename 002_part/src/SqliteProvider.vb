@@ -80,7 +80,7 @@ Public NotInheritable Class SqliteProvider
             ' VACUUM rebuilds the file to drop free pages; it runs on a new ReportQuery built from
             ' this connection string.
             Dim shrinkDB As New ReportQuery(Nothing, _connectionString)
-            shrinkDB.executeNonQuerySql("VACUUM;", True)
+            shrinkDB.ExecuteNonQuery("VACUUM;", True)
             result = True
         Catch
             result = False
