@@ -52,23 +52,6 @@ Public NotInheritable Class PageCalculator
         Return mGroupValue(page - 1)
     End Function
 
-    '--- The same values under the names PageLayoutForm uses ---
-    Public Function get_First_Page_Number() As Integer
-        Return GetPageCount()
-    End Function
-
-    Public Function get_Count_Stroki_Dannih(ByVal page As Integer) As Integer
-        Return GetPageRecordCount(page)
-    End Function
-
-    Public Function get_Zn_Progr_Rdr(ByVal page As Integer) As Integer
-        Return GetFirstRecordIndex(page)
-    End Function
-
-    Public Function get_Page_Title(ByVal page As Integer) As Object
-        Return GetPageGroupValue(page)
-    End Function
-
     Private Sub SetPageIndex(ByVal view As DataView, ByVal rowsPerPage As Integer, ByVal groupField As String)
         Dim pageIndex As Integer = 0
         Dim rowOnPage As Integer = 1

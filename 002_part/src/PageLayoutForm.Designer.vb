@@ -60,7 +60,7 @@ Partial Class PageLayoutForm
         Me.awPrintPreview1.HandCursorEnabled = True
         Me.awPrintPreview1.Location = New System.Drawing.Point(0, 0)
         Me.awPrintPreview1.Name = "xawPrintPreview1"
-        Me.awPrintPreview1.StartPage = 1.0!
+        Me.awPrintPreview1.PageCount = 1
         Me.awPrintPreview1.Size = New System.Drawing.Size(692, 466)
         Me.awPrintPreview1.TabIndex = 0
         '

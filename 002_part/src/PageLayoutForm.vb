@@ -230,7 +230,7 @@ Public NotInheritable Class PageLayoutForm
         ' Uses the same rectangle as the title but is right-aligned, so both fit on one line while
         ' the title stays short.
         pe.GetGraphics().DrawString(Str_Zgl, New Font("Tahoma", 7), brush, New RectangleF(15.0F, 15, 180.0F, 5.0F), sf_Rgt)
-        Str_Zgl = Me.Mtd_F_Show.get_Page_Title(Me.awPrintPreview1.CurrentPage).ToString()
+        Str_Zgl = Me.Mtd_F_Show.GetPageGroupValue(Me.awPrintPreview1.CurrentPage).ToString()
         pe.GetGraphics().DrawString(Str_Zgl, New Font("Tahoma", 11), Brushes.Black, New RectangleF(18.0F, 26.0F, 100.0F, 5.0F), sf_Lf)
 
         pe.GetGraphics().DrawString(Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.DepID, New Font("Tahoma", 9), Brushes.Black, New RectangleF(15.0F, 38.0F, 20.0F, 5.0F), sf_Bd_Rw)
@@ -239,9 +239,9 @@ Public NotInheritable Class PageLayoutForm
         pe.GetGraphics().DrawString(Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContNum, New Font("Tahoma", 9), Brushes.Black, New RectangleF(100.0F, 38.0F, 95.0F, 5.0F), sf_Bd_Rw)
 
         '
-        Dim k_Stroki As Int32 = Me.Mtd_F_Show.get_Count_Stroki_Dannih(Me.awPrintPreview1.CurrentPage)
+        Dim k_Stroki As Int32 = Me.Mtd_F_Show.GetPageRecordCount(Me.awPrintPreview1.CurrentPage)
         '
-        Dim Xxx_Stroki As Int32 = Me.Mtd_F_Show.get_Zn_Progr_Rdr(Me.awPrintPreview1.CurrentPage)
+        Dim Xxx_Stroki As Int32 = Me.Mtd_F_Show.GetFirstRecordIndex(Me.awPrintPreview1.CurrentPage)
         '
         For N_Lst = 1 To k_Stroki
             ' Cells are read by view index, so they follow the view's filter and sort, not the
@@ -298,8 +298,8 @@ Public NotInheritable Class PageLayoutForm
         '
         bln_Metody_Vxoda = False
         '
-        'Получение Начальной страници
-        Me.awPrintPreview1.StartPage = Me.Mtd_F_Show.get_First_Page_Number()
+        'Получение числа страниц
+        Me.awPrintPreview1.PageCount = Me.Mtd_F_Show.GetPageCount()
         Me.awPrintPreview1.Refresh()
         '
     End Sub
@@ -339,9 +339,9 @@ Public NotInheritable Class PageLayoutForm
     End Sub
 
     ''' <summary>
-    ''' Rebuilds PageCalculator only when flagged. StartPage is reset on every paint.
+    ''' Rebuilds PageCalculator only when flagged. PageCount is reset on every paint.
     ''' </summary>
-    Private Sub awPrintPreview1_xPaint(ByVal sender As Object, ByVal e As DrawEventArgs) Handles awPrintPreview1.xPaint
+    Private Sub awPrintPreview1_PagePrinted(ByVal sender As Object, ByVal e As DrawEventArgs) Handles awPrintPreview1.PagePrinted
         '
         If Me.bln_Metody_Vxoda Then
             '
@@ -355,8 +355,8 @@ Public NotInheritable Class PageLayoutForm
             End Select
             Me.bln_Metody_Vxoda = False
         End If
-        'Получение Начальной страници
-        Me.awPrintPreview1.StartPage = Me.Mtd_F_Show.get_First_Page_Number()
+        'Получение числа страниц
+        Me.awPrintPreview1.PageCount = Me.Mtd_F_Show.GetPageCount()
         'Печать страницы
         Me.Pint_Pge(e)
         '

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Shows one A4 page at a time. The page is drawn by the host's PagePrinted or xPaint handler in
+''' Shows one A4 page at a time. The page is drawn by the host's PagePrinted handler in
 ''' millimetres; the toolbar pages, zooms and prints, and in hand mode (context menu) the page is
 ''' dragged.
 ''' </summary>
@@ -7,11 +7,10 @@ Public NotInheritable Class PreviewControl
     Inherits System.Windows.Forms.UserControl
 
     ''' <summary>
-    ''' Both events are raised for every page, on screen and on paper, with the page number as
-    ''' level; the flag is True only when printing.
+    ''' Raised for every page, on screen and on paper, with the page number as level; the flag
+    ''' is True only when printing.
     ''' </summary>
     Public Event PagePrinted(ByVal sender As Object, ByVal e As DrawEventArgs)
-    Public Event xPaint(ByVal sender As Object, ByVal e As DrawEventArgs)
 
     '-- Designer Variables
     Private toolStrip1 As System.Windows.Forms.ToolStrip
@@ -170,18 +169,6 @@ Public NotInheritable Class PreviewControl
     End Property
 
     ''' <summary>
-    ''' PageLayoutForm's name for PageCount: it gives it the page count of its PageCalculator.
-    ''' </summary>
-    Public Property StartPage() As Single
-        Get
-            Return mPageCount
-        End Get
-        Set(ByVal value As Single)
-            PageCount = CInt(value)
-        End Set
-    End Property
-
-    ''' <summary>
     ''' Scale of the page on screen, 1 for real size; held between 0.2 and 5.
     ''' </summary>
     Public Property Zoom() As Single
@@ -269,7 +256,6 @@ Public NotInheritable Class PreviewControl
     Private Sub RaisePage(ByVal g As Graphics, ByVal printing As Boolean)
         Dim e As New DrawEventArgs(g, printing, mCurrentPage)
         RaiseEvent PagePrinted(Me, e)
-        RaiseEvent xPaint(Me, e)
     End Sub
 
     ''' <summary>
