@@ -6,11 +6,11 @@ Public NotInheritable Class PageLayoutForm
     Inherits Form
 
 #Region "Поля"
-    Private esi_Report As String
+    Private str_Report As String
 
-    Private qzConvertor As ReportQuery
+    Private report_Query As ReportQuery
 
-    Private Mtd_F_Show As PageCalculator
+    Private page_Calculator As PageCalculator
 
     Private dt_Data As New DataTable
 
@@ -21,7 +21,7 @@ Public NotInheritable Class PageLayoutForm
     Private dvw_Data As DataView = dt_Data.DefaultView
 
     ''' <summary>
-    ''' Rows per sheet. This sets both the row pitch drawn in Pint_Pge and the page split in
+    ''' Rows per sheet. This sets both the row pitch drawn in Print_Page and the page split in
     ''' PageCalculator, so changing it changes both.
     ''' </summary>
     Private int_Count_Stroki_Na_Lst As Int32 = 50
@@ -32,24 +32,24 @@ Public NotInheritable Class PageLayoutForm
     ''' True means PageCalculator must be rebuilt on the next paint. Load clears it after building
     ''' one, and toolbar clicks set it again because a filter change alters the row count.
     ''' </summary>
-    Private bln_Metody_Vxoda As Boolean = True
+    Private bln_Rebuild_Pages As Boolean = True
 
 #End Region
 
 #Region "Конструкторы"
 
     ''' <summary>
-    ''' r must equal one of the three report keys handled in Load and in the paint handler. s is a
-    ''' DataView RowFilter expression, and an empty string shows all rows.
+    ''' reportKey must equal one of the three report keys handled in Load and in the paint handler.
+    ''' filter is a DataView RowFilter expression, and an empty string shows all rows.
     ''' </summary>
-    Public Sub New(ByVal r As String, ByVal s As String)
+    Public Sub New(ByVal reportKey As String, ByVal filter As String)
 
         ' This call is required by the designer.
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        Me.esi_Report = r
-        Me.str_Filtr = s
+        Me.str_Report = reportKey
+        Me.str_Filtr = filter
 
     End Sub
 
@@ -64,21 +64,20 @@ Public NotInheritable Class PageLayoutForm
     ''' </summary>
     Private Function Create_View() As Boolean
         '
-        Me.qzConvertor = New ReportQuery(AppConfig.ConnectionType, AppConfig.ConnectionString)
-        ' Holds the select column list, not a condition. The last item joins two IDs as text under
-        ' one alias, so 12 and 3 give "123".
-        Dim where As String = "[" + Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.DepID
-        where += "],[" + Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.DepName
-        where += "],[" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContID
-        where += "],[" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContNum
-        where += "],[" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContDate
-        where += "],[" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContDate
-        where += "],[" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContStatus
-        where += "],CStr([" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContID
-        where += "])+CStr([" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContRecID
-        where += "]) AS [" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContID_R_ID + "]"
+        Me.report_Query = New ReportQuery(AppConfig.ConnectionType, AppConfig.ConnectionString)
+        ' The last item joins two IDs as text under one alias, so 12 and 3 give "123".
+        Dim columnList As String = "[" + Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.DepID
+        columnList += "],[" + Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.DepName
+        columnList += "],[" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContID
+        columnList += "],[" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContNum
+        columnList += "],[" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContDate
+        columnList += "],[" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContDate
+        columnList += "],[" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContStatus
+        columnList += "],CStr([" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContID
+        columnList += "])+CStr([" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContRecID
+        columnList += "]) AS [" + Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContID_R_ID + "]"
         '
-        If Me.qzConvertor.Fill(Me.dt_Data, where, True) = False Then
+        If Me.report_Query.Fill(Me.dt_Data, columnList, True) = False Then
             Return False
         End If
         '
@@ -127,7 +126,7 @@ Public NotInheritable Class PageLayoutForm
         '
         Dim Str_Sort As String = String.Empty
         ' The sort key has the form "Field ASC" and depends on the report type.
-        Select Case Me.esi_Report
+        Select Case Me.str_Report
             Case Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.FieldNameDep
                 Str_Sort += Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.FieldNameDepName
             Case Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContRef
@@ -146,7 +145,7 @@ Public NotInheritable Class PageLayoutForm
     ''' Draws one sheet. Coordinates use the same unit as the 297 page height, and the table spans x
     ''' 15 to 195.
     ''' </summary>
-    Private Sub Pint_Pge(ByVal pe As DrawEventArgs)
+    Private Sub Print_Page(ByVal pe As DrawEventArgs)
         '
         Dim brush As New SolidBrush(Color.Black)
         Dim N_Lst As Int32
@@ -230,7 +229,7 @@ Public NotInheritable Class PageLayoutForm
         ' Uses the same rectangle as the title but is right-aligned, so both fit on one line while
         ' the title stays short.
         pe.GetGraphics().DrawString(Str_Zgl, New Font("Tahoma", 7), brush, New RectangleF(15.0F, 15, 180.0F, 5.0F), sf_Rgt)
-        Str_Zgl = Me.Mtd_F_Show.GetPageGroupValue(Me.awPrintPreview1.CurrentPage).ToString()
+        Str_Zgl = Me.page_Calculator.GetPageGroupValue(Me.awPrintPreview1.CurrentPage).ToString()
         pe.GetGraphics().DrawString(Str_Zgl, New Font("Tahoma", 11), Brushes.Black, New RectangleF(18.0F, 26.0F, 100.0F, 5.0F), sf_Lf)
 
         pe.GetGraphics().DrawString(Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.DepID, New Font("Tahoma", 9), Brushes.Black, New RectangleF(15.0F, 38.0F, 20.0F, 5.0F), sf_Bd_Rw)
@@ -239,28 +238,26 @@ Public NotInheritable Class PageLayoutForm
         pe.GetGraphics().DrawString(Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContNum, New Font("Tahoma", 9), Brushes.Black, New RectangleF(100.0F, 38.0F, 95.0F, 5.0F), sf_Bd_Rw)
 
         '
-        Dim k_Stroki As Int32 = Me.Mtd_F_Show.GetPageRecordCount(Me.awPrintPreview1.CurrentPage)
+        Dim k_Stroki As Int32 = Me.page_Calculator.GetPageRecordCount(Me.awPrintPreview1.CurrentPage)
         '
-        Dim Xxx_Stroki As Int32 = Me.Mtd_F_Show.GetFirstRecordIndex(Me.awPrintPreview1.CurrentPage)
+        Dim rowIndex As Int32 = Me.page_Calculator.GetFirstRecordIndex(Me.awPrintPreview1.CurrentPage)
         '
         For N_Lst = 1 To k_Stroki
             ' Cells are read by view index, so they follow the view's filter and sort, not the
             ' table order.
-            Str_Zgl = Me.dvw_Data(Xxx_Stroki).Item(Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.Composit_ID).ToString
+            Str_Zgl = Me.dvw_Data(rowIndex).Item(Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.Composit_ID).ToString
             pe.GetGraphics().DrawString(Str_Zgl, New Font("Tahoma", 9), Brushes.Black, New RectangleF(17.0F, Ar_Hgs(N_Lst) + 1.0F, 18.0F, 5.0F), sf_Lf)
-            Str_Zgl = Me.dvw_Data.Item(Xxx_Stroki).Item(Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.DepName).ToString
+            Str_Zgl = Me.dvw_Data.Item(rowIndex).Item(Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.DepName).ToString
             pe.GetGraphics().DrawString(Str_Zgl, New Font("Tahoma", 9), Brushes.Black, New RectangleF(37.0F, Ar_Hgs(N_Lst) + 1.0F, 38.0F, 5.0F), sf_Lf)
-            Str_Zgl = "Д:" + Me.dvw_Data(Xxx_Stroki).Item(Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContID).ToString
+            Str_Zgl = "Д:" + Me.dvw_Data(rowIndex).Item(Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContID).ToString
             pe.GetGraphics().DrawString(Str_Zgl, New Font("Tahoma", 9), Brushes.Black, New RectangleF(77.0F, Ar_Hgs(N_Lst) + 1.0F, 23.0F, 5.0F), sf_Lf)
-            Str_Zgl = Me.dvw_Data(Xxx_Stroki).Item(Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContNum).ToString + " " + Me.dvw_Data(Xxx_Stroki).Item(Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContDate).ToString
+            Str_Zgl = Me.dvw_Data(rowIndex).Item(Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContNum).ToString + " " + Me.dvw_Data(rowIndex).Item(Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.ContDate).ToString
             pe.GetGraphics().DrawString(Str_Zgl, New Font("Tahoma", 9), Brushes.Black, New RectangleF(102.0F, Ar_Hgs(N_Lst) + 1.0F, 93.0F, 5.0F), sf_Lf)
-            Xxx_Stroki += 1
+            rowIndex += 1
         Next
         '
-        Dim Kol_St As Int32 = Me.awPrintPreview1.CurrentPage
-        Dim K_k As Int32 = Me.awPrintPreview1.PageCount
         '
-        Str_Zgl = Kol_St.ToString + "Из  " + K_k.ToString
+        Str_Zgl = Me.awPrintPreview1.CurrentPage.ToString + "Из  " + Me.awPrintPreview1.PageCount.ToString
         pe.GetGraphics().DrawString(Str_Zgl, New Font("Tahoma", 8.5!), Brushes.Black, New RectangleF(15.0F, 282.0F, 180.0F, 5.0F), sf_Bd_Rw)
         '
     End Sub
@@ -274,7 +271,7 @@ Public NotInheritable Class PageLayoutForm
     ''' Order matters here. Data is loaded before PageCalculator is built, and the flag is cleared
     ''' only after that, so the first paint does not rebuild it.
     ''' </summary>
-    Private Sub qbPrintPreview_Form_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub PageLayoutForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         '
         Me.awPrintPreview1.HandCursorEnabled = AppConfig.Settings.HandCursorEnabled
         Dim Mng_F As New WindowLayoutSettings()
@@ -284,22 +281,22 @@ Public NotInheritable Class PageLayoutForm
         'Получаем данные текущей таблици.
         Create_View()
         '
-        Select Case Me.esi_Report
+        Select Case Me.str_Report
             Case Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.FieldNameDep
                 Text = "Печать по отделю"
-                Me.Mtd_F_Show = New PageCalculator(Me.dvw_Data, Me.int_Count_Stroki_Na_Lst, Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.DepID)
+                Me.page_Calculator = New PageCalculator(Me.dvw_Data, Me.int_Count_Stroki_Na_Lst, Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.DepID)
             Case Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContRef
                 Text = "Печать по деп/договорам"
-                Me.Mtd_F_Show = New PageCalculator(Me.dvw_Data, Me.int_Count_Stroki_Na_Lst, Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContDate)
+                Me.page_Calculator = New PageCalculator(Me.dvw_Data, Me.int_Count_Stroki_Na_Lst, Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContDate)
             Case Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContHist
                 Text = "Печать по дате"
-                Me.Mtd_F_Show = New PageCalculator(Me.dvw_Data, Me.int_Count_Stroki_Na_Lst, Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContStatus)
+                Me.page_Calculator = New PageCalculator(Me.dvw_Data, Me.int_Count_Stroki_Na_Lst, Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContStatus)
         End Select
         '
-        bln_Metody_Vxoda = False
+        bln_Rebuild_Pages = False
         '
         'Получение числа страниц
-        Me.awPrintPreview1.PageCount = Me.Mtd_F_Show.GetPageCount()
+        Me.awPrintPreview1.PageCount = Me.page_Calculator.GetPageCount()
         Me.awPrintPreview1.Refresh()
         '
     End Sub
@@ -307,7 +304,7 @@ Public NotInheritable Class PageLayoutForm
     ''' <summary>
     ''' Saves the hand-cursor choice and window layout that Load restores.
     ''' </summary>
-    Private Sub qbPrintPreview_Form_FormunClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub PageLayoutForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         AppConfig.Settings.HandCursorEnabled = Me.awPrintPreview1.HandCursorEnabled
         Dim Mng_F As New WindowLayoutSettings()
         Mng_F.SaveWindowPosition(Me)
@@ -321,17 +318,17 @@ Public NotInheritable Class PageLayoutForm
     ''' </summary>
     Private Sub toolStrip1_ItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles toolStrip1.ItemClicked
         '
-        Me.bln_Metody_Vxoda = True
+        Me.bln_Rebuild_Pages = True
         '
         Select Case Me.toolStrip1.Items.IndexOf(e.ClickedItem)
             Case 0
                 dvw_Data.RowFilter = String.Empty
 
             Case 1
-                Dim pmr As New RowFilterDialog(Me.dvw_Data)
+                Dim dialog As New RowFilterDialog(Me.dvw_Data)
                 ' ShowDialog blocks until the dialog closes, so the Refresh below runs afterwards.
-                pmr.ShowDialog(Me)
-                pmr.Dispose()
+                dialog.ShowDialog(Me)
+                dialog.Dispose()
                 '
         End Select
         Me.awPrintPreview1.Refresh()
@@ -343,22 +340,22 @@ Public NotInheritable Class PageLayoutForm
     ''' </summary>
     Private Sub awPrintPreview1_PagePrinted(ByVal sender As Object, ByVal e As DrawEventArgs) Handles awPrintPreview1.PagePrinted
         '
-        If Me.bln_Metody_Vxoda Then
+        If Me.bln_Rebuild_Pages Then
             '
-            Select Case Me.esi_Report
+            Select Case Me.str_Report
                 Case Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.FieldNameDep
-                    Me.Mtd_F_Show = New PageCalculator(Me.dvw_Data, Me.int_Count_Stroki_Na_Lst, Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.DepID)
+                    Me.page_Calculator = New PageCalculator(Me.dvw_Data, Me.int_Count_Stroki_Na_Lst, Catalog_SolvaZo.Catalog_Main.FieldTitleSchema.DepID)
                 Case Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContRef
-                    Me.Mtd_F_Show = New PageCalculator(Me.dvw_Data, Me.int_Count_Stroki_Na_Lst, Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContDate)
+                    Me.page_Calculator = New PageCalculator(Me.dvw_Data, Me.int_Count_Stroki_Na_Lst, Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContDate)
                 Case Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.FieldNameDepContHist
-                    Me.Mtd_F_Show = New PageCalculator(Me.dvw_Data, Me.int_Count_Stroki_Na_Lst, Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContStatus)
+                    Me.page_Calculator = New PageCalculator(Me.dvw_Data, Me.int_Count_Stroki_Na_Lst, Catalog_SolvaZo.Catalog_Deatail.FieldTitleSchema.DepContStatus)
             End Select
-            Me.bln_Metody_Vxoda = False
+            Me.bln_Rebuild_Pages = False
         End If
         'Получение числа страниц
-        Me.awPrintPreview1.PageCount = Me.Mtd_F_Show.GetPageCount()
+        Me.awPrintPreview1.PageCount = Me.page_Calculator.GetPageCount()
         'Печать страницы
-        Me.Pint_Pge(e)
+        Me.Print_Page(e)
         '
 
     End Sub

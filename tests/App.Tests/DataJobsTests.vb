@@ -154,7 +154,7 @@ Public Class DataJobsTests
     ''' <summary>
     ''' When their fill fails, the previews open with no rows: the listing without its tables
     ''' (PrintPreviewForm.vb:46), and a report under one of the form's own keys at its column list
-    ''' (PageLayoutForm.vb:77).
+    ''' (PageLayoutForm.vb:80).
     ''' </summary>
     <Fact>
     Public Sub PreviewsAreEmptyWhenTheirFillFails()
@@ -172,8 +172,8 @@ Public Class DataJobsTests
     End Sub
 
     ''' <summary>
-    ''' Stops at PageLayoutForm.vb:77, its select being a bare column list that names no table, and
-    ''' then throws at 301: the hidden report key matches none of the three reports.
+    ''' Stops at PageLayoutForm.vb:80, its select being a bare column list that names no table, and
+    ''' then throws at 299: the hidden report key matches none of the three reports.
     ''' </summary>
     <Fact>
     Public Sub GroupedReportStopsAtItsColumnList()
@@ -182,7 +182,7 @@ Public Class DataJobsTests
 
             Click("menuPreview02")
 
-            AssertThrownIn(Of NullReferenceException)("PageLayoutForm.qbPrintPreview_Form_Load")
+            AssertThrownIn(Of NullReferenceException)("PageLayoutForm.PageLayoutForm_Load")
         End Using
     End Sub
 

@@ -215,7 +215,7 @@ Public Class PointEditorTests
 
     ''' <summary>
     ''' The listing preview stops where it does from the Preview menu (PrintPreviewForm.vb:57); the
-    ''' grouped indexes of the drop-down stop at PageLayoutForm.vb:77 and then 301, their keys
+    ''' grouped indexes of the drop-down stop at PageLayoutForm.vb:80 and then 299, their keys
     ''' matching none of the reports.
     ''' </summary>
     <Fact>
@@ -227,7 +227,7 @@ Public Class PointEditorTests
 
         thrown.Clear()
         ClickEditor("toolStripMenuItemDialupIndex")
-        AssertThrownIn(Of NullReferenceException)("PageLayoutForm.qbPrintPreview_Form_Load")
+        AssertThrownIn(Of NullReferenceException)("PageLayoutForm.PageLayoutForm_Load")
     End Sub
 
     ''' <summary>

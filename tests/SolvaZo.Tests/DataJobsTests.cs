@@ -159,7 +159,7 @@ public class DataJobsTests : SolvaZoSession
         Click("detail1MenuItem");
 
         Assert.IsType<PageLayoutForm>(Assert.Single(form.MdiChildren));
-        AssertThrownIn<NullReferenceException>("PageLayoutForm.qbPrintPreview_Form_Load");
+        AssertThrownIn<NullReferenceException>("PageLayoutForm.PageLayoutForm_Load");
     }
 
     /// <summary>

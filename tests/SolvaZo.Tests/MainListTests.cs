@@ -381,7 +381,7 @@ public class MainListTests : SolvaZoSession
 
         thrown.Clear();
         ClickList("miSearchNewOpen");
-        AssertThrownIn<NullReferenceException>("PageLayoutForm.qbPrintPreview_Form_Load");
+        AssertThrownIn<NullReferenceException>("PageLayoutForm.PageLayoutForm_Load");
         Assert.Contains(form.MdiChildren, child => child is PageLayoutForm && (string)child.Tag == "EditorNew");
     }
 }
