@@ -15,7 +15,7 @@ Public NotInheritable Class PrintPreviewForm
     End Sub
 
     '-- My Variables
-    Private mFG As ReportQuery
+    Private mQuery As ReportQuery
     Private mPrint As PageCalculator
     Private mdtPrint As New DataTable
     ''' <summary>
@@ -33,7 +33,7 @@ Public NotInheritable Class PrintPreviewForm
     Private mRefreshPrint As Boolean = True
 
     Private Function LoadPrintData() As Boolean
-        mFG = New ReportQuery(AppConfig.ConnectionType, AppConfig.ConnectionString)
+        mQuery = New ReportQuery(AppConfig.ConnectionType, AppConfig.ConnectionString)
         Dim xSelectCommand As String
         '
         ' Fill Print Data With Id & Last Name Grouped & Indexed
@@ -47,7 +47,7 @@ Public NotInheritable Class PrintPreviewForm
         xSelectCommand += "LEFT JOIN lkReligion As r On r.Id = m.ReligionId "
         xSelectCommand += "LEFT JOIN ReligionAffiliation As ra On ra.PersonId = m.Id"
         '
-        If mFG.Fill(mdtPrint, xSelectCommand, True) = False Then
+        If mQuery.Fill(mdtPrint, xSelectCommand, True) = False Then
             ' On failure the expression columns, filter and sort are never set up and mdvPrint
             ' stays the empty table's view.
             Return False
@@ -91,30 +91,30 @@ Public NotInheritable Class PrintPreviewForm
         Return True
     End Function
 
-    Private Sub Print_Preview_PagePrint(ByVal ps As DrawEventArgs)
+    Private Sub Print_Preview_PagePrint(ByVal e As DrawEventArgs)
 
-        Dim pn As New SolidBrush(Color.Black)
+        Dim brush As New SolidBrush(Color.Black)
 
-        Dim pnER As New Pen(Color.Black, 0.1F)
-        Dim pnRV As New Pen(Color.Black, 0.2F)
-        Dim pnTL As New Pen(Color.Black, 0.3F)
+        Dim penThin As New Pen(Color.Black, 0.1F)
+        Dim penMedium As New Pen(Color.Black, 0.2F)
+        Dim penThick As New Pen(Color.Black, 0.3F)
 
         Dim sf As New StringFormat
         Dim sfc As New StringFormat
         Dim sflr As New StringFormat
-        Dim sf3 As New StringFormat
+        Dim sfWrap As New StringFormat
 
         ''Set alignment
         sf.Alignment = StringAlignment.Near
         sfc.Alignment = StringAlignment.Center
         sflr.Alignment = StringAlignment.Far
 
-        ' NoWrap keeps each value on its single 5-high row; only sf3 uses LineLimit, so the Dsm
+        ' NoWrap keeps each value on its single 5-high row; only sfWrap uses LineLimit, so the Dsm
         ' value can wrap within its 14-high cell while showing whole lines only.
         sf.FormatFlags = StringFormatFlags.NoWrap
         sfc.FormatFlags = StringFormatFlags.NoWrap
         sflr.FormatFlags = StringFormatFlags.NoWrap
-        sf3.FormatFlags = StringFormatFlags.LineLimit
+        sfWrap.FormatFlags = StringFormatFlags.LineLimit
 
         Dim A4_height As Single = 297
         Dim top As Single = 27
@@ -129,110 +129,108 @@ Public NotInheritable Class PrintPreviewForm
         Dim verPosition(mNumRecordsPerPage) As Single
         Dim verSpace As Integer
 
-        Dim iv As Integer
+        Dim box As Integer
         Dim iRecord As Integer
-        Dim pdcs As String
-        Dim ipg As Integer
+        Dim printText As String
+        Dim recordCount As Integer
         '
         For verSpace = 1 To mNumRecordsPerPage Step 1
             ' For example, section 3 starts at 27 + 49.8 * 2 = 126.6.
             verPosition(verSpace) = top + sectionHeight * (verSpace - 1)
         Next verSpace
         '
-        pdcs = "Associate Listing"
-        ps.GetGraphics().DrawString(pdcs, New Font("Arial", 12), pn, New RectangleF(15, 15, 180, 5), sfc)
-        pdcs = "Issued: " + DateTime.Now.ToString("d")
+        printText = "Associate Listing"
+        e.GetGraphics().DrawString(printText, New Font("Arial", 12), brush, New RectangleF(15, 15, 180, 5), sfc)
+        printText = "Issued: " + DateTime.Now.ToString("d")
         ' Shares the title's rectangle; far alignment puts the date at the right while the title
         ' stays centred.
-        ps.GetGraphics().DrawString(pdcs, New Font("Arial", 7), pn, New RectangleF(15, 15, 180, 5), sflr)
-        ps.GetGraphics().DrawLine(pnRV, 15, 24, 195, 24)
+        e.GetGraphics().DrawString(printText, New Font("Arial", 7), brush, New RectangleF(15, 15, 180, 5), sflr)
+        e.GetGraphics().DrawLine(penMedium, 15, 24, 195, 24)
 
-        ipg = mPrint.GetPageRecordCount(awPrintPreview1.CurrentPage)
+        recordCount = mPrint.GetPageRecordCount(awPrintPreview1.CurrentPage)
         iRecord = mPrint.GetFirstRecordIndex(awPrintPreview1.CurrentPage)
 
         ' iRecord indexes the view, not the table, and advances once per box, so records follow
         ' the view's filter and sort order.
-        For iv = 1 To ipg Step 1
+        For box = 1 To recordCount Step 1
             '
             ' === Write Records Left ===
             '
-            ps.GetGraphics().DrawRectangle(pnER, 17.5F, verPosition(iv) + 2, 175, 45)
+            e.GetGraphics().DrawRectangle(penThin, 17.5F, verPosition(box) + 2, 175, 45)
             '
-            ps.GetGraphics().DrawLine(pnER, 17.5F, verPosition(iv) + 7, 192.5F, verPosition(iv) + 7)
+            e.GetGraphics().DrawLine(penThin, 17.5F, verPosition(box) + 7, 192.5F, verPosition(box) + 7)
             ' Rules every 5 units frame the 5-high text rows, which start at +3.
-            ps.GetGraphics().DrawLine(pnER, 17.5F, verPosition(iv) + 12, 192.5F, verPosition(iv) + 12)
-            ps.GetGraphics().DrawLine(pnER, 17.5F, verPosition(iv) + 17, 192.5F, verPosition(iv) + 17)
-            ps.GetGraphics().DrawLine(pnER, 17.5F, verPosition(iv) + 22, 192.5F, verPosition(iv) + 22)
+            e.GetGraphics().DrawLine(penThin, 17.5F, verPosition(box) + 12, 192.5F, verPosition(box) + 12)
+            e.GetGraphics().DrawLine(penThin, 17.5F, verPosition(box) + 17, 192.5F, verPosition(box) + 17)
+            e.GetGraphics().DrawLine(penThin, 17.5F, verPosition(box) + 22, 192.5F, verPosition(box) + 22)
             '
-            ps.GetGraphics().DrawLine(pnER, 105, verPosition(iv) + 27, 192.5F, verPosition(iv) + 27)
+            e.GetGraphics().DrawLine(penThin, 105, verPosition(box) + 27, 192.5F, verPosition(box) + 27)
             '
-            ps.GetGraphics().DrawLine(pnER, 17.5F, verPosition(iv) + 32, 192.5F, verPosition(iv) + 32)
+            e.GetGraphics().DrawLine(penThin, 17.5F, verPosition(box) + 32, 192.5F, verPosition(box) + 32)
             '
-            ps.GetGraphics().DrawLine(pnER, 17.5F, verPosition(iv) + 37, 105, verPosition(iv) + 37)
+            e.GetGraphics().DrawLine(penThin, 17.5F, verPosition(box) + 37, 105, verPosition(box) + 37)
             ' Only the left half is split at +37 and +42 for S1 and S2; on the right, Dsm fills
             ' +32 to +47 in one cell.
-            ps.GetGraphics().DrawLine(pnER, 17.5F, verPosition(iv) + 42, 105, verPosition(iv) + 42)
+            e.GetGraphics().DrawLine(penThin, 17.5F, verPosition(box) + 42, 105, verPosition(box) + 42)
             '
-            ps.GetGraphics().DrawLine(pnER, 37.5F, verPosition(iv) + 2, 37.5F, verPosition(iv) + 47)
+            e.GetGraphics().DrawLine(penThin, 37.5F, verPosition(box) + 2, 37.5F, verPosition(box) + 47)
             '
-            ps.GetGraphics().DrawLine(pnER, 105, verPosition(iv) + 2, 105, verPosition(iv) + 47)
+            e.GetGraphics().DrawLine(penThin, 105, verPosition(box) + 2, 105, verPosition(box) + 47)
             ' The 37.5 and 125 rules close the 20-wide label columns at 17.5 and 105; the 105 rule
             ' divides the left and right halves.
-            ps.GetGraphics().DrawLine(pnER, 125, verPosition(iv) + 2, 125, verPosition(iv) + 47)
+            e.GetGraphics().DrawLine(penThin, 125, verPosition(box) + 2, 125, verPosition(box) + 47)
             '
             ' === Left Records First Names ===
             '
-            ps.GetGraphics().DrawString("Id", New Font("Arial", 9), pn, New RectangleF(17.5F, verPosition(iv) + 3, 20, 5), sfc)
-            ps.GetGraphics().DrawString("Last Name", New Font("Arial", 9), pn, New RectangleF(17.5F, verPosition(iv) + 8, 20, 5), sfc)
-            ps.GetGraphics().DrawString("First Name", New Font("Arial", 9), pn, New RectangleF(17.5F, verPosition(iv) + 13, 20, 5), sfc)
-            ps.GetGraphics().DrawString("Middle Name", New Font("Arial", 9), pn, New RectangleF(17.5F, verPosition(iv) + 18, 20, 5), sfc)
+            e.GetGraphics().DrawString("Id", New Font("Arial", 9), brush, New RectangleF(17.5F, verPosition(box) + 3, 20, 5), sfc)
+            e.GetGraphics().DrawString("Last Name", New Font("Arial", 9), brush, New RectangleF(17.5F, verPosition(box) + 8, 20, 5), sfc)
+            e.GetGraphics().DrawString("First Name", New Font("Arial", 9), brush, New RectangleF(17.5F, verPosition(box) + 13, 20, 5), sfc)
+            e.GetGraphics().DrawString("Middle Name", New Font("Arial", 9), brush, New RectangleF(17.5F, verPosition(box) + 18, 20, 5), sfc)
             ' No rule at +27 on the left, so "Birth" at +25.5 sits centred across the two rows
             ' from +22 to +32.
-            ps.GetGraphics().DrawString("Birth", New Font("Arial", 9), pn, New RectangleF(17.5F, verPosition(iv) + 25.5F, 20, 5), sfc)
-            ps.GetGraphics().DrawString("S0", New Font("Arial", 9), pn, New RectangleF(17.5F, verPosition(iv) + 33, 20, 5), sfc)
-            ps.GetGraphics().DrawString("S1", New Font("Arial", 9), pn, New RectangleF(17.5F, verPosition(iv) + 38, 20, 5), sfc)
-            ps.GetGraphics().DrawString("S2", New Font("Arial", 9), pn, New RectangleF(17.5F, verPosition(iv) + 43, 20, 5), sfc)
+            e.GetGraphics().DrawString("Birth", New Font("Arial", 9), brush, New RectangleF(17.5F, verPosition(box) + 25.5F, 20, 5), sfc)
+            e.GetGraphics().DrawString("S0", New Font("Arial", 9), brush, New RectangleF(17.5F, verPosition(box) + 33, 20, 5), sfc)
+            e.GetGraphics().DrawString("S1", New Font("Arial", 9), brush, New RectangleF(17.5F, verPosition(box) + 38, 20, 5), sfc)
+            e.GetGraphics().DrawString("S2", New Font("Arial", 9), brush, New RectangleF(17.5F, verPosition(box) + 43, 20, 5), sfc)
             '
             ' === Left Records Second Names ===
             '
-            ps.GetGraphics().DrawString("BC", New Font("Arial", 9), pn, New RectangleF(105, verPosition(iv) + 3, 20, 5), sfc)
-            ps.GetGraphics().DrawString("SP", New Font("Arial", 9), pn, New RectangleF(105, verPosition(iv) + 8, 20, 5), sfc)
-            ps.GetGraphics().DrawString("DP", New Font("Arial", 9), pn, New RectangleF(105, verPosition(iv) + 13, 20, 5), sfc)
-            ps.GetGraphics().DrawString("GP", New Font("Arial", 9), pn, New RectangleF(105, verPosition(iv) + 18, 20, 5), sfc)
-            ps.GetGraphics().DrawString("DOE", New Font("Arial", 9), pn, New RectangleF(105, verPosition(iv) + 23, 20, 5), sfc)
-            ps.GetGraphics().DrawString("MG", New Font("Arial", 9), pn, New RectangleF(105, verPosition(iv) + 28, 20, 5), sfc)
-            ps.GetGraphics().DrawString("DSM", New Font("Arial", 9), pn, New RectangleF(105, verPosition(iv) + 38, 20, 5), sfc)
+            e.GetGraphics().DrawString("BC", New Font("Arial", 9), brush, New RectangleF(105, verPosition(box) + 3, 20, 5), sfc)
+            e.GetGraphics().DrawString("SP", New Font("Arial", 9), brush, New RectangleF(105, verPosition(box) + 8, 20, 5), sfc)
+            e.GetGraphics().DrawString("DP", New Font("Arial", 9), brush, New RectangleF(105, verPosition(box) + 13, 20, 5), sfc)
+            e.GetGraphics().DrawString("GP", New Font("Arial", 9), brush, New RectangleF(105, verPosition(box) + 18, 20, 5), sfc)
+            e.GetGraphics().DrawString("DOE", New Font("Arial", 9), brush, New RectangleF(105, verPosition(box) + 23, 20, 5), sfc)
+            e.GetGraphics().DrawString("MG", New Font("Arial", 9), brush, New RectangleF(105, verPosition(box) + 28, 20, 5), sfc)
+            e.GetGraphics().DrawString("DSM", New Font("Arial", 9), brush, New RectangleF(105, verPosition(box) + 38, 20, 5), sfc)
             '
             ' === Left Records Values ===
             '
-            pdcs = mdvPrint(iRecord)("Id").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 3, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("LastName").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 8, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("FirstName").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 13, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("MiddleName").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 18, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("BirthYear").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 23, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("BirthMonth").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 28, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("S0").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 33, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("S1").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 38, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("S2").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(39, verPosition(iv) + 43, 65, 5), sf)
+            printText = mdvPrint(iRecord)("Id").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(39, verPosition(box) + 3, 65, 5), sf)
+            printText = mdvPrint(iRecord)("LastName").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(39, verPosition(box) + 8, 65, 5), sf)
+            printText = mdvPrint(iRecord)("FirstName").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(39, verPosition(box) + 13, 65, 5), sf)
+            printText = mdvPrint(iRecord)("MiddleName").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(39, verPosition(box) + 18, 65, 5), sf)
+            printText = mdvPrint(iRecord)("BirthYear").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(39, verPosition(box) + 23, 65, 5), sf)
+            printText = mdvPrint(iRecord)("BirthMonth").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(39, verPosition(box) + 28, 65, 5), sf)
+            printText = mdvPrint(iRecord)("S0").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(39, verPosition(box) + 33, 65, 5), sf)
+            printText = mdvPrint(iRecord)("S1").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(39, verPosition(box) + 38, 65, 5), sf)
+            printText = mdvPrint(iRecord)("S2").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(39, verPosition(box) + 43, 65, 5), sf)
             '
-            pdcs = mdvPrint(iRecord)("Bc").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(126.5F, verPosition(iv) + 3, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("Sp").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(126.5F, verPosition(iv) + 8, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("Dp").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(126.5F, verPosition(iv) + 13, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("Gp").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(126.5F, verPosition(iv) + 18, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("Doe").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(126.5F, verPosition(iv) + 23, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("Mg").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(126.5F, verPosition(iv) + 28, 65, 5), sf)
-            pdcs = mdvPrint(iRecord)("Dsm").ToString() : ps.GetGraphics().DrawString(pdcs, New Font("Arial", 9), pn, New RectangleF(126.5F, verPosition(iv) + 33, 65, 14), sf3)
+            printText = mdvPrint(iRecord)("Bc").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(126.5F, verPosition(box) + 3, 65, 5), sf)
+            printText = mdvPrint(iRecord)("Sp").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(126.5F, verPosition(box) + 8, 65, 5), sf)
+            printText = mdvPrint(iRecord)("Dp").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(126.5F, verPosition(box) + 13, 65, 5), sf)
+            printText = mdvPrint(iRecord)("Gp").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(126.5F, verPosition(box) + 18, 65, 5), sf)
+            printText = mdvPrint(iRecord)("Doe").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(126.5F, verPosition(box) + 23, 65, 5), sf)
+            printText = mdvPrint(iRecord)("Mg").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(126.5F, verPosition(box) + 28, 65, 5), sf)
+            printText = mdvPrint(iRecord)("Dsm").ToString() : e.GetGraphics().DrawString(printText, New Font("Arial", 9), brush, New RectangleF(126.5F, verPosition(box) + 33, 65, 14), sfWrap)
             '
             iRecord += 1
         Next
         '
         ' === Write Page Details ===
         '
-        ps.GetGraphics().DrawLine(pnRV, 15, 278, 195, 278)
-        ' iRecord is no longer needed as a record index here and is reused for the page number.
-        iRecord = awPrintPreview1.CurrentPage
-        pdcs = iRecord.ToString + " of " + awPrintPreview1.PageCount.ToString
-        ps.GetGraphics().DrawString(pdcs, New Font("Arial", 8.5F), Brushes.Black, New RectangleF(15, 282, 180, 5), sfc)
+        e.GetGraphics().DrawLine(penMedium, 15, 278, 195, 278)
+        printText = awPrintPreview1.CurrentPage.ToString + " of " + awPrintPreview1.PageCount.ToString
+        e.GetGraphics().DrawString(printText, New Font("Arial", 8.5F), Brushes.Black, New RectangleF(15, 282, 180, 5), sfc)
 
     End Sub
 
@@ -242,9 +240,9 @@ Public NotInheritable Class PrintPreviewForm
         Me.Text = "Associate Listing"
         awPrintPreview1.HandCursorEnabled = AppConfig.Settings.HandCursorEnabled
 
-        Dim pr As New WindowLayoutSettings
-        pr.RestoreWindowPosition(Me)
-        pr.RestoreWindowSize(Me)
+        Dim layout As New WindowLayoutSettings
+        layout.RestoreWindowPosition(Me)
+        layout.RestoreWindowSize(Me)
 
         LoadPrintData()
 
@@ -263,9 +261,9 @@ Public NotInheritable Class PrintPreviewForm
         ' Saved back so the next Load restores it.
         AppConfig.Settings.HandCursorEnabled = awPrintPreview1.HandCursorEnabled
 
-        Dim pr As New WindowLayoutSettings
-        pr.SaveWindowPosition(Me)
-        pr.SaveWindowSize(Me)
+        Dim layout As New WindowLayoutSettings
+        layout.SaveWindowPosition(Me)
+        layout.SaveWindowSize(Me)
 
     End Sub
 
@@ -282,16 +280,16 @@ Public NotInheritable Class PrintPreviewForm
 
             Case 1
                 ' ShowDialog is modal, so the Refresh below runs only after the dialog closes.
-                Dim tp As New RowFilterDialog(mdvPrint)
-                tp.ShowDialog(Me)
-                tp.Dispose()
+                Dim dialog As New RowFilterDialog(mdvPrint)
+                dialog.ShowDialog(Me)
+                dialog.Dispose()
 
         End Select
 
         Me.awPrintPreview1.Refresh()
     End Sub
 
-    Private Sub awPrintPreview1_PagePrinted(ByVal sender As Object, ByVal ps As DrawEventArgs) Handles awPrintPreview1.PagePrinted
+    Private Sub awPrintPreview1_PagePrinted(ByVal sender As Object, ByVal e As DrawEventArgs) Handles awPrintPreview1.PagePrinted
         '
         If mRefreshPrint Then
             ' Rebuilt here, before the page is drawn, so a changed filter gives a new page count
@@ -304,7 +302,7 @@ Public NotInheritable Class PrintPreviewForm
 
         End If
 
-        Call Print_Preview_PagePrint(ps)
+        Call Print_Preview_PagePrint(e)
     End Sub
 
 End Class
