@@ -279,8 +279,8 @@ Partial Public NotInheritable Class AddressLookupForm
                     If sysDb.Exists() Then
                         yubinService = New AddressService(AppConfig.ConnectionType, AppConfig.Settings.YubinDatabaseConnectionStringSql)
 
-                        ' A connection that opens but then fails akz is treated the same as no
-                        ' lookup source.
+                        ' A connection that opens but then fails IsTableValid is treated the same as
+                        ' no lookup source.
                         If Not yubinService.IsTableValid() Then
                             yubinService = Nothing
                         End If
@@ -305,7 +305,8 @@ Partial Public NotInheritable Class AddressLookupForm
 
     ''' <summary>
     ''' Returns False when there is no result or the user cancels the choice. One record fills the
-    ''' fields directly; several records open a chooser. tm is appended only when tr is non-empty.
+    ''' fields directly; several records open a chooser. GetAddress is appended only when GetOther
+    ''' is non-empty.
     ''' </summary>
     Private Function SetAddress(ayarr As AddressRecord(), onlyAya As Boolean) As Boolean
         Dim allOk = True
@@ -324,8 +325,8 @@ Partial Public NotInheritable Class AddressLookupForm
                     address += ayarr(0).GetAddress()
                 End If
 
-                ' With onlyAya set and an empty tr, the current address text and the composed
-                ' address are passed to yubinService.se instead of overwriting the field.
+                ' With onlyAya set and an empty GetOther, the current address text and the composed
+                ' address are passed to yubinService.MergeAddress instead of overwriting the field.
                 If onlyAya AndAlso ayarr(0).GetOther() = String.Empty Then
                     textBoxAddress.Text = yubinService.MergeAddress(textBoxAddress.Text, address)
                 Else
@@ -464,10 +465,10 @@ Partial Public NotInheritable Class AddressLookupForm
         ' Must run before SetupControls, which reads yubinService.
         InitializeAddressService()
 
-        Dim ffi As New WindowLayoutSettings()
+        Dim layout As New WindowLayoutSettings()
 
-        ffi.RestoreWindowPosition(Me)
-        ffi.RestoreWindowSize(Me)
+        layout.RestoreWindowPosition(Me)
+        layout.RestoreWindowSize(Me)
 
         Dim ini As New IniFile()
 
@@ -499,10 +500,10 @@ Partial Public NotInheritable Class AddressLookupForm
             e.Cancel = True
         End If
 
-        Dim ffi As New WindowLayoutSettings()
+        Dim layout As New WindowLayoutSettings()
 
-        ffi.SaveWindowPosition(Me)
-        ffi.SaveWindowSize(Me)
+        layout.SaveWindowPosition(Me)
+        layout.SaveWindowSize(Me)
 
         Dim ini As New IniFile()
 
@@ -700,7 +701,8 @@ Partial Public NotInheritable Class AddressLookupForm
     Private Sub buttonGetYubin_Click(sender As Object, e As EventArgs) Handles buttonGetYubin.Click
         Dim ayarr As AddressRecord()
 
-        ' This lookup needs textBoxAddress to be non-empty, and passes its trimmed text to sf.
+        ' This lookup needs textBoxAddress to be non-empty, and passes its trimmed text to
+        ' FindByAddress.
         If textBoxAddress.Text.Trim() = String.Empty Then
             Dim message_1 = "入力エラーです" & vbCrLf & vbCrLf & "都道府県を入力してください"
 
