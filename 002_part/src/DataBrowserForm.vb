@@ -3,25 +3,25 @@ Option Strict On
 
 Public NotInheritable Class DataBrowserForm
 
-    Private m_ismStrGuid As String
     ''' <summary>
     ''' The section value given to the constructor; every filter, new-number query, insert key and
     ''' window title depends on it.
     ''' </summary>
+    Private m_strSection As String
     Private m_aryDataView As DataView
     ''' <summary>
     ''' Set when the combo box is entered and cleared on the next Move, which then runs AddNew once.
     ''' </summary>
     Private m_isNewData As Boolean
-    Private m_adaTextFilter As New ImeController()
+    Private m_imeController As New ImeController()
 
 #Region " GUIイベント処理 "
 
-    Public Sub New(ByVal iStrGuid As String)
+    Public Sub New(ByVal iStrSection As String)
         ' この呼び出しは、Windows フォーム デザイナで必要です。
         InitializeComponent()
         ' InitializeComponent() 初期化の後で初期化処理を追加します。
-        m_ismStrGuid = iStrGuid
+        m_strSection = iStrSection
 
     End Sub
 
@@ -32,12 +32,12 @@ Public NotInheritable Class DataBrowserForm
         strFilter += StringTable.GetString(-1499400933)
         strFilter += StringTable.GetString(-1499400913)
         ' Single quotes are doubled so the section value stays inside its SQL string literal.
-        strFilter = strFilter + StringTable.GetString(-1499400459) + Replace(Me.m_ismStrGuid, "'", "''") + StringTable.GetString(-1499400555)
+        strFilter = strFilter + StringTable.GetString(-1499400459) + Replace(Me.m_strSection, "'", "''") + StringTable.GetString(-1499400555)
         strFilter += StringTable.GetString(-1499400599)
 
-        Dim aryJoinBy() As String = AppConfig.GetFieldNames(StringTable.GetString(-1499401595), StringTable.GetString(-1499401705))
+        Dim aryUpdateColumns() As String = AppConfig.GetFieldNames(StringTable.GetString(-1499401595), StringTable.GetString(-1499401705))
 
-        Me.awDbNavigate1.Open(AppConfig.ConnectionType, AppConfig.ConnectionString, StringTable.GetString(-1499401595), aryJoinBy, strFilter)
+        Me.awDbNavigate1.Open(AppConfig.ConnectionType, AppConfig.ConnectionString, StringTable.GetString(-1499401595), aryUpdateColumns, strFilter)
 
         Me.m_aryDataView = Me.awDbNavigate1.GetDataView()
 
@@ -101,7 +101,7 @@ Public NotInheritable Class DataBrowserForm
 
         Dim strSql As String = StringTable.GetString(-1499400334)
         strSql += StringTable.GetString(-1499400417)
-        strSql = strSql + StringTable.GetString(-1499400404) + Replace(m_ismStrGuid, "'", "''") + StringTable.GetString(-1499414215)
+        strSql = strSql + StringTable.GetString(-1499400404) + Replace(m_strSection, "'", "''") + StringTable.GetString(-1499414215)
         Dim vntRet As Object = adbNextno.ExecuteScalar(strSql, True)
 
         If vntRet Is System.DBNull.Value Then
@@ -138,7 +138,7 @@ Public NotInheritable Class DataBrowserForm
         Dim strColumnName As String = String.Empty
         Dim strMasterNo As String
 
-        Select Case Me.m_ismStrGuid
+        Select Case Me.m_strSection
             Case StringTable.GetString(-1499400000)
                 strColumnName = StringTable.GetString(-1499401837)
             Case StringTable.GetString(-1499399970)
@@ -208,9 +208,9 @@ Public NotInheritable Class DataBrowserForm
 
 #Region " ボタンイベント処理 "
 
-    Private Sub XZ_NewForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub DataBrowserForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        Select Case Me.m_ismStrGuid
+        Select Case Me.m_strSection
             Case StringTable.GetString(-1499400000)
                 Text = StringTable.GetString(-1499401856)
             Case StringTable.GetString(-1499399970)
@@ -224,9 +224,9 @@ Public NotInheritable Class DataBrowserForm
         InitializeData()
 
         '最後に表示していたもの
-        Dim alzConstruct As New WindowLayoutSettings()
-        alzConstruct.RestoreWindowPosition(Me)
-        alzConstruct.RestoreWindowSize(Me)
+        Dim layout As New WindowLayoutSettings()
+        layout.RestoreWindowPosition(Me)
+        layout.RestoreWindowSize(Me)
 
         Dim iniCtrlStatus As New IniFile()
         ' A missing key returns the current distance. An unparseable value, or one the container
@@ -242,11 +242,11 @@ Public NotInheritable Class DataBrowserForm
         Me.awSplitContainer1.Panel2MinSize = 273
 
         Me.ControleControls()
-        Me.m_adaTextFilter.Attach(Me.awTextBoxCaption, Me.awTextBoxId)
+        Me.m_imeController.Attach(Me.awTextBoxCaption, Me.awTextBoxId)
 
     End Sub
 
-    Private Sub Z_Exposure_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub DataBrowserForm_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
         Dim aenuIsCancel As ActionResult = Me.awDbNavigate1.ExecuteCommand(ActionKind.Close)
         ' Layout is still saved below even when closing is cancelled.
@@ -254,9 +254,9 @@ Public NotInheritable Class DataBrowserForm
             e.Cancel = True
         End If
 
-        Dim alzDestruct As New WindowLayoutSettings()
-        alzDestruct.SaveWindowPosition(Me)
-        alzDestruct.SaveWindowSize(Me)
+        Dim layout As New WindowLayoutSettings()
+        layout.SaveWindowPosition(Me)
+        layout.SaveWindowSize(Me)
 
         Dim iniCtrlStatus As New IniFile()
         ' The splitter is stored only in the normal state, so a maximized layout never overwrites
@@ -266,11 +266,11 @@ Public NotInheritable Class DataBrowserForm
             , awSplitContainer1.SplitterDistance.ToString)
         End If
 
-        Me.m_adaTextFilter.Detach()
+        Me.m_imeController.Detach()
 
     End Sub
 
-    Private Sub Z_Exposure_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub DataBrowserForm_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
 
         ' Splitter sizes are not adjusted while the form is minimized.
         If Me.WindowState = FormWindowState.Minimized Then
@@ -304,7 +304,7 @@ Public NotInheritable Class DataBrowserForm
                     , StringTable.GetString(-1499401807) _
                     , StringTable.GetString(-1499400316) _
                     , StringTable.GetString(-1499400358)}
-                Dim aryValues() As Object = New Object() {Me.m_ismStrGuid _
+                Dim aryValues() As Object = New Object() {Me.m_strSection _
                     , Me.GetNextNo() _
                     , AppConfig.Settings.EditorId _
                     , System.Convert.ToDateTime(AppConfig.FormatDateTime(System.DateTime.Now))}
