@@ -209,8 +209,7 @@ Public NotInheritable Class PreviewControl
     ''' </summary>
     Private Sub Print()
         Dim page As Integer = mCurrentPage
-        ' PrintOptionsForm takes (page count, current page) in its startPage/endPage parameters and
-        ' writes printer, range, copies and collation into these settings.
+        ' PrintOptionsForm writes printer, range, copies and collation into these settings.
         Dim dialog As New PrintOptionsForm(printDocument1.PrinterSettings, mPageCount, mCurrentPage)
         If dialog.ShowDialog(Me.FindForm()) <> DialogResult.OK Then
             Return

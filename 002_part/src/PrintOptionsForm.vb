@@ -55,33 +55,33 @@ Public NotInheritable Class PrintOptionsForm
     ''' </summary>
     Private printSettings As New PrinterSettings
 
-    '開始ページ
-    Private firstPage As Integer
-    '終了ページ
-    Private lastPage As Integer
+    'ページ数
+    Private pageCount As Integer
+    '現在のページ
+    Private currentPage As Integer
 
-    Private sysTeam As IniFile = New IniFile
+    Private ini As IniFile = New IniFile
 
     ''' <summary>
     ''' 印刷設定画面を構築する
     ''' </summary>
     ''' <param name="setting"></param>
-    ''' <param name="startPage"></param>
-    ''' <param name="endPage"></param>
+    ''' <param name="pageCount"></param>
+    ''' <param name="currentPage"></param>
     ''' <remarks></remarks>
-    Public Sub New(ByVal setting As PrinterSettings, ByVal startPage As Integer, ByVal endPage As Integer)
+    Public Sub New(ByVal setting As PrinterSettings, ByVal pageCount As Integer, ByVal currentPage As Integer)
         MyBase.New()
         InitializeComponent()
 
         ' The caller's settings object is changed in place. Choosing a printer in the combo sets
         ' PrinterName at once, even if the dialog is later cancelled.
         Me.printSettings = setting
-        Me.firstPage = startPage
-        Me.lastPage = endPage
+        Me.pageCount = pageCount
+        Me.currentPage = currentPage
 
         'コントロールを初期化する
         textFromPage.Text = "1"
-        textToPage.Text = startPage.ToString()
+        textToPage.Text = pageCount.ToString()
 
     End Sub
 
@@ -95,7 +95,7 @@ Public NotInheritable Class PrintOptionsForm
         Dim hPrinter As New IntPtr(0)
         Dim pPrinter As New IntPtr(0)
 
-        Dim pi2 As New PrinterInfo
+        Dim printerInfo As New PrinterInfo
 
         If OpenPrinter(printerName, hPrinter, IntPtr.Zero) = 0 Then
             Throw New Win32Exception(Marshal.GetLastWin32Error())
@@ -119,13 +119,13 @@ Public NotInheritable Class PrintOptionsForm
             End If
 
             ' PtrToStructure copies the strings into managed strings, so the buffer can be freed
-            ' in Finally while pi2 is still used.
-            pi2 = CType(Marshal.PtrToStructure(pPrinter, GetType(PrinterInfo)), PrinterInfo)
+            ' in Finally while printerInfo is still used.
+            printerInfo = CType(Marshal.PtrToStructure(pPrinter, GetType(PrinterInfo)), PrinterInfo)
         Finally
             ClosePrinter(hPrinter)
             Marshal.FreeHGlobal(pPrinter)
         End Try
-        Return pi2
+        Return printerInfo
     End Function
     ''' <summary>
     ''' プリンタのステータスを文字列に変換する
@@ -136,11 +136,9 @@ Public NotInheritable Class PrintOptionsForm
     Private Function PrinterStateToString(ByVal PrinterState As Integer) As String
         Dim result As String = String.Empty
 
-        Dim stateValue As Integer = PrinterState
-
         ' Status is matched as a single bit value only. When two or more status bits are set at
         ' once, no case matches and the result is an empty string.
-        Select Case stateValue
+        Select Case PrinterState
             Case 0
                 result = "準備完了"
 
@@ -251,7 +249,7 @@ Public NotInheritable Class PrintOptionsForm
             ' The saved value is a position in the sorted list, not a printer name. If printers
             ' are added or removed, it can select a different printer. A non-numeric or
             ' out-of-range value throws and is ignored, leaving no selection.
-            comboPrinterName.SelectedIndex = Int32.Parse(sysTeam.ReadValue(Application.ProductName, "printerIndex", defaultIndex.ToString()))
+            comboPrinterName.SelectedIndex = Int32.Parse(ini.ReadValue(Application.ProductName, "printerIndex", defaultIndex.ToString()))
         Catch
         End Try
 
@@ -267,7 +265,7 @@ Public NotInheritable Class PrintOptionsForm
     Private Sub form_Closing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
         Dim pageFrom As Integer = 1
-        Dim pageTo As Integer = Me.firstPage
+        Dim pageTo As Integer = Me.pageCount
         Dim copies As Int16 = 1
         Dim invalid As Boolean = False
 
@@ -321,7 +319,7 @@ Public NotInheritable Class PrintOptionsForm
         End If
 
         ' The printer position is saved only when the values are accepted.
-        sysTeam.WriteValue(Application.ProductName, "printerIndex", Me.comboPrinterName.SelectedIndex.ToString())
+        ini.WriteValue(Application.ProductName, "printerIndex", Me.comboPrinterName.SelectedIndex.ToString())
 
     End Sub
 
@@ -339,12 +337,12 @@ Public NotInheritable Class PrintOptionsForm
 
         ' 選択されたプリンタの状態を更新する
         Try
-            Dim pi2 As PrinterInfo = Me.GetPrinterInfo(Me.printSettings.PrinterName)
-            Me.labelPrinterbState.Text = Me.PrinterStateToString(pi2.Status)
+            Dim printerInfo As PrinterInfo = Me.GetPrinterInfo(Me.printSettings.PrinterName)
+            Me.labelPrinterbState.Text = Me.PrinterStateToString(printerInfo.Status)
             ' The labels are read by position, top to bottom: driver, port, comment.
-            Me.labelPaperKind.Text = pi2.DriverName
-            Me.labelPaperSize.Text = pi2.PortName
-            Me.labelPaperSource.Text = pi2.Comment
+            Me.labelPaperKind.Text = printerInfo.DriverName
+            Me.labelPaperSize.Text = printerInfo.PortName
+            Me.labelPaperSource.Text = printerInfo.Comment
         Catch
             ' The labels are cleared so they do not keep the previous printer's values.
             Me.labelPrinterbState.Text = ""
@@ -386,8 +384,8 @@ Public NotInheritable Class PrintOptionsForm
     Private Sub radioAllPages_checked(ByVal sender As Object, ByVal e As EventArgs) Handles radioAllPages.CheckedChanged
         If Me.radioAllPages.Checked = True Then
             Me.textFromPage.Text = "1"
-            ' The range shown is 1 to the startPage value given to the constructor.
-            Me.textToPage.Text = Me.firstPage.ToString()
+            ' The range shown is 1 to the page count.
+            Me.textToPage.Text = Me.pageCount.ToString()
         End If
     End Sub
     ''' <summary>
@@ -396,11 +394,11 @@ Public NotInheritable Class PrintOptionsForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub seleccion_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles radioCurrentPage.CheckedChanged
+    Private Sub radioCurrentPage_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles radioCurrentPage.CheckedChanged
         If Me.radioCurrentPage.Checked = True Then
-            ' The current page uses the endPage value for both ends of the range.
-            Me.textFromPage.Text = Me.lastPage.ToString()
-            Me.textToPage.Text = Me.lastPage.ToString()
+            ' The current page is both ends of the range.
+            Me.textFromPage.Text = Me.currentPage.ToString()
+            Me.textToPage.Text = Me.currentPage.ToString()
         End If
     End Sub
 
