@@ -330,21 +330,21 @@ Partial Public NotInheritable Class RecordNavigator
 	''' バインディングナビゲータを初期化する
 	''' </summary>
 	''' <param name="dbConnection">接続</param>
-	''' <param name="dbTableName">対象のテーブル名</param>
-	''' <param name="sortFieldName">ソートフィールド名</param>
+	''' <param name="connectionString">接続文字列</param>
+	''' <param name="tableName">対象のテーブル名</param>
 	''' <param name="selectColumnNames">列属性を指定する文字列配列</param>
 	''' <param name="selectSqlWhereString">参照用ＳＱＬのＷＨＥＲＥ句</param>
 	''' <remarks>
 	''' 列属性を指定する文字列配列を省略した場合はテーブル定義に基づいた属性が適用され
 	''' 参照用ＳＱＬのＷＨＥＲＥ句が不必要な場合はNothingか長さ０の文字列を指定
 	''' </remarks>
-	Public Function Open(ByVal dbConnection As Connection, ByVal dbTableName As String, ByVal sortFieldName As String, ByVal selectColumnNames() As String, ByVal selectSqlWhereString As String) As Boolean
+	Public Function Open(ByVal dbConnection As Connection, ByVal connectionString As String, ByVal tableName As String, ByVal selectColumnNames() As String, ByVal selectSqlWhereString As String) As Boolean
 		' Cleared first so that a failed Fill leaves the control unusable instead of half-bound to
 		' the previous table.
 		Me.canFlush = False
 
 		' 初期化
-		Me.dbTableAdpter = New TableAdapter(dbConnection, dbTableName, sortFieldName)
+		Me.dbTableAdpter = New TableAdapter(dbConnection, connectionString, tableName)
 
 		' 列属性を指定する場合
 		Me.dbTableAdpter.SetUpdatableColumns(selectColumnNames)
@@ -371,14 +371,14 @@ Partial Public NotInheritable Class RecordNavigator
 	''' バインディングナビゲータを初期化する
 	''' </summary>
 	''' <param name="dbConnection">接続</param>
-	''' <param name="dbTableName">対象のテーブル名</param>
-	''' <param name="sortFieldName">ソートフィールド名</param>
+	''' <param name="connectionString">接続文字列</param>
+	''' <param name="tableName">対象のテーブル名</param>
 	''' <param name="selectSqlWhereString">参照用ＳＱＬのＷＨＥＲＥ句</param>
 	''' <remarks>
 	''' 参照用ＳＱＬのＷＨＥＲＥ句が不必要な場合はNothingか長さ０の文字列を指定
 	''' </remarks>
-	Public Function Open(ByVal dbConnection As Connection, ByVal dbTableName As String, ByVal sortFieldName As String, ByVal selectSqlWhereString As String) As Boolean
-		Return Me.Open(dbConnection, dbTableName, sortFieldName, Nothing, selectSqlWhereString)
+	Public Function Open(ByVal dbConnection As Connection, ByVal connectionString As String, ByVal tableName As String, ByVal selectSqlWhereString As String) As Boolean
+		Return Me.Open(dbConnection, connectionString, tableName, Nothing, selectSqlWhereString)
 	End Function
 
 	''' <summary>

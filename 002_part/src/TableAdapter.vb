@@ -47,9 +47,9 @@ Public NotInheritable Class TableAdapter
 	''' Constructor
 	''' </summary>
 	''' <param name="dbAccessType">Kind of database connection to use</param>
-	''' <param name="filename">Connection string of the database</param>
-	''' <param name="aliasName">Name of the database table</param>
-	Public Sub New(ByVal dbAccessType As Connection, ByVal filename As String, ByVal aliasName As String)
+	''' <param name="dbConnectionString">Connection string of the database</param>
+	''' <param name="dbTableName">Name of the database table</param>
+	Public Sub New(ByVal dbAccessType As Connection, ByVal dbConnectionString As String, ByVal dbTableName As String)
 
 		' All four adapter commands and fillCommand share dbConn, so one open serves whichever
 		' command runs. fillCommand is kept apart from the adapter and is used for the schema read
@@ -63,8 +63,8 @@ Public NotInheritable Class TableAdapter
 		deleteCommand = DatabaseFactory.CreateCommand(dbAccessType)
 		fillDataAdapter = DatabaseFactory.CreateDataAdapter(dbAccessType)
 		fillCommand = DatabaseFactory.CreateCommand(dbAccessType)
-		connectionString = filename
-		tableName = aliasName
+		connectionString = dbConnectionString
+		tableName = dbTableName
 		dbConn.ConnectionString = connectionString
 		selectCommand.Connection = dbConn
 		updateCommand.Connection = dbConn
