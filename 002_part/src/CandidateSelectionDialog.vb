@@ -32,7 +32,7 @@ Public NotInheritable Class CandidateSelectionDialog
         Next
     End Sub
 
-    Private Sub bf_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub CandidateSelectionDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Me.Owner IsNot Nothing Then
             Me.Icon = Me.Owner.Icon
         End If
@@ -40,7 +40,7 @@ Public NotInheritable Class CandidateSelectionDialog
         Me.listCandidate.SelectedIndex = 0
     End Sub
 
-    Private Sub listBox1_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles listCandidate.DoubleClick
+    Private Sub listCandidate_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles listCandidate.DoubleClick
         Me._selectedIndex = Me.listCandidate.SelectedIndex
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close() ' 閉じる
@@ -49,7 +49,7 @@ Public NotInheritable Class CandidateSelectionDialog
     ''' <summary>
     ''' buttonOk closes the form through its DialogResult after this handler runs.
     ''' </summary>
-    Private Sub button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonOk.Click
+    Private Sub buttonOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonOk.Click
         Me._selectedIndex = Me.listCandidate.SelectedIndex
     End Sub
 
