@@ -56,9 +56,9 @@ Public NotInheritable Class AccessProvider
         Try
             ' Passed as the locale argument of CreateDatabase; dbEncrypt creates the file
             ' encrypted.
-            Dim connectionString As String = ";LANGID=0x0809;CP=1252;COUNTRY=0"
+            Dim locale As String = ";LANGID=0x0809;CP=1252;COUNTRY=0"
             ' CreateDatabase raises an error when the file already exists, which turns into False.
-            daoWorkspace.CreateDatabase(_dbFilePath, connectionString, DAO.DatabaseTypeEnum.dbEncrypt)
+            daoWorkspace.CreateDatabase(_dbFilePath, locale, DAO.DatabaseTypeEnum.dbEncrypt)
 
         Catch
             result = False
@@ -92,9 +92,9 @@ Public NotInheritable Class AccessProvider
         Dim result As Boolean = True
         Dim daoDbEngine As New DBEngineClass()
 
-        Dim fileName As String = System.IO.Path.GetDirectoryName(_dbFilePath)
-        Dim tempFileNameOne As String = fileName & "\" & System.Guid.NewGuid.ToString & ".mdb"
-        Dim tempFileNameTwo As String = fileName & "\" & System.Guid.NewGuid.ToString & ".mdb"
+        Dim folder As String = System.IO.Path.GetDirectoryName(_dbFilePath)
+        Dim tempFileNameOne As String = folder & "\" & System.Guid.NewGuid.ToString & ".mdb"
+        Dim tempFileNameTwo As String = folder & "\" & System.Guid.NewGuid.ToString & ".mdb"
 
         ' Copy the database to another file
         File.Copy(_dbFilePath, tempFileNameOne, True)
@@ -291,12 +291,12 @@ Public NotInheritable Class AccessProvider
         Dim daoWorkspaceMaster As DAO.Workspace = daoDbEngine.Workspaces.Item(0)
 
         Try
-            Dim qSelect, selectStatement As String
+            Dim qSelect, sourceDatabase As String
             daoDatabaseReplica = daoWorkspaceReplica.OpenDatabase(databaseFileNameSource, Nothing, Nothing, Nothing)
             daoDatabaseMaster = daoWorkspaceMaster.OpenDatabase(_dbFilePath, Nothing, Nothing, Nothing)
             ' Copies the table of the source file into this file.
-            selectStatement = "[;DATABASE=" & System.IO.Path.GetDirectoryName(databaseFileNameSource) & "\" & System.IO.Path.GetFileName(databaseFileNameSource) & "]"
-            qSelect = "SELECT * INTO [" & tableName & "] FROM [" & tableName & "] IN '' " & selectStatement
+            sourceDatabase = "[;DATABASE=" & System.IO.Path.GetDirectoryName(databaseFileNameSource) & "\" & System.IO.Path.GetFileName(databaseFileNameSource) & "]"
+            qSelect = "SELECT * INTO [" & tableName & "] FROM [" & tableName & "] IN '' " & sourceDatabase
 
             daoDatabaseMaster.Execute(qSelect, Nothing)
         Catch
