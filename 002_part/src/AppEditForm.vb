@@ -23,7 +23,7 @@ Partial Public NotInheritable Class AppEditForm
     ' 구성 정보: 선택된 사용자 콤보박스 문자열
     Private mSelectedComboText As String = String.Empty
     ' 구성 정보: 선택된 사용자 콤보박스 값
-    Private mSelectedComboIndex As String = String.Empty
+    Private mSelectedComboValue As String = String.Empty
     ' 메시지 상자 제목
     Private ReadOnly c_DefaultTitle As String = Application.ProductName
 
@@ -53,14 +53,14 @@ Partial Public NotInheritable Class AppEditForm
     End Sub
 
     Public Function GetSelectedValue() As String
-        Return Me.mSelectedComboIndex
+        Return Me.mSelectedComboValue
     End Function
 
     ''' <summary>
     ''' Set before the dialog is shown. Load selects the editor with this value.
     ''' </summary>
     Public Sub SetSelectedValue(ByVal value As String)
-        Me.mSelectedComboIndex = value
+        Me.mSelectedComboValue = value
     End Sub
 
     Public Function GetSelectedText() As String
@@ -102,8 +102,8 @@ Partial Public NotInheritable Class AppEditForm
         ' A value that matches no editor is ignored, so the combo keeps its default
         ' selection.
         Try
-            If Not Me.mSelectedComboIndex = String.Empty Then
-                Me.comboUser.SelectedValue = Me.mSelectedComboIndex
+            If Not Me.mSelectedComboValue = String.Empty Then
+                Me.comboUser.SelectedValue = Me.mSelectedComboValue
             End If
         Catch
         End Try
@@ -158,7 +158,7 @@ Partial Public NotInheritable Class AppEditForm
                 Return
             End If
 
-            Me.mSelectedComboIndex = Me.comboUser.SelectedValue.ToString()
+            Me.mSelectedComboValue = Me.comboUser.SelectedValue.ToString()
             Me.mSelectedComboText = Me.comboUser.Text
         End If
 
