@@ -1127,7 +1127,7 @@ Partial Public Class MainForm
                 ' SQLite in MainForm_Load and its list has no index 3.
                 databaseName = _databaseTypes(3)
         End Select
-        Dim commandText As String = StringTable.Get(-1499422893) & databaseName
+        Dim statusText As String = StringTable.Get(-1499422893) & databaseName
 
         ' Set connection name
         If AppConfig.ConnectionString <> String.Empty Then
@@ -1145,10 +1145,10 @@ Partial Public Class MainForm
             End Select
             ' The connection and editor name are shown only when a data source name could be read.
             If connectionName <> String.Empty Then
-                commandText = commandText & StringTable.Get(-1499422850) & connectionName & StringTable.Get(-1499422975) & AppConfig.EditorName
+                statusText = statusText & StringTable.Get(-1499422850) & connectionName & StringTable.Get(-1499422975) & AppConfig.EditorName
             End If
         End If
-        toolStripStatusLabelDatabase.Text = commandText
+        toolStripStatusLabelDatabase.Text = statusText
 
     End Sub
 
