@@ -1,5 +1,5 @@
 ''' <summary>
-''' The data jobs of the VB main window (issue 3), each run from the menu as far as its own code
+''' The data jobs of the VB main window, each run from the menu as far as its own code
 ''' goes. The generic error message of the window is the key -1499424100.
 ''' </summary>
 <Collection("App")>

@@ -65,7 +65,7 @@ Public Class DataRulesTests
     End Sub
 
     ''' <summary>
-    ''' The login dialog (C16): it shows the stored editor, refuses row 0 and a wrong password
+    ''' The login dialog: it shows the stored editor, refuses row 0 and a wrong password
     ''' without taking the refused choice, and gives the chosen editor on OK.
     ''' </summary>
     <Fact>
@@ -105,7 +105,7 @@ Public Class DataRulesTests
     End Sub
 
     ''' <summary>
-    ''' The password dialog of job 10: the current password must match, the two new entries must
+    ''' The password dialog: the current password must match, the two new entries must
     ''' agree, and an empty new password is asked about.
     ''' </summary>
     <Fact>
@@ -180,7 +180,7 @@ Public Class DataRulesTests
     End Sub
 
     ''' <summary>
-    ''' C2: entering the item editor's combo marks the next move for a new row.
+    ''' Entering the item editor's combo marks the next move for a new row.
     ''' </summary>
     <Fact>
     Public Sub ItemEditorComboEnterIsHandled()
