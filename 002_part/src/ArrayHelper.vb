@@ -4,46 +4,46 @@ Public NotInheritable Class ArrayHelper
     End Sub
 
     ''' <summary>
-    ''' lastIndex is used as the new length, not an upper bound. Resizing a 5-element array to 3
+    ''' length is the new length, not an upper bound. Resizing a 5-element array to 3
     ''' keeps elements 0 to 2. Resizing a 2-element array to 4 keeps both and leaves the rest at the
     ''' type's default.
     ''' </summary>
-    Public Shared Function Resize(ByVal source() As Integer, ByVal lastIndex As Integer) As Integer()
-        Dim destination(lastIndex - 1) As Integer
+    Public Shared Function Resize(ByVal source() As Integer, ByVal length As Integer) As Integer()
+        Dim destination(length - 1) As Integer
         ' A Nothing source gives an all-default array of the requested length instead of an error.
         If source Is Nothing Then
             Return destination
         End If
-        If source.Length <= lastIndex Then
+        If source.Length <= length Then
             Array.Copy(source, destination, source.Length)
         Else
-            Array.Copy(source, destination, lastIndex)
+            Array.Copy(source, destination, length)
         End If
         Return destination
     End Function
 
-    Public Shared Function Resize(ByVal source() As String, ByVal lastIndex As Integer) As String()
-        Dim destination(lastIndex - 1) As String
+    Public Shared Function Resize(ByVal source() As String, ByVal length As Integer) As String()
+        Dim destination(length - 1) As String
         If source Is Nothing Then
             Return destination
         End If
-        If source.Length <= lastIndex Then
+        If source.Length <= length Then
             Array.Copy(source, destination, source.Length)
         Else
-            Array.Copy(source, destination, lastIndex)
+            Array.Copy(source, destination, length)
         End If
         Return destination
     End Function
 
-    Public Shared Function Resize(ByVal source() As Object, ByVal lastIndex As Integer) As [Object]()
-        Dim destination(lastIndex - 1) As [Object]
+    Public Shared Function Resize(ByVal source() As Object, ByVal length As Integer) As [Object]()
+        Dim destination(length - 1) As [Object]
         If source Is Nothing Then
             Return destination
         End If
-        If source.Length <= lastIndex Then
+        If source.Length <= length Then
             Array.Copy(source, destination, source.Length)
         Else
-            Array.Copy(source, destination, lastIndex)
+            Array.Copy(source, destination, length)
         End If
         Return destination
     End Function
