@@ -1132,16 +1132,16 @@ Partial Public Class MainForm
         ' Set connection name
         If AppConfig.ConnectionString <> String.Empty Then
             ' Connect to database
-            Dim handler As New ReportQuery(AppConfig.ConnectionType, AppConfig.ConnectionString)
+            Dim query As New ReportQuery(AppConfig.ConnectionType, AppConfig.ConnectionString)
             Select Case AppConfig.Settings.DatabaseType
                 Case AwDatabaseType.SQLite
-                    connectionName = handler.GetDataSource()
+                    connectionName = query.GetDataSource()
                 Case AwDatabaseType.SqlServer
-                    connectionName = handler.GetDataSource() & StringTable.Get(-1499413762) & handler.GetDatabaseName()
+                    connectionName = query.GetDataSource() & StringTable.Get(-1499413762) & query.GetDatabaseName()
                 Case AwDatabaseType.SqlServerCompact
-                    connectionName = handler.GetDataSource()
+                    connectionName = query.GetDataSource()
                 Case AwDatabaseType.JetDatabase
-                    connectionName = handler.GetDataSource()
+                    connectionName = query.GetDataSource()
             End Select
             ' The connection and editor name are shown only when a data source name could be read.
             If connectionName <> String.Empty Then
