@@ -210,11 +210,11 @@ Partial Public NotInheritable Class AddressLookupForm
 
         Cursor.Current = Cursors.WaitCursor
 
-        Dim comment As String
+        Dim csvLine As String
         ' False overwrites an existing file. Encoding.Default is the system ANSI code page.
         Dim sw = New StreamWriter(fileName, False, Encoding.Default)
 
-        comment = String.Empty
+        csvLine = String.Empty
 
         For fieldCount As Integer = 0 To fieldcomments.Length - 1
             Dim value = fieldcomments(fieldCount)
@@ -224,17 +224,17 @@ Partial Public NotInheritable Class AddressLookupForm
             value = value.Replace(CChar(vbTab), CChar(" "))
             value = value.Replace(ControlChars.Quote, ControlChars.Quote & ControlChars.Quote)
 
-            If comment <> String.Empty Then
-                comment += ","
+            If csvLine <> String.Empty Then
+                csvLine += ","
             End If
 
-            comment = comment + ControlChars.Quote + value + ControlChars.Quote
+            csvLine = csvLine + ControlChars.Quote + value + ControlChars.Quote
         Next
-        sw.WriteLine(comment)
+        sw.WriteLine(csvLine)
 
         ' Rows are written in the view's current filter and sort order.
         For rowCount As Integer = 0 To recordView.Count - 1
-            comment = String.Empty
+            csvLine = String.Empty
 
             For fieldCount As Integer = 0 To fieldnames.Length - 1
                 Dim value = recordView(rowCount)(fieldnames(fieldCount)).ToString()
@@ -242,13 +242,13 @@ Partial Public NotInheritable Class AddressLookupForm
                 value = value.Replace(CChar(vbTab), CChar(" "))
                 value = value.Replace(ControlChars.Quote, ControlChars.Quote & ControlChars.Quote)
 
-                If comment <> String.Empty Then
-                    comment += ","
+                If csvLine <> String.Empty Then
+                    csvLine += ","
                 End If
 
-                comment = comment + ControlChars.Quote + value + ControlChars.Quote
+                csvLine = csvLine + ControlChars.Quote + value + ControlChars.Quote
             Next
-            sw.WriteLine(comment)
+            sw.WriteLine(csvLine)
         Next
 
         sw.Close()
