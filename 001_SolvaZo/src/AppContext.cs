@@ -39,8 +39,7 @@ public static class AppContext
     public static void LoadLookups() { AppConfig.LoadMasterData(); }
     public static void PrepareMasterData() { AppConfig.LoadMasterData(); }
     public static void Refresh() { AppConfig.ReloadParameters(); }
-    public static void UpdateStatus() { AppConfig.ReloadMasterData(); }
-    public static void ClearCurrentEntry() { AppConfig.ReloadMasterData(); }
+    public static void ReloadMasterData() { AppConfig.ReloadMasterData(); }
     public static string[] GetFieldNames(string tableName, string keyName) { return AppConfig.GetFieldNames(tableName, keyName); }
     public static string BuildQuery(string tableName, string orderBy) { return AppConfig.BuildJoinQuery(tableName, orderBy); }
 

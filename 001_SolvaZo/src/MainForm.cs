@@ -1377,7 +1377,7 @@ public sealed class MainForm : Form
 		}
 		if (e.Result == 0)
 		{
-			AppContext.UpdateStatus();
+			AppContext.ReloadMasterData();
 		}
 	}
 

@@ -475,9 +475,9 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 			// Put cursor into the first editable box.
 			this.nameTextBox.Focus();
 		}
-		// When no records remain, the current entry is cleared.
+		// When no records remain, the master data is reloaded.
 		if (e.GetRecordCount() == 0) {
-			AppContext.ClearCurrentEntry();
+			AppContext.ReloadMasterData();
 		}
 	}
 
