@@ -25,8 +25,8 @@ public static class AppContext
     public static string YubinDbPathSdf { get { return AppConfig.YubinFileSqlce; } }
     public static string JetPostalPath { get { return AppConfig.YubinFileJet; } }
     public static string YubinDbPathMdb { get { return AppConfig.YubinFileJet; } }
-    public static string InstallSourcePath { get { return AppConfig.TemplateFile; } }
-    public static string InstallSourcePath2 { get { return AppConfig.DatabaseFile; } }
+    public static string PostalTemplatePath { get { return AppConfig.TemplateFile; } }
+    public static string PostalDataPath { get { return AppConfig.DatabaseFile; } }
 
     public static string EditorName { get { return AppConfig.EditorName; } set { AppConfig.EditorName = value; } }
     public static string LastMessage { get { return AppConfig.LastMessage; } set { AppConfig.LastMessage = value; } }

@@ -1194,14 +1194,14 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     private bool InstallPostalCodes()
     {
         string message;
-        if (!System.IO.File.Exists(AppContext.InstallSourcePath))
+        if (!System.IO.File.Exists(AppContext.PostalTemplatePath))
         {
             message = StringResources.DecodeString(938671695);
             System.Windows.Forms.MessageBox.Show(message, StringResources.DecodeString(938649030), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);
             return false;
         }
 
-        if (!System.IO.File.Exists(AppContext.InstallSourcePath2))
+        if (!System.IO.File.Exists(AppContext.PostalDataPath))
         {
             message = StringResources.DecodeString(938671604);
             System.Windows.Forms.MessageBox.Show(message, StringResources.DecodeString(938649030), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);
@@ -1254,12 +1254,12 @@ public sealed class MainForm2 : System.Windows.Forms.Form
             case AwDatabaseType.SQLite:
             case AwDatabaseType.SqlServerCompact:
             case AwDatabaseType.JetDatabase:
-                installer = new DatabaseInstaller(AppContext.Settings.DatabaseType, string.Empty, AppContext.PostalConnectionString, AppContext.InstallSourcePath, AppContext.InstallSourcePath2);
+                installer = new DatabaseInstaller(AppContext.Settings.DatabaseType, string.Empty, AppContext.PostalConnectionString, AppContext.PostalTemplatePath, AppContext.PostalDataPath);
                 installer.SetProgressCallback(new DatabaseInstaller.ProgressCallback(Installer_Progress));
                 installed = installer.Run();
                 break;
             case AwDatabaseType.SqlServer:
-                installer = new DatabaseInstaller(AppContext.Settings.DatabaseType, AppContext.Settings.SysDatabaseConnectionStringSql, AppContext.Settings.YubinDatabaseConnectionStringSql, AppContext.InstallSourcePath, AppContext.InstallSourcePath2);
+                installer = new DatabaseInstaller(AppContext.Settings.DatabaseType, AppContext.Settings.SysDatabaseConnectionStringSql, AppContext.Settings.YubinDatabaseConnectionStringSql, AppContext.PostalTemplatePath, AppContext.PostalDataPath);
                 installer.SetProgressCallback(new DatabaseInstaller.ProgressCallback(Installer_Progress));
                 installed = installer.Run();
                 break;
