@@ -32,7 +32,6 @@ public static class AppContext
     public static string LastMessage { get { return AppConfig.LastMessage; } set { AppConfig.LastMessage = value; } }
     public static ProcessorArchitecture Architecture { get { return AppConfig.ProcessorArchitecture; } set { AppConfig.ProcessorArchitecture = value; } }
 
-    public static DataSet DsPref { get { return AppConfig.MasterData; } }
     public static DataSet Lookups { get { return AppConfig.MasterData; } }
     public static DataSet MasterData { get { return AppConfig.MasterData; } }
     public static void Init() { AppConfig.LoadMasterData(); }

@@ -859,17 +859,17 @@ public sealed class MainForm : Form
 		cmbEAddress.DataBindings.Add("SelectedValue", dvData, "txtEAddress");
 		txt19.DataBindings.Add("SelectedValue", dvData, "lngEditorId");
 
-		DataViewManager dvManager = new DataViewManager(AppContext.DsPref);
-		cmbEPref.DataSource = dvManager.CreateDataView(AppContext.DsPref.Tables["privivan_m_prefecture"]);
+		DataViewManager dvManager = new DataViewManager(AppContext.MasterData);
+		cmbEPref.DataSource = dvManager.CreateDataView(AppContext.MasterData.Tables["privivan_m_prefecture"]);
 		cmbEPref.ValueMember = "txtYubun";
 		cmbEPref.DisplayMember = "txtYubunName";
-		cmbPref.DataSource = dvManager.CreateDataView(AppContext.DsPref.Tables["privivan_m_area"]);
+		cmbPref.DataSource = dvManager.CreateDataView(AppContext.MasterData.Tables["privivan_m_area"]);
 		cmbPref.ValueMember = "txtYubun";
 		cmbPref.DisplayMember = "txtYubunName";
-		cmbEAddress.DataSource = dvManager.CreateDataView(AppContext.DsPref.Tables["DataContingency"]);
+		cmbEAddress.DataSource = dvManager.CreateDataView(AppContext.MasterData.Tables["DataContingency"]);
 		cmbEAddress.ValueMember = "txtYubun";
 		cmbEAddress.DisplayMember = "txtYubunName";
-		txt19.DataSource = dvManager.CreateDataView(AppContext.DsPref.Tables["DataContingency01"]);
+		txt19.DataSource = dvManager.CreateDataView(AppContext.MasterData.Tables["DataContingency01"]);
 		txt19.ValueMember = "txtYubun";
 		txt19.DisplayMember = "txtYubunName";
 	}
