@@ -751,19 +751,19 @@ public sealed class MainForm : Form
 	{
 		AppContext.Init();
 
-		string strSort = "";
-		strSort += "SELECT ";
-		strSort += "* ";
-		strSort += "FROM ";
-		strSort += "[privivan_t_rec_company] ";
-		strSort += "WHERE ";
-		strSort += "([privivan_t_rec_company].txtMarkFlag = False) ";
-		strSort += "AND ([privivan_t_rec_company].lngAreaId Is Not Null) ";
-		strSort += "ORDER BY ";
-		strSort += "[privivan_t_rec_company].lngCompanyId";
+		string strSql = "";
+		strSql += "SELECT ";
+		strSql += "* ";
+		strSql += "FROM ";
+		strSql += "[privivan_t_rec_company] ";
+		strSql += "WHERE ";
+		strSql += "([privivan_t_rec_company].txtMarkFlag = False) ";
+		strSql += "AND ([privivan_t_rec_company].lngAreaId Is Not Null) ";
+		strSql += "ORDER BY ";
+		strSql += "[privivan_t_rec_company].lngCompanyId";
 
 		string[] strFields = AppContext.GetFieldNames("privivan_t_rec_company", "lngCompanyId");
-		privivan.InitQuery(AppContext.ConnectionString, AppContext.Provider, "privivan_t_rec_company", strFields, strSort);
+		privivan.InitQuery(AppContext.ConnectionString, AppContext.Provider, "privivan_t_rec_company", strFields, strSql);
 		dvData = privivan.GetDataView();
 
 		DataColumn colPid = new DataColumn();
@@ -876,7 +876,7 @@ public sealed class MainForm : Form
 
 	string GetNewKey()
 	{
-		DatabaseHelper objUf = new DatabaseHelper(AppContext.Provider, AppContext.ConnectionString);
+		DatabaseHelper objDb = new DatabaseHelper(AppContext.Provider, AppContext.ConnectionString);
 		int intMinKey = 1;
 		int intKey;
 		int intNewkey;
@@ -886,16 +886,16 @@ public sealed class MainForm : Form
 		// The maximum is taken only over rows whose lngUseid is the current editor, so each editor
 		// numbers records separately and two editors can produce the same lngPid.
 		strSql += " where lngUseid = " + AppContext.Settings.EditorId.ToString() + ";";
-		object fltKey = objUf.ExecuteScalar(strSql, true);
+		object objKey = objDb.ExecuteScalar(strSql, true);
 		// With no rows yet for this editor, MAX returns DBNull, so the first key is intMinKey (1).
 		// A stored maximum below 1 also restarts at 1; any other maximum n gives n + 1.
-		if (fltKey == System.DBNull.Value)
+		if (objKey == System.DBNull.Value)
 		{
 			intNewkey = intMinKey;
 		}
 		else
 		{
-			intKey = System.Convert.ToInt32(fltKey);
+			intKey = System.Convert.ToInt32(objKey);
 			if (intKey < intMinKey)
 			{
 				intNewkey = intMinKey;
@@ -921,7 +921,7 @@ public sealed class MainForm : Form
 	//----------------------------------------
 	// CSV出力処理
 	//----------------------------------------
-	void PrintCsv(string[] ZD, string[] ZN)
+	void PrintCsv(string[] strFields, string[] strCaptions)
 	{
 		string strPrint;
 		StreamWriter objWriter;
@@ -943,9 +943,9 @@ public sealed class MainForm : Form
 		// file is overwritten.
 		objWriter = new StreamWriter(strFileName, false, Encoding.Default);
 		strPrint = string.Empty;
-		for (int intI = 0; intI < ZN.Length; intI++)
+		for (int intI = 0; intI < strCaptions.Length; intI++)
 		{
-			string strWk = ZN[intI];
+			string strWk = strCaptions[intI];
 			strWk = strWk.Replace("\r\n", "\n");
 			strWk = strWk.Replace('\t', ' ');
 			// Double quotes are doubled and every field is quoted, so commas and quotes inside a
@@ -961,9 +961,9 @@ public sealed class MainForm : Form
 		for (int intI = 0; intI < dvData.Count; intI++)
 		{
 			strPrint = string.Empty;
-			for (int intJ = 0; intJ < ZD.Length; intJ++)
+			for (int intJ = 0; intJ < strFields.Length; intJ++)
 			{
-				string strD = dvData[intI][ZD[intJ]].ToString();
+				string strD = dvData[intI][strFields[intJ]].ToString();
 				strD = strD.Replace("\r\n", "\n");
 				strD = strD.Replace('\t', ' ');
 				strD = strD.Replace(@"""", @"""""");
@@ -1049,7 +1049,7 @@ public sealed class MainForm : Form
 	//----------------------------------------
 	// 郵便番号候補の選択
 	//----------------------------------------
-	bool OpenConfList(SearchResult[] fdZip, bool blUpsert)
+	bool OpenConfList(SearchResult[] fdZip, bool blFromAddress)
 	{
 		bool blBack = true;
 
@@ -1068,7 +1068,7 @@ public sealed class MainForm : Form
 				{
 					strWk += fdZip[0].GetAddress();
 				}
-				if (blUpsert && fdZip[0].GetOther() == string.Empty)
+				if (blFromAddress && fdZip[0].GetOther() == string.Empty)
 				{
 					this.txt20.Text = this.yubinDB.MergeAddress(this.txt20.Text, strWk);
 				}
@@ -1097,7 +1097,7 @@ public sealed class MainForm : Form
 					{
 						strWk += fdZip[intI].GetAddress();
 					}
-					if (blUpsert && fdZip[intI].GetOther() == string.Empty)
+					if (blFromAddress && fdZip[intI].GetOther() == string.Empty)
 					{
 						this.txt20.Text = this.yubinDB.MergeAddress(this.txt20.Text, strWk);
 					}
