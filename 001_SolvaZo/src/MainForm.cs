@@ -1375,7 +1375,7 @@ public sealed class MainForm : Form
 		{
 			txt33.Focus();
 		}
-		if (e.Result == 0)
+		if (e.Result == DialogAnswer.Succeeded)
 		{
 			AppContext.ReloadMasterData();
 		}
