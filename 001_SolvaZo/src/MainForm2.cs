@@ -382,7 +382,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     /// </summary>
     private bool OpenDatabase()
     {
-        string other = string.Empty;
+        string connectionString = string.Empty;
         string path;
 
         switch (AppContext.Settings.DatabaseType)
@@ -391,21 +391,21 @@ public sealed class MainForm2 : System.Windows.Forms.Form
                 path = FileDialogs.OpenFile(StringResources.DecodeString(938666066), string.Empty, string.Empty, StringResources.DecodeString(938667961));
                 // An empty path means the file dialog was cancelled.
                 if (path == string.Empty) return false;
-                other = StringResources.DecodeString(938668002) + path + StringResources.DecodeString(938648130);
+                connectionString = StringResources.DecodeString(938668002) + path + StringResources.DecodeString(938648130);
                 break;
             case AwDatabaseType.SqlServer:
                 if (!EditAppConnection(true)) return false;
-                other = AppContext.Settings.AppDatabaseConnectionStringSql;
+                connectionString = AppContext.Settings.AppDatabaseConnectionStringSql;
                 break;
             case AwDatabaseType.SqlServerCompact:
                 path = FileDialogs.OpenFile(StringResources.DecodeString(938666066), string.Empty, string.Empty, StringResources.DecodeString(938667982));
                 if (path == string.Empty) return false;
-                other = StringResources.DecodeString(938668002) + path + StringResources.DecodeString(938667839);
+                connectionString = StringResources.DecodeString(938668002) + path + StringResources.DecodeString(938667839);
                 break;
             case AwDatabaseType.JetDatabase:
                 path = FileDialogs.OpenFile(StringResources.DecodeString(938666066), string.Empty, string.Empty, StringResources.DecodeString(938667784));
                 if (path == string.Empty) return false;
-                other = StringResources.DecodeString(938667897) + path + StringResources.DecodeString(938648130);
+                connectionString = StringResources.DecodeString(938667897) + path + StringResources.DecodeString(938648130);
                 break;
         }
 
@@ -416,14 +416,14 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         // Any database that cannot be read, lacks the application row, or carries another product
         // name or schema version is refused here, before the helper is opened for the editor
         // lists.
-        if (!IsApplicationDatabase(other))
+        if (!IsApplicationDatabase(connectionString))
         {
             string text = StringResources.DecodeString(938667687);
             System.Windows.Forms.MessageBox.Show(text, StringResources.DecodeString(938649030), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Asterisk);
             return false;
         }
 
-        DatabaseHelper helper = new DatabaseHelper(AppContext.Provider, other);
+        DatabaseHelper helper = new DatabaseHelper(AppContext.Provider, connectionString);
         helper.Open();
         DataTable editors = new DataTable();
         string sql = StringResources.DecodeString(938641596);
@@ -451,7 +451,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
             AppContext.Settings.EditorId = dialog.GetSelectedValue();
             AppContext.SettingsStore.Save(AppContext.Settings);
             AppContext.EditorName = dialog.GetSelectedText();
-            SetCurrentDatabase(true, other);
+            SetCurrentDatabase(true, connectionString);
             return true;
         }
         else
@@ -469,7 +469,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     {
         ErrorTally errors = new ErrorTally();
         string message;
-        string other = string.Empty;
+        string connectionString = string.Empty;
         string path;
         Database database = null;
         switch (AppContext.Settings.DatabaseType)
@@ -477,29 +477,29 @@ public sealed class MainForm2 : System.Windows.Forms.Form
             case AwDatabaseType.SQLite:
                 path = FileDialogs.SaveFile(StringResources.DecodeString(938666066), string.Empty, string.Empty, StringResources.DecodeString(938667961));
                 if (path == string.Empty) return false;
-                other = StringResources.DecodeString(938668002) + path + StringResources.DecodeString(938648130);
-                database = DataProviderFactory.CreateDatabaseByType(Telsano.Data.AwDatabaseType.SQLite, other);
+                connectionString = StringResources.DecodeString(938668002) + path + StringResources.DecodeString(938648130);
+                database = DataProviderFactory.CreateDatabaseByType(Telsano.Data.AwDatabaseType.SQLite, connectionString);
                 break;
 
             case AwDatabaseType.SqlServer:
                 if (!EditSystemConnection()) return false;
                 if (!EditAppConnection(false)) return false;
-                other = AppContext.Settings.AppDatabaseConnectionStringSql;
-                database = DataProviderFactory.CreateDatabaseByConnectionString(AppContext.Settings.SysDatabaseConnectionStringSql, other);
+                connectionString = AppContext.Settings.AppDatabaseConnectionStringSql;
+                database = DataProviderFactory.CreateDatabaseByConnectionString(AppContext.Settings.SysDatabaseConnectionStringSql, connectionString);
                 break;
 
             case AwDatabaseType.SqlServerCompact:
                 path = FileDialogs.SaveFile(StringResources.DecodeString(938666066), string.Empty, string.Empty, StringResources.DecodeString(938667982));
                 if (path == string.Empty) return false;
-                other = StringResources.DecodeString(938668002) + path + StringResources.DecodeString(938667839);
-                database = DataProviderFactory.CreateDatabaseByType(Telsano.Data.AwDatabaseType.SqlServerCompact, other);
+                connectionString = StringResources.DecodeString(938668002) + path + StringResources.DecodeString(938667839);
+                database = DataProviderFactory.CreateDatabaseByType(Telsano.Data.AwDatabaseType.SqlServerCompact, connectionString);
                 break;
 
             case AwDatabaseType.JetDatabase:
                 path = FileDialogs.SaveFile(StringResources.DecodeString(938666066), string.Empty, string.Empty, StringResources.DecodeString(938667784));
                 if (path == string.Empty) return false;
-                other = StringResources.DecodeString(938667897) + path + StringResources.DecodeString(938648130);
-                database = DataProviderFactory.CreateDatabaseByType(Telsano.Data.AwDatabaseType.JetDatabase, other);
+                connectionString = StringResources.DecodeString(938667897) + path + StringResources.DecodeString(938648130);
+                database = DataProviderFactory.CreateDatabaseByType(Telsano.Data.AwDatabaseType.JetDatabase, connectionString);
                 break;
         }
 
@@ -552,7 +552,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         }
         errors.Add(result);
 
-        DatabaseHelper helper = new DatabaseHelper(AppContext.Provider, other);
+        DatabaseHelper helper = new DatabaseHelper(AppContext.Provider, connectionString);
         result = helper.Open();
         errors.Add(result);
 
