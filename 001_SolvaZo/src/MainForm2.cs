@@ -710,10 +710,8 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         // The product name and ClientModeInfo.DatabaseVersion written into this row are exactly the
         // two values IsApplicationDatabase compares when a database is opened. Changing either one
         // makes every database created earlier fail that check and be refused by OpenDatabase.
-        sql = StringResources.DecodeString(938671064);
-        string insertHead = sql;
         string[] appParts = new string[8];
-        appParts[0] = insertHead;
+        appParts[0] = StringResources.DecodeString(938671064);
         appParts[1] = StringResources.DecodeString(938670882);
         appParts[2] = System.Windows.Forms.Application.ProductName;
         appParts[3] = StringResources.DecodeString(938670898);
@@ -1292,7 +1290,7 @@ public sealed class MainForm2 : System.Windows.Forms.Form
     /// </summary>
     private void UpdateControls()
     {
-        bool open = (AppContext.ConnectionString != string.Empty) ? true : false;
+        bool open = AppContext.ConnectionString != string.Empty;
 
         closeMenuItem.Enabled = open;
         maintainMenuItem.Enabled = open;
