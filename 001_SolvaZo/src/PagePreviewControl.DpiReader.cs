@@ -17,7 +17,7 @@ public sealed partial class PagePreviewControl
         /// <summary>
         /// Inches, the unit of which PaperSize counts hundredths: 210 mm gives 8.27.
         /// </summary>
-        public float convertToInt(MeasureUnit unit, float value)
+        public float convertToInches(MeasureUnit unit, float value)
         {
             return value / 25.4f;
         }

@@ -94,7 +94,7 @@ public sealed partial class PagePreviewControl : UserControl
     private int printerCopyCount = 1;
     private int startPage = 1;
     private int currentPage = 1;
-    private DpiReader syssizer = new DpiReader();
+    private DpiReader dpiReader = new DpiReader();
     private Assembly curAssem = Assembly.GetExecutingAssembly();
 
     /// <summary>
@@ -936,17 +936,17 @@ public sealed partial class PagePreviewControl : UserControl
         float pageWidth = pageSize.Width * zoom;
         float pageHeight = pageSize.Height * zoom;
         // pageSize is in millimetres in portrait order. Landscape swaps width and height before
-        // syssizer turns them into pixels. At zoom 1.25, A4 becomes 262.5 x 371.25 mm before
+        // dpiReader turns them into pixels. At zoom 1.25, A4 becomes 262.5 x 371.25 mm before
         // conversion.
         if (pageOrientation == Orientation.Vertical)
         {
-            previewPictureBox.Width = syssizer.convertSize(MeasureUnit.Millimeter, pageWidth);
-            previewPictureBox.Height = syssizer.convertSize(MeasureUnit.Millimeter, pageHeight);
+            previewPictureBox.Width = dpiReader.convertSize(MeasureUnit.Millimeter, pageWidth);
+            previewPictureBox.Height = dpiReader.convertSize(MeasureUnit.Millimeter, pageHeight);
         }
         else
         {
-            previewPictureBox.Width = syssizer.convertSize(MeasureUnit.Millimeter, pageHeight);
-            previewPictureBox.Height = syssizer.convertSize(MeasureUnit.Millimeter, pageWidth);
+            previewPictureBox.Width = dpiReader.convertSize(MeasureUnit.Millimeter, pageHeight);
+            previewPictureBox.Height = dpiReader.convertSize(MeasureUnit.Millimeter, pageWidth);
         }
 
         // scroll..
@@ -1064,10 +1064,10 @@ public sealed partial class PagePreviewControl : UserControl
 
             case PaperFormat.User:
                 {
-                    // For User the size comes from pageSize, converted by syssizer and multiplied
+                    // For User the size comes from pageSize, converted by dpiReader and multiplied
                     // by 100 after the integer cast.
-                    pageWidth = (int)syssizer.convertToInt(MeasureUnit.Millimeter, pageSize.Width) * 100;
-                    pageHeight = (int)syssizer.convertToInt(MeasureUnit.Millimeter, pageSize.Height) * 100;
+                    pageWidth = (int)dpiReader.convertToInches(MeasureUnit.Millimeter, pageSize.Width) * 100;
+                    pageHeight = (int)dpiReader.convertToInches(MeasureUnit.Millimeter, pageSize.Height) * 100;
                     break;
                 }
         }
