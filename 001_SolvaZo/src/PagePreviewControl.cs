@@ -82,7 +82,7 @@ public sealed partial class PagePreviewControl : UserControl
     /// <summary>
     /// Margin in pixels around the page, used on both axes.
     /// </summary>
-    private int pagePointX = 10;
+    private int pageMargin = 10;
     /// <summary>
     /// Must stay ascending: ZoomIn and ZoomOut search it in order, and SetZoomFactor clamps to its
     /// first and last entries.
@@ -1151,13 +1151,13 @@ public sealed partial class PagePreviewControl : UserControl
             return;
         }
 
-        // The scroll range is the page plus a pagePointX margin on each side and 4 more pixels,
+        // The scroll range is the page plus pageMargin on each side and 4 more pixels,
         // and LargeChange works out to the visible width. An 800 pixel page in a 580 pixel view
         // gives Maximum 824 and LargeChange 580. A bar is enabled only when the page does not fit.
         float xDiff = pagePanel.Width - yScrollBar.Width;
         float yDiff = pagePanel.Height - xScrollBar.Height;
-        float scrollWidth = previewPictureBox.Width + pagePointX * 2 + 4;
-        float scrollHeight = previewPictureBox.Height + pagePointX * 2 + 4;
+        float scrollWidth = previewPictureBox.Width + pageMargin * 2 + 4;
+        float scrollHeight = previewPictureBox.Height + pageMargin * 2 + 4;
         // When the panel leaves no view area beside the bars, the bars keep their previous
         // settings.
         if (xDiff > 0f & yDiff > 0f)
@@ -1192,8 +1192,8 @@ public sealed partial class PagePreviewControl : UserControl
     {
         float xDiff = pagePanel.Width - yScrollBar.Width;
         float yDiff = pagePanel.Height - xScrollBar.Height;
-        float scrollWidth = previewPictureBox.Width + pagePointX * 2 + 4;
-        float scrollHeight = previewPictureBox.Height + pagePointX * 2 + 4;
+        float scrollWidth = previewPictureBox.Width + pageMargin * 2 + 4;
+        float scrollHeight = previewPictureBox.Height + pageMargin * 2 + 4;
         if (scrollWidth < xDiff)
         {
             // Centres only along an axis where the page and its margins fit; otherwise the scroll
@@ -1219,21 +1219,21 @@ public sealed partial class PagePreviewControl : UserControl
         if (0.0F < xDiff)
         {
             // p is kept between Minimum and Maximum minus the view width. The page sits p pixels
-            // left of the pagePointX margin, so at 0 its left edge is pagePointX pixels in.
+            // left of pageMargin, so at 0 its left edge is pageMargin pixels in.
             if (xScrollBar.Minimum <= p && p <= xScrollBar.Maximum - xDiff)
             {
                 xScrollBar.Value = p;
-                previewPictureBox.Left = pagePointX - p;
+                previewPictureBox.Left = pageMargin - p;
             }
             else if (p < xScrollBar.Minimum)
             {
                 xScrollBar.Value = xScrollBar.Minimum;
-                previewPictureBox.Left = pagePointX - xScrollBar.Minimum;
+                previewPictureBox.Left = pageMargin - xScrollBar.Minimum;
             }
             else if (xScrollBar.Maximum - xDiff < p)
             {
                 xScrollBar.Value = (int)(xScrollBar.Maximum - xDiff);
-                previewPictureBox.Left = (int)(pagePointX - (xScrollBar.Maximum - xDiff));
+                previewPictureBox.Left = (int)(pageMargin - (xScrollBar.Maximum - xDiff));
             }
         }
     }
@@ -1251,17 +1251,17 @@ public sealed partial class PagePreviewControl : UserControl
             if (yScrollBar.Minimum <= p & p <= yScrollBar.Maximum - yDiff)
             {
                 yScrollBar.Value = p;
-                previewPictureBox.Top = pagePointX - p;
+                previewPictureBox.Top = pageMargin - p;
             }
             else if (p < yScrollBar.Minimum)
             {
                 yScrollBar.Value = yScrollBar.Minimum;
-                previewPictureBox.Top = pagePointX - yScrollBar.Minimum;
+                previewPictureBox.Top = pageMargin - yScrollBar.Minimum;
             }
             else if (yScrollBar.Maximum - yDiff < p)
             {
                 yScrollBar.Value = (int)(yScrollBar.Maximum - yDiff);
-                previewPictureBox.Top = (int)(pagePointX - (yScrollBar.Maximum - yDiff));
+                previewPictureBox.Top = (int)(pageMargin - (yScrollBar.Maximum - yDiff));
             }
         }
     }
