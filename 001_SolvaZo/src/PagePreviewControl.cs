@@ -71,7 +71,7 @@ public sealed partial class PagePreviewControl : UserControl
     /// <summary>
     /// Set when a key is handled on KeyDown, so the following KeyPress is swallowed.
     /// </summary>
-    private bool pageFocus;
+    private bool swallowKeyPress;
     private PaperFormat paperFormat = PaperFormat.A4;
     private AwPaperSizeF pageSize = new AwPaperSizeF(210f, 297f);
     private Orientation pageOrientation = Orientation.Vertical;
@@ -1580,8 +1580,8 @@ public sealed partial class PagePreviewControl : UserControl
 
                     case Keys.P:
                         {
-                            // pageFocus swallows the KeyPress that follows this KeyDown.
-                            pageFocus = true;
+                            // swallowKeyPress drops the KeyPress that follows this KeyDown.
+                            swallowKeyPress = true;
                             PrintToolStripButton_Click(null, null);
                             break;
                         }
@@ -1593,10 +1593,10 @@ public sealed partial class PagePreviewControl : UserControl
     private void FocusTextBox_KeyPress(object sender, KeyPressEventArgs e)
     {
         // Swallows the one KeyPress that follows a handled Enter or Ctrl+P, then clears the flag.
-        if (pageFocus)
+        if (swallowKeyPress)
         {
             e.Handled = true;
-            pageFocus = false;
+            swallowKeyPress = false;
         }
     }
 
@@ -1604,9 +1604,9 @@ public sealed partial class PagePreviewControl : UserControl
     {
         if (e.KeyCode == Keys.Return)
         {
-            // Enter is handled on KeyDown. pageFocus makes the KeyPress that follows get
+            // Enter is handled on KeyDown. swallowKeyPress makes the KeyPress that follows get
             // swallowed, either by this box or by focusTextBox, which has focus by then.
-            pageFocus = true;
+            swallowKeyPress = true;
             PageTextBox_Leave(null, null);
             focusTextBox.Focus();
         }
@@ -1614,10 +1614,10 @@ public sealed partial class PagePreviewControl : UserControl
 
     private void PageTextBox_KeyPress(object sender, KeyPressEventArgs e)
     {
-        if (pageFocus)
+        if (swallowKeyPress)
         {
             e.Handled = true;
-            pageFocus = false;
+            swallowKeyPress = false;
         }
     }
 
@@ -1640,7 +1640,7 @@ public sealed partial class PagePreviewControl : UserControl
     {
         if (e.KeyCode == Keys.Return)
         {
-            pageFocus = true;
+            swallowKeyPress = true;
             ZoomTextBox_Leave(null, null);
             focusTextBox.Focus();
         }
@@ -1648,10 +1648,10 @@ public sealed partial class PagePreviewControl : UserControl
 
     private void ZoomTextBox_KeyPress(object sender, KeyPressEventArgs e)
     {
-        if (pageFocus)
+        if (swallowKeyPress)
         {
             e.Handled = true;
-            pageFocus = false;
+            swallowKeyPress = false;
         }
     }
 
