@@ -1080,7 +1080,7 @@ public sealed partial class PagePreviewControl : UserControl
             // above. A printer size matches when both sides fall within 1 percent; for 827 that
             // means widths strictly between 818.73 and 835.27. Sides are compared in portrait
             // order, and orientation is applied afterwards through Landscape.
-            if ((double)pageWidth * 0.99d < defWidth & defWidth < (double)pageWidth * 1.01d & pageHeight * 0.99d < (double)defHeight & (double)defHeight < pageHeight * 1.01d)
+            if (pageWidth * 0.99d < defWidth & defWidth < pageWidth * 1.01d & pageHeight * 0.99d < defHeight & defHeight < pageHeight * 1.01d)
             {
                 printDocument.DefaultPageSettings.PaperSize = size;
                 find = true;
@@ -1113,8 +1113,7 @@ public sealed partial class PagePreviewControl : UserControl
             // Cursors are picked from embedded resources by name suffix. A failure on any resource
             // sets both back to the default. Resources that are not found leave the previous
             // cursors in place.
-            string[] c = curAssem.GetManifestResourceNames();
-            foreach (string m in c)
+            foreach (string m in curAssem.GetManifestResourceNames())
             {
                 try
                 {
@@ -1798,9 +1797,7 @@ public sealed partial class PagePreviewControl : UserControl
             if (destinationType == typeof(string))
             {
                 var v = (AwPaperSizeF)value;
-                float w;
-                w = v.Width;
-                return w.ToString() + StringResources.DecodeString(938647810) + v.Height.ToString();
+                return v.Width.ToString() + StringResources.DecodeString(938647810) + v.Height.ToString();
             }
 
             return base.ConvertTo(context, culture, value, destinationType);
