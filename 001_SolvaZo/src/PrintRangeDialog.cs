@@ -47,7 +47,7 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 	private System.Windows.Forms.Button ButtonCancel;
 	private System.Windows.Forms.RadioButton RadioButtonSelectPage;
 	private int mMaxPageNumber;
-	private int mParaPageNumber;
+	private int mCurrentPageNumber;
 
 	/// <summary>
 	/// Field order and types must match PRINTER_INFO_2 exactly, because PtrToStructure maps the
@@ -293,7 +293,7 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 	/// <summary>
 	/// ï¿½Nï¿½ï¿½ï¿½Xï¿½Rï¿½ï¿½ï¿½Xï¿½gï¿½ï¿½ï¿½Nï¿½^
 	/// </summary>
-	public PrintRangeDialog(PrinterSettings ps, int nMax, int nEnd)
+	public PrintRangeDialog(PrinterSettings ps, int nMax, int nCurrent)
 	{
 		//
 		// Windows Form ï¿½fï¿½Uï¿½Cï¿½iï¿½[ï¿½Ì•Kï¿½vï¿½ï¿½ï¿½ï¿½ï¿½\ï¿½bï¿½hï¿½Å‚ï¿½ï¿½B
@@ -302,7 +302,7 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 
 		printerSet = ps;
 		mMaxPageNumber = nMax;
-		mParaPageNumber = nEnd;
+		mCurrentPageNumber = nCurrent;
 		TextSelectFromPage.Text = StringResources.DecodeString(938648703);
 		TextSelectToPage.Text = nMax.ToString();
 	}
@@ -739,8 +739,8 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 
 		if (bPrintPage)
 		{
-			string alo = StringResources.DecodeString(938654625);
-			MessageBox.Show(alo, StringResources.DecodeString(938649030), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+			string sMsg = StringResources.DecodeString(938654625);
+			MessageBox.Show(sMsg, StringResources.DecodeString(938649030), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 			// Setting Cancel keeps the dialog open so the user can correct the entries.
 			e.Cancel = true;
 			return;
@@ -828,14 +828,15 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 	}
 
 	/// <summary>
-	/// This option sets both page boxes to the single page number the constructor received as nEnd.
+	/// This option sets both page boxes to the single page number the constructor received as
+	/// nCurrent.
 	/// </summary>
 	private void RadioButtonPageAll_CheckedChanged(object sender, System.EventArgs e)
 	{
 		if (RadioButtonPageAll.Checked)
 		{
-			this.TextSelectFromPage.Text = this.mParaPageNumber.ToString();
-			this.TextSelectToPage.Text = this.mParaPageNumber.ToString();
+			this.TextSelectFromPage.Text = this.mCurrentPageNumber.ToString();
+			this.TextSelectToPage.Text = this.mCurrentPageNumber.ToString();
 		}
 	}
 
