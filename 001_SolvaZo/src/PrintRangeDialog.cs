@@ -118,9 +118,7 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 			// The strings are copied into managed memory here, which must happen before the
 			// finally block frees the buffer; the DevMode and SecurityDescriptor pointers point
 			// into that same buffer and are invalid once this method returns.
-			PrinterInfo pInfo = (PrinterInfo)Marshal.PtrToStructure(pAddr, typeof(PrinterInfo));
-
-			return pInfo;
+			return (PrinterInfo)Marshal.PtrToStructure(pAddr, typeof(PrinterInfo));
 		}
 		finally
 		{
