@@ -698,7 +698,7 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 		int nFromPageStart = 1;
 		int nPrintMaxPage = this.mMaxPageNumber;
 		short nCopies = 1;
-		bool bPrintPage = false;
+		bool bInputError = false;
 
 		// Cancel closes without checks and leaves printerSet unchanged.
 		if (DialogResult == DialogResult.Cancel)
@@ -714,28 +714,28 @@ public sealed class PrintRangeDialog : System.Windows.Forms.Form
 
 			if (nFromPageStart < 1)
 			{
-				bPrintPage = true;
+				bInputError = true;
 			}
 			if (nPrintMaxPage < 1)
 			{
-				bPrintPage = true;
+				bInputError = true;
 			}
 			// A range whose end comes before its start, for example 5 to 3, is rejected.
 			if (nPrintMaxPage < nFromPageStart)
 			{
-				bPrintPage = true;
+				bInputError = true;
 			}
 			if (nCopies < 1)
 			{
-				bPrintPage = true;
+				bInputError = true;
 			}
 		}
 		catch
 		{
-			bPrintPage = true;
+			bInputError = true;
 		}
 
-		if (bPrintPage)
+		if (bInputError)
 		{
 			string sMsg = StringResources.DecodeString(938654625);
 			MessageBox.Show(sMsg, StringResources.DecodeString(938649030), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
