@@ -16,7 +16,7 @@ public sealed class FilterDialog : Form
 		//
 		InitializeComponent();
 
-		URL040 = view;
+		targetView = view;
 	}
 
 	protected override void Dispose(bool disposing)
@@ -468,9 +468,9 @@ public sealed class FilterDialog : Form
 
 	}
 
-	private DataView URL040;
-	private string BUF01;
-	private string[] BUF02;
+	private DataView targetView;
+	private string sharedConditions;
+	private string[] slotConditions;
 
 
 	private void ChangeSearchMethod()
@@ -529,7 +529,7 @@ public sealed class FilterDialog : Form
 		//--------------------------
 		// 検索条件を作成
 		//--------------------------
-		string ASSY01 = string.Empty;
+		string filter = string.Empty;
 		string ERRMSG2;
     bool ERRFLG = false;
 
@@ -550,25 +550,25 @@ public sealed class FilterDialog : Form
       return null;
     }
 
-    BUF01 = string.Empty;
-    BUF02 = new string[20];
+    sharedConditions = string.Empty;
+    slotConditions = new string[20];
 
     for(int i=0; i<=19; i++)
     {
-      BUF02[i] = string.Empty;
+      slotConditions[i] = string.Empty;
     }
 
-		// Pickers 0 to 9 form one shared group joined into BUF01, and each of pickers 10 to 19
-		// gets its own slot in BUF02. BUF02 slots 0 to 9 always stay empty.
+		// Pickers 0 to 9 form one shared group joined into sharedConditions, and each of pickers 10
+		// to 19 gets its own slot in slotConditions. Slots 0 to 9 always stay empty.
 		for(int i=0; i<=19; i++)
 		{
 			if(i<=9)
 			{
-        BUF01 = JoinConditions(BUF01, entries[i].GetValue());
+        sharedConditions = JoinConditions(sharedConditions, entries[i].GetValue());
 			}
 			else
 			{
-        BUF02[i] = JoinConditions(BUF02[i], entries[i].GetValue());
+        slotConditions[i] = JoinConditions(slotConditions[i], entries[i].GetValue());
 			}
 		}
 
@@ -576,9 +576,9 @@ public sealed class FilterDialog : Form
 		// first group and C in slot 12, slot 12 becomes A, B and C joined.
 		for(int i=0; i<=19; i++)
 		{
-			if(BUF02[i].Trim() != string.Empty)
+			if(slotConditions[i].Trim() != string.Empty)
 			{
-        BUF02[i] = JoinConditions(BUF01, BUF02[i]);
+        slotConditions[i] = JoinConditions(sharedConditions, slotConditions[i]);
       }
 		}
 
@@ -586,30 +586,30 @@ public sealed class FilterDialog : Form
 		// becomes an alternative that includes the shared group.
 		for(int i=0; i<=19; i++)
 		{
-			if(BUF02[i].Trim() != string.Empty)
+			if(slotConditions[i].Trim() != string.Empty)
 			{
-				if(ASSY01 == string.Empty)
+				if(filter == string.Empty)
 				{
-          ASSY01 = StringResources.GetString(938642301) + BUF02[i].Trim() + StringResources.GetString(938647789);
+          filter = StringResources.GetString(938642301) + slotConditions[i].Trim() + StringResources.GetString(938647789);
         }
 				else
 				{
-          ASSY01 = ASSY01 + StringResources.GetString(938643844) + BUF02[i].Trim() + StringResources.GetString(938647789);
+          filter = filter + StringResources.GetString(938643844) + slotConditions[i].Trim() + StringResources.GetString(938647789);
         }
 			}
 		}
 
 		// If every slot is empty, the shared group alone becomes the filter. If the shared group
 		// is also empty, the result stays empty.
-		if(ASSY01 == string.Empty)
+		if(filter == string.Empty)
 		{
-			if(BUF01 != string.Empty)
+			if(sharedConditions != string.Empty)
 			{
-        ASSY01 = StringResources.GetString(938642301) + BUF01 + StringResources.GetString(938647789);
+        filter = StringResources.GetString(938642301) + sharedConditions + StringResources.GetString(938647789);
       }
 		}
 
-		return ASSY01;
+		return filter;
 	}
 
 
@@ -634,26 +634,26 @@ public sealed class FilterDialog : Form
 		left = left.Trim();
 		right = right.Trim();
 
-		string ASSY03;
+		string joined;
 
 		if(left != string.Empty && right != string.Empty)
 		{
-			ASSY03 = left + StringResources.GetString(938647978) + right;
+			joined = left + StringResources.GetString(938647978) + right;
 		}
 		else if(left != string.Empty && right == string.Empty)
 		{
-			ASSY03 = left;
+			joined = left;
 		}
 		else if(left == string.Empty && right != string.Empty)
 		{
-			ASSY03 = right;
+			joined = right;
 		}
 		else
 		{
-			ASSY03 = string.Empty;
+			joined = string.Empty;
 		}
 
-		return ASSY03;
+		return joined;
 	}
 	
 
@@ -713,8 +713,8 @@ public sealed class FilterDialog : Form
 		//--------------------------
 		// 検索結果の表示を設定
 		//--------------------------
-		bool FLG01 = false;
-		bool FLG02 = false;
+		bool firstGroupUsed = false;
+		bool secondGroupUsed = false;
 		
 		try
 		{
@@ -722,7 +722,7 @@ public sealed class FilterDialog : Form
 			{
         if(entries[i].GetValue() != string.Empty)
 				{
-					FLG01 = true;
+					firstGroupUsed = true;
 					break;
 				}
 			}
@@ -731,15 +731,15 @@ public sealed class FilterDialog : Form
 			{
         if(entries[i].GetValue() != string.Empty)
         {
-					FLG02 = true;
+					secondGroupUsed = true;
 					break;
 				}
 			}
 		}
 		catch{}			
 
-		Label4.Visible = FLG01;
-		Label3.Visible = FLG02;
+		Label4.Visible = firstGroupUsed;
+		Label3.Visible = secondGroupUsed;
 	}		
 
 
@@ -781,10 +781,10 @@ public sealed class FilterDialog : Form
 
 		if(DialogResult == DialogResult.OK)
 		{
-      string ASSY01 = BuildFilter();
-      if(ASSY01 != null)
+      string filter = BuildFilter();
+      if(filter != null)
 			{
-        URL040.RowFilter = ASSY01;
+        targetView.RowFilter = filter;
       }
 			else
 			{
