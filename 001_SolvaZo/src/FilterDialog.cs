@@ -473,7 +473,7 @@ public sealed class FilterDialog : Form
 	private string[] slotConditions;
 
 
-	private void ChangeSearchMethod()
+	private void FillEntries()
 	{
 		DataViewManager MANAGER = new DataViewManager(AppContext.MasterData);
 
@@ -752,7 +752,7 @@ public sealed class FilterDialog : Form
 
 		// The 20 pickers must be mapped into entries before LoadSettings and UpdateIndicators,
 		// because both index into entries.
-		ChangeSearchMethod();
+		FillEntries();
 
 
 		//--------------------------

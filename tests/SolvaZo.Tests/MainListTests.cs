@@ -334,7 +334,7 @@ public class MainListTests : SolvaZoSession
             FormMembers.Get<TextBox>(picker, "TextBox1").Text = "Store";
         }));
 
-        AssertThrownIn<DataException>("FilterDialog.ChangeSearchMethod");
+        AssertThrownIn<DataException>("FilterDialog.FillEntries");
         Assert.Equal(new[] { "条件検索", "938644059" }, ModalDialogs.Seen);
         AssertThrownIn<SyntaxErrorException>("FilterDialog.FilterDialog_FormClosing");
         Assert.Equal(string.Empty, navigator.GetDataView().RowFilter);
