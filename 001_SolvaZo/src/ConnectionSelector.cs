@@ -137,16 +137,16 @@ public sealed class ConnectionSelector : UserControl
     /// <remarks></remarks>
     public string GetState()
     {
-        return GetInputField2();
+        return GetInputState();
     }
     /// <summary>
     /// テーブルで指定した値を設定
     /// </summary>
     /// <returns></returns>
     /// <remarks></remarks>
-    public void SetState(string PureLength)
+    public void SetState(string state)
     {
-        SetInputField(PureLength);
+        SetInputField(state);
     }
     /// <summary>
     /// コンボボックスの項目を追加
@@ -238,7 +238,7 @@ public sealed class ConnectionSelector : UserControl
     {
         string functionReturnValue = string.Empty;
         string EncodeType = string.Empty;
-        string WonderString = string.Empty;
+        string QuoteString = string.Empty;
         int index = ComboBox2.SelectedIndex;
         if(ComboBox2.Text != string.Empty)
         {
@@ -248,27 +248,27 @@ public sealed class ConnectionSelector : UserControl
             {
                 case "部分一致":
                     EncodeType = "LIKEBEF";
-                    WonderString = string.Empty;
+                    QuoteString = string.Empty;
                     break;
                 case "前方一致":
                     EncodeType = "LIKEFRT";
-                    WonderString = string.Empty;
+                    QuoteString = string.Empty;
                     break;
                 case "後方一致":
                     EncodeType = "LIKEAFT";
-                    WonderString = "'";
+                    QuoteString = "'";
                     break;
                 case "完全一致":
                     EncodeType = "EQUAL";
-                    WonderString = "'";
+                    QuoteString = "'";
                     break;
                 case "前方拡張":
                     EncodeType = "EXTFRT";
-                    WonderString = string.Empty;
+                    QuoteString = string.Empty;
                     break;
                 case "完全拡張":
                     EncodeType = "EXTEQUAL";
-                    WonderString = string.Empty;
+                    QuoteString = string.Empty;
                     break;
             }
             if(FixComboFlag == true)
@@ -288,7 +288,7 @@ public sealed class ConnectionSelector : UserControl
             {
                 // Result format is field name, code, then the value between pipes, such as
                 // NameEQUAL|'abc'|.
-                functionReturnValue = FixFieldName[index] + EncodeType + "|" + WonderString + TextBox1.Text + WonderString + "|";
+                functionReturnValue = FixFieldName[index] + EncodeType + "|" + QuoteString + TextBox1.Text + QuoteString + "|";
             }
         }
         else
@@ -298,7 +298,7 @@ public sealed class ConnectionSelector : UserControl
         return functionReturnValue;
     }
 
-    private string GetInputField2()
+    private string GetInputState()
     {
         string functionReturnValue = string.Empty;
         int index = ComboBox2.SelectedIndex;
@@ -312,15 +312,15 @@ public sealed class ConnectionSelector : UserControl
         return functionReturnValue;
     }
 
-    private void SetInputField(string PureLength)
+    private void SetInputField(string state)
     {
         // An empty state string clears the control instead of parsing.
-        if(PureLength == string.Empty)
+        if(state == string.Empty)
         {
             Reset();
             return;
         }
-        string StrData = PureLength;
+        string StrData = state;
         string[] Param;
         char[] sep = new char[1];
         sep[0] = ';';
@@ -328,9 +328,9 @@ public sealed class ConnectionSelector : UserControl
         try
         {
             // Setting the index raises SelectedIndexChanged, which already rebuilds the match list
-            // before GetLikeFlag runs again.
+            // before UpdateForSelectedField runs again.
             ComboBox2.SelectedIndex = int.Parse(Param[0]);
-            GetLikeFlag();
+            UpdateForSelectedField();
             if(FixComboFlag == false)
             {
                 TextBox1.Text = Param[1];
@@ -347,7 +347,7 @@ public sealed class ConnectionSelector : UserControl
         {
         }
     }
-    private void GetLikeFlag()
+    private void UpdateForSelectedField()
     {
         int index = ComboBox2.SelectedIndex;
         if(ComboBox2.Text == string.Empty)
@@ -413,7 +413,7 @@ public sealed class ConnectionSelector : UserControl
             ComboBox1.Items.Add("完全拡張");
         }
     }
-    private void SetFixField(string FieldDescription, string FieldName, bool LikeFlag, bool EqualFlag, ImeMode ImeMode, DataView LindDataView, string LinkField, string LinkValue)
+    private void SetFixField(string FieldDescription, string FieldName, bool LikeFlag, bool EqualFlag, ImeMode ImeMode, DataView LinkDataView, string LinkField, string LinkValue)
     {
         // Writes at FixCount - 1, so FixCount must be incremented before this call.
         int fix = FixCount - 1;
@@ -422,7 +422,7 @@ public sealed class ConnectionSelector : UserControl
         FixLikeFlag[fix] = LikeFlag;
         FixEqualFlag[fix] = EqualFlag;
         FixImeMode[fix] = ImeMode;
-        FixLinkDataView[fix] = LindDataView;
+        FixLinkDataView[fix] = LinkDataView;
         FixLinkField[fix] = LinkField;
         FixLinkValue[fix] = LinkValue;
     }
@@ -434,6 +434,6 @@ public sealed class ConnectionSelector : UserControl
 
     private void ComboBox2_SelectedIndexChanged(object sender, EventArgs e)
     {
-        GetLikeFlag();
+        UpdateForSelectedField();
     }
 }
