@@ -116,9 +116,8 @@ public sealed class ConnectionSelector : UserControl
     /// </summary>
     /// <returns>OKの場合はFalse / NGの場合はTrue</returns>
     /// <remarks></remarks>
-    public bool IsValid()
+    public bool HasInvalidInput()
     {
-        // True means the input is invalid, the inverse of the method name.
         return CheckInput();
     }
     /// <summary>

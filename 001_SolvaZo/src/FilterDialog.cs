@@ -535,7 +535,7 @@ public sealed class FilterDialog : Form
 
 		for(int i=0; i<=19; i++)
 		{
-			if(entries[i].IsValid())
+			if(entries[i].HasInvalidInput())
 			{
         ERRFLG = true;
         break;
