@@ -221,8 +221,8 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 		// quotes.
 		sql += StringResources.GetString(938644886) + EscapeSql(this.recordKind) + StringResources.GetString(938644982);
 		sql += StringResources.GetString(938644786);
-		string[] noFields = AppContext.GetFieldNames(StringResources.GetString(938643942), StringResources.GetString(938643713));
-		this.navigationBar.LoadData(AppContext.ConnectionString, AppContext.DatabaseType, StringResources.GetString(938643942), noFields, sql);
+		string[] fieldNames = AppContext.GetFieldNames(StringResources.GetString(938643942), StringResources.GetString(938643713));
+		this.navigationBar.LoadData(AppContext.ConnectionString, AppContext.DatabaseType, StringResources.GetString(938643942), fieldNames, sql);
 		this.recordView = this.navigationBar.GetView();
 		// Create a data column to hold string composites of each row's data.
 		DataColumn ResultColumn = new DataColumn();
@@ -250,8 +250,8 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 		this.detailTextBox.DataBindings.Add(StringResources.GetString(938644526), this.recordView, StringResources.GetString(938644624));
 		this.dateTextBox.DataBindings.Add(StringResources.GetString(938644526), this.recordView, StringResources.GetString(938644515));
 		this.editorComboBox.DataBindings.Add(StringResources.GetString(938644495), this.recordView, StringResources.GetString(938644705));
-		var vsSelect = new DataViewManager(AppContext.Lookups);
-		this.editorComboBox.DataSource = vsSelect.CreateDataView(AppContext.Lookups.Tables[StringResources.GetString(938641662)]);
+		var viewManager = new DataViewManager(AppContext.Lookups);
+		this.editorComboBox.DataSource = viewManager.CreateDataView(AppContext.Lookups.Tables[StringResources.GetString(938641662)]);
 		this.editorComboBox.ValueMember = StringResources.GetString(938644186);
 		this.editorComboBox.DisplayMember = StringResources.GetString(938644170);
 	}
@@ -272,20 +272,20 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 		sql = sql + StringResources.GetString(938644553) + EscapeSql(this.recordKind) + StringResources.GetString(938648130);
 		// Returns type Integer.
 		value = database.ExecuteScalar(sql, true);
-		int buyerCode;
+		int nextCode;
 		if (value == System.DBNull.Value) {
-			buyerCode = firstCode;
+			nextCode = firstCode;
 		}
 		else {
-			int testCode = System.Convert.ToInt32(value);
-			if (testCode < firstCode) {
-				buyerCode = firstCode;
+			int highestCode = System.Convert.ToInt32(value);
+			if (highestCode < firstCode) {
+				nextCode = firstCode;
 			}
 			else {
-				buyerCode = System.Convert.ToInt32(testCode + 1);
+				nextCode = System.Convert.ToInt32(highestCode + 1);
 			}
 		}
-		return buyerCode.ToString(StringResources.GetString(938644561));
+		return nextCode.ToString(StringResources.GetString(938644561));
 	}
 
 	/// <summary>
@@ -300,7 +300,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 			return false;
 		}
 		string targetTable = string.Empty;
-		string writeValue;
+		string codeValue;
 		// A kind matching none of the three cases leaves the table name empty, so the query is
 		// built without one.
 		if (this.recordKind == StringResources.GetString(938646437)) {
@@ -313,11 +313,11 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 			targetTable = StringResources.GetString(938643996);
 		}
 		// Count the rows of the target table that already use the code.
-		writeValue = view[StringResources.GetString(938644186)].ToString();
+		codeValue = view[StringResources.GetString(938644186)].ToString();
 		string sql = StringResources.GetString(938646411);
 		sql += targetTable;
 		sql += StringResources.GetString(938646498);
-		sql += EscapeSql(writeValue);
+		sql += EscapeSql(codeValue);
 		sql += StringResources.GetString(938648130);
 		object value;
 		// Returns type Integer.
@@ -329,8 +329,8 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 			return true;
 		}
 		else {
-			string xMS = StringResources.GetString(938646519);
-			Interaction.MsgBox(xMS, MsgBoxStyle.OkOnly | MsgBoxStyle.Information, StringResources.GetString(938649030));
+			string message = StringResources.GetString(938646519);
+			Interaction.MsgBox(message, MsgBoxStyle.OkOnly | MsgBoxStyle.Information, StringResources.GetString(938649030));
 			return false;
 		}
 	}
@@ -363,7 +363,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 
 	private void RecordEditorForm_Load(object sender, System.EventArgs e)
 	{
-		FormLayoutStore cprogress;
+		FormLayoutStore layoutStore;
 		SettingsStore cregistry;
 		string kind = this.recordKind;
 		if (string.Compare(kind, StringResources.GetString(938646437), false) == 0) {
@@ -379,10 +379,10 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 		// since UpdateControlStates reads the record view.
 		this.LoadRecords();
 		// Restore the window layout.
-		cprogress = new FormLayoutStore();
-		cprogress.RestoreWindowPosition(this);
-		cprogress.RestoreWindowSize(this);
-		cprogress.RestoreWindowState(this);
+		layoutStore = new FormLayoutStore();
+		layoutStore.RestoreWindowPosition(this);
+		layoutStore.RestoreWindowSize(this);
+		layoutStore.RestoreWindowState(this);
 		// Open the settings file.
 		cregistry = new SettingsStore();
 		// Get previous settings from the settings file.
@@ -410,11 +410,11 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 			return;
 		}
 		// Save the window layout.
-		FormLayoutStore cprogress;
-		cprogress = new FormLayoutStore();
-		cprogress.SaveWindowPosition(this);
-		cprogress.SaveWindowSize(this);
-		cprogress.SaveWindowState(this);
+		FormLayoutStore layoutStore;
+		layoutStore = new FormLayoutStore();
+		layoutStore.SaveWindowPosition(this);
+		layoutStore.SaveWindowSize(this);
+		layoutStore.SaveWindowState(this);
 		// Open the settings file.
 		SettingsStore cregistry;
 		cregistry = new SettingsStore();
