@@ -282,7 +282,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 				nextCode = firstCode;
 			}
 			else {
-				nextCode = System.Convert.ToInt32(highestCode + 1);
+				nextCode = highestCode + 1;
 			}
 		}
 		return nextCode.ToString(StringResources.GetString(938644561));
@@ -431,7 +431,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 		if ((WindowState != System.Windows.Forms.FormWindowState.Minimized)) {
 			// Limit panel1 minimum width to panel1's minimum width.
 			if (this.splitContainer.SplitterDistance <= this.splitContainer.Panel1MinSize) {
-				this.splitContainer.SplitterDistance = Conversions.ToInteger(this.splitContainer.Panel1MinSize);
+				this.splitContainer.SplitterDistance = this.splitContainer.Panel1MinSize;
 			}
 		}
 	}
