@@ -45,29 +45,29 @@ public sealed class SecretChangeDialog : System.Windows.Forms.Form
 	{
 		// Only an OK close is checked; Cancel closes with both values unchanged.
 		if (base.DialogResult == DialogResult.OK) {
-			string xPin;
-			string cur = this.newTextBox.Text;
-			string cur_confirm = this.confirmTextBox.Text;
+			string originalCode;
+			string newCode = this.newTextBox.Text;
+			string confirmCode = this.confirmTextBox.Text;
 			if (this.firstOptionButton.Checked) {
-				xPin = this.originalFirst;
+				originalCode = this.originalFirst;
 			}
 			else {
-				xPin = this.originalSecond;
+				originalCode = this.originalSecond;
 			}
-			string text = this.currentTextBox.Text;
+			string currentCode = this.currentTextBox.Text;
 			bool flag;
 			// The typed current code must equal the original for whichever option is checked, and
 			// the new code must match its confirmation.
-			if (text == xPin) {
-				if (Operators.CompareString(cur, cur_confirm, false) == 0) {
+			if (currentCode == originalCode) {
+				if (Operators.CompareString(newCode, confirmCode, false) == 0) {
 					// An empty new code is allowed only after the user answers Yes; the prompt
 					// defaults to No.
-					if (Operators.CompareString(cur, string.Empty, false) != 0) {
+					if (Operators.CompareString(newCode, string.Empty, false) != 0) {
 						flag = true;
 					}
 					else {
-						string xMS = StringResources.GetString(938643806);
-						DialogResult dialogResult = MessageBox.Show(xMS, StringResources.GetString(938649030), MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button2);
+						string message = StringResources.GetString(938643806);
+						DialogResult dialogResult = MessageBox.Show(message, StringResources.GetString(938649030), MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button2);
 						flag = dialogResult == DialogResult.Yes;
 					}
 				}
@@ -80,17 +80,17 @@ public sealed class SecretChangeDialog : System.Windows.Forms.Form
 			}
 			if (flag) {
 				if (this.firstOptionButton.Checked) {
-					this.firstValue = cur;
+					this.firstValue = newCode;
 				}
 				else {
-					this.secondValue = cur;
+					this.secondValue = newCode;
 				}
 				return;
 			}
 			// On any failure all three boxes are cleared and closing is cancelled, so the dialog
 			// stays open for another try.
-			string xMS2 = StringResources.GetString(938643605);
-			Interaction.MsgBox(xMS2, MsgBoxStyle.OkOnly | MsgBoxStyle.Information, StringResources.GetString(938649030));
+			string failMessage = StringResources.GetString(938643605);
+			Interaction.MsgBox(failMessage, MsgBoxStyle.OkOnly | MsgBoxStyle.Information, StringResources.GetString(938649030));
 			this.currentTextBox.Text = string.Empty;
 			this.newTextBox.Text = string.Empty;
 			this.confirmTextBox.Text = string.Empty;
