@@ -47,11 +47,11 @@ public sealed class DataProviderFactory
     /// </summary>
     /// <returns></returns>
     /// <remarks></remarks>
-    public static Database CreateDatabaseByConnectionString(string providerName, string connectionString)
+    public static Database CreateDatabaseByConnectionString(string masterConnectionString, string connectionString)
     {
-        // No type check happens here; any provider name and connection string pair is passed
-        // through.
-        return new ConnectionStringDatabase(providerName, connectionString);
+        // No type check happens here; any pair of master and database connection strings is
+        // passed through.
+        return new ConnectionStringDatabase(masterConnectionString, connectionString);
     }
 
     /// <summary>
