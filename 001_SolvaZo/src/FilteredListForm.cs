@@ -205,14 +205,14 @@ public sealed class FilteredListForm : Form
         float t = 27;
         float b = 21;
         float rep_area = top - t - b;
-        float k = rep_area / (float)rowsPerPage;
+        float k = rep_area / rowsPerPage;
         // Index 0 is unused, and slots run from 1 to rowsPerPage: 27, 76.8, 126.6, 176.4, 226.2.
         // The group length must never exceed rowsPerPage.
         float[] hei = new float[rowsPerPage + 1];
 
         int n;
         for (n = 1; n <= rowsPerPage; n++)
-            hei[n] = t + k * ((float)n - 1f);
+            hei[n] = t + k * (n - 1f);
 
         string s = StringResources.DecodeString(938655802);
         //
