@@ -201,10 +201,10 @@ public sealed class FilteredListForm : Form
 
         // Page height and the top and bottom margins; rep_area = 297 - 27 - 21 = 249, so with 5
         // rows each slot is k = 49.8 high.
-        float top = 297;
+        float pageHeight = 297;
         float t = 27;
         float b = 21;
-        float rep_area = top - t - b;
+        float rep_area = pageHeight - t - b;
         float k = rep_area / rowsPerPage;
         // Index 0 is unused, and slots run from 1 to rowsPerPage: 27, 76.8, 126.6, 176.4, 226.2.
         // The group length must never exceed rowsPerPage.
