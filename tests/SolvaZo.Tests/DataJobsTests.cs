@@ -35,7 +35,7 @@ public class DataJobsTests : SolvaZoSession
 
     /// <summary>
     /// On SQL Server the tool button asks for the connection and keeps it; the application check
-    /// needs the hidden SQL 938640196 (MainForm2.cs:933), and no server answers here, so the
+    /// needs the hidden SQL 938640196 (MainForm2.cs:931), and no server answers here, so the
     /// database is refused as not the application's.
     /// </summary>
     [Fact]
@@ -93,7 +93,7 @@ public class DataJobsTests : SolvaZoSession
     /// <summary>
     /// A record editor loads the hidden table 938643942 with hidden SQL (RecordEditorForm.cs:225);
     /// TableAdapter finds no such table (TableAdapter.vb:965), so Fill fails and the form reads a
-    /// view it never got. Its editor box, attached now (C3), marks the pending change when left.
+    /// view it never got. Its editor box marks the pending change when left.
     /// </summary>
     [Fact]
     public void RecordEditorStopsAtTheHiddenTable()
@@ -111,7 +111,7 @@ public class DataJobsTests : SolvaZoSession
 
     /// <summary>
     /// The filtered list reads its rows with hidden SQL (FilteredListForm.cs:131) and, that
-    /// failure ignored (C4), stops building its pages (GroupIndex.cs:120). Its preview still
+    /// failure ignored, stops building its pages (GroupIndex.cs:120). Its preview still
     /// zooms, keeps the hand mode for the next time, and prints through the range dialog: the
     /// "all" choice starts at the hidden page text 938648703 and is refused, a typed range is
     /// taken (no printer answers here, which Print ignores).
@@ -182,8 +182,8 @@ public class DataJobsTests : SolvaZoSession
     }
 
     /// <summary>
-    /// Change secrets reads both codes with hidden SQL (MainForm2.cs:883); the failed read gives
-    /// null, whose ToString throws (C14) before the dialog opens.
+    /// Change secrets reads both codes with hidden SQL (MainForm2.cs:881); the failed read gives
+    /// null, whose ToString throws before the dialog opens.
     /// </summary>
     [Fact]
     public void ChangeSecretsStopsAtTheHiddenQuery()

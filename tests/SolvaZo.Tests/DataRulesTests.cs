@@ -29,7 +29,7 @@ public class DataRulesTests
     /// <summary>
     /// Pages run from 1 and the last is not before the first, else the entries are refused; an
     /// accepted range and the copies go to the caller's printer settings. The current-page choice
-    /// (the radio named PageAll, C17) prints the page the preview shows.
+    /// (the radio named PageAll) prints the page the preview shows.
     /// </summary>
     [Fact]
     public void PrintRangeDialogTakesOnlyARangeFromPageOne()

@@ -201,7 +201,7 @@ public class MainListTests : SolvaZoSession
 
     /// <summary>
     /// Each lookup asks for its field. As Open leaves it, the postal connection text is hidden
-    /// (MainForm2.cs:990), so a code that is there is not found.
+    /// (MainForm2.cs:988), so a code that is there is not found.
     /// </summary>
     [Fact]
     public void LookupsAskForTheirFieldThenStopAtTheHiddenPostalConnection()
@@ -281,7 +281,7 @@ public class MainListTests : SolvaZoSession
     }
 
     /// <summary>
-    /// With C1 mended the save dialog opens with the CSV filter; the list is written quoted, in
+    /// The save dialog opens with the CSV filter; the list is written quoted, in
     /// the order of its captions, and an empty list is refused.
     /// </summary>
     [Fact]
@@ -316,7 +316,7 @@ public class MainListTests : SolvaZoSession
     /// The filter dialog stops loading at its first hidden master table (FilterDialog.cs:514), so
     /// only its first picker has fields. A field without a match type is refused and the dialog
     /// stays; a whole entry becomes the picker code with hidden field names, which RowFilter
-    /// cannot read (FilterDialog.cs:787, C5), so the list keeps its rows.
+    /// cannot read (FilterDialog.cs:787), so the list keeps its rows.
     /// </summary>
     [Fact]
     public void FilterChecksItsEntryThenStopsAtThePickerCodes()
@@ -342,7 +342,7 @@ public class MainListTests : SolvaZoSession
     }
 
     /// <summary>
-    /// The button captioned as a save button (C13) clears the entries; with none, OK takes away
+    /// The button captioned as a save button clears the entries; with none, OK takes away
     /// any filter, so the list shows all its rows again.
     /// </summary>
     [Fact]
