@@ -34,7 +34,7 @@ public sealed class DataProviderFactory
                 db = new SqlCeDatabase(connectionString);
                 break;
             case AwDatabaseType.JetDatabase:
-                db = new JetDatabase2(connectionString);
+                db = new AccessProvider(connectionString);
                 break;
             default:
                 break;

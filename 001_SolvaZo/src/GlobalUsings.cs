@@ -4,7 +4,6 @@ global using DatabaseHelper = ReportQuery;
 global using Database = DatabaseProvider;
 global using SqliteDatabase = SqliteProvider;
 global using SqlCeDatabase = SqlCeProvider;
-global using JetDatabase2 = AccessProvider;
 global using ConnectionStringDatabase = SqlServerProvider;
 global using DatabaseInstaller = DatabaseSetupTask;
 global using ErrorTally = ResultCounter;

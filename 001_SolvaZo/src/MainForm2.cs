@@ -780,11 +780,11 @@ public sealed class MainForm2 : System.Windows.Forms.Form
         errors.Add(result);
 
         // Jet is compacted only after the helper has been closed. If the factory returned
-        // something other than JetDatabase2, the cast gives null and this counts as a failure.
+        // something other than AccessProvider, the cast gives null and this counts as a failure.
         switch (AppContext.Settings.DatabaseType)
         {
             case AwDatabaseType.JetDatabase:
-                JetDatabase2 jetDatabase = database as JetDatabase2;
+                AccessProvider jetDatabase = database as AccessProvider;
                 if (jetDatabase != null)
                 {
                     result = jetDatabase.Compact();
