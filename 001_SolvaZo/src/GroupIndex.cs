@@ -10,7 +10,7 @@ public sealed class GroupIndex
     /// <summary>
     /// Arrays start with one slot and grow by one per display line in SetDisplayIndex.
     /// </summary>
-    private int[] m_DisplayPosition = new int[1];
+    private int[] m_RunLength = new int[1];
     private int[] m_RecordPosition = new int[1];
     private int[] m_GroupLength = new int[1];
     private int[] m_GroupIndex = new int[1];
@@ -40,11 +40,11 @@ public sealed class GroupIndex
     public int GetRunLength(int Index)
     {
         // Index is 1-based; anything out of range gives 0 instead of throwing.
-        if(m_DisplayPosition.Length < Index || Index < 1)
+        if(m_RunLength.Length < Index || Index < 1)
         {
             return 0;
         }
-        return m_DisplayPosition[Index - 1];
+        return m_RunLength[Index - 1];
     }
 
     /// <summary>
@@ -142,7 +142,7 @@ public sealed class GroupIndex
                 }
             }
             // Holds how many rows the current line has taken so far, ending as its row count.
-            m_DisplayPosition[DisplayIndex] = IndexWork;
+            m_RunLength[DisplayIndex] = IndexWork;
             // The last row ends the loop before reading row i + 1, which would be past the end.
             if(i == aView.Count - 1)
             {
@@ -169,7 +169,7 @@ public sealed class GroupIndex
                     IndexFieldWord = IndexFieldWork;
                     DisplayIndex++;
                     IndexWork = 1;
-                    m_DisplayPosition = ArrayHelper.Resize(m_DisplayPosition, (DisplayIndex + 1));
+                    m_RunLength = ArrayHelper.Resize(m_RunLength, (DisplayIndex + 1));
                     m_RecordPosition = ArrayHelper.Resize(m_RecordPosition, (DisplayIndex + 1));
                     m_GroupSwitch = ArrayHelper.Resize(m_GroupSwitch, (DisplayIndex + 1));
                 }
@@ -189,7 +189,7 @@ public sealed class GroupIndex
                 IndexFieldWord = IndexFieldWork;
                 DisplayIndex++;
                 IndexWork = 1;
-                m_DisplayPosition = ArrayHelper.Resize(m_DisplayPosition, (DisplayIndex + 1));
+                m_RunLength = ArrayHelper.Resize(m_RunLength, (DisplayIndex + 1));
                 m_RecordPosition = ArrayHelper.Resize(m_RecordPosition, (DisplayIndex + 1));
                 m_GroupSwitch = ArrayHelper.Resize(m_GroupSwitch, (DisplayIndex + 1));
             }
