@@ -101,7 +101,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 		this.recordListBox.Size = new System.Drawing.Size(173, 364);
 		this.recordListBox.TabIndex = 0;
 		this.recordListBox.TabStop = false;
-		this.recordListBox.Tag = (object) string.Empty;
+		this.recordListBox.Tag = string.Empty;
 		this.editorComboBox.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
 		this.editorComboBox.BackColor = System.Drawing.SystemColors.Window;
 		this.editorComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.Simple;
@@ -139,7 +139,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 		this.nameTextBox.Name = StringResources.GetString(938645350);
 		this.nameTextBox.Size = new System.Drawing.Size(261, 19);
 		this.nameTextBox.TabIndex = 3;
-		this.nameTextBox.Tag = (object) string.Empty;
+		this.nameTextBox.Tag = string.Empty;
 		this.codeTextBox.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left | System.Windows.Forms.AnchorStyles.Right;
 		this.codeTextBox.BackColor = System.Drawing.SystemColors.Window;
 		this.codeTextBox.Location = new System.Drawing.Point(110, 15);
@@ -148,7 +148,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 		this.codeTextBox.Size = new System.Drawing.Size(261, 19);
 		this.codeTextBox.TabIndex = 1;
 		this.codeTextBox.TabStop = false;
-		this.codeTextBox.Tag = (object) string.Empty;
+		this.codeTextBox.Tag = string.Empty;
 		this.nameLabel.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
 		this.nameLabel.Location = new System.Drawing.Point(15, 40);
 		this.nameLabel.Name = StringResources.GetString(938645322);
@@ -175,7 +175,7 @@ public sealed class RecordEditorForm : System.Windows.Forms.Form
 		this.detailTextBox.Name = StringResources.GetString(938645140);
 		this.detailTextBox.Size = new System.Drawing.Size(261, 19);
 		this.detailTextBox.TabIndex = 5;
-		this.detailTextBox.Tag = (object) string.Empty;
+		this.detailTextBox.Tag = string.Empty;
 		this.navigationBar.SetRecordIndex(-1);
 		this.navigationBar.Location = new System.Drawing.Point(0, 0);
 		this.navigationBar.Name = StringResources.GetString(938645221);
