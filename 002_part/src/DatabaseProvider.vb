@@ -16,16 +16,4 @@ Public MustInherit Class DatabaseProvider
         Return Exists()
     End Function
 
-    Public Function VerifyFirst() As Boolean
-        Return Create()
-    End Function
-
-    Public Function VerifySecond() As Boolean
-        Return Delete()
-    End Function
-
-    Public Function VerifyThird() As Boolean
-        Return Compact()
-    End Function
-
 End Class

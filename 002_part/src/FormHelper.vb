@@ -177,14 +177,6 @@ Public NotInheritable Class FormHelper
         Return closed
     End Function
 
-    Public Shared Function GetIsOpenChild(ByVal parentForm As System.Windows.Forms.Form, ByVal name As String, ByVal tag As Object) As System.Windows.Forms.Form()
-        Return GetMdiChildrenByNameAndTag(parentForm, name, tag)
-    End Function
-
-    Public Shared Function FormevIsRunning(ByVal parentForm As System.Windows.Forms.Form) As Boolean
-        Return CloseMdiChildren(parentForm)
-    End Function
-
     Public Shared Function FindChildren(ByVal parentForm As System.Windows.Forms.Form, ByVal name As String, ByVal tag As Object) As System.Windows.Forms.Form()
         Return GetMdiChildrenByNameAndTag(parentForm, name, tag)
     End Function

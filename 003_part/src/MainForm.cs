@@ -634,8 +634,8 @@ public sealed class MainForm : Form
                 case AwDatabaseType.JetDatabase:
                     break;
             }
-            // Runs only for an existing file, and before VerifyFirst.
-            dbAdmin.VerifySecond();
+            // Runs only for an existing file, and before Create.
+            dbAdmin.Delete();
         }
         #endregion
         Cursor.Current = Cursors.WaitCursor;
@@ -644,7 +644,7 @@ public sealed class MainForm : Form
         string dateStart = AppContext.FormatDate(DateTime.Now);
         if (dbAdmin != null)
         {
-            ok = dbAdmin.VerifyFirst();
+            ok = dbAdmin.Create();
         }
         else
         {
@@ -821,7 +821,7 @@ public sealed class MainForm : Form
             bool b = false;
             if (connection != null)
             {
-                b = connection.VerifyThird();
+                b = connection.Compact();
             }
             service.SetIsOk(b);
         }
@@ -1135,7 +1135,7 @@ public sealed class MainForm : Form
     /// </summary>
     private void ShowChild(Form form, Object tag)
     {
-        Form[] children = FormHelper.GetIsOpenChild(this, form.Name, tag);
+        Form[] children = FormHelper.GetMdiChildrenByNameAndTag(this, form.Name, tag);
         if (children != null)
         {
             children[0].Activate();
@@ -1245,7 +1245,7 @@ public sealed class MainForm : Form
     {
         
             //Check Form Running
-            if (!FormHelper.FormevIsRunning(this)) return;
+            if (!FormHelper.CloseMdiChildren(this)) return;
             try
             {
                 OpenDatabase();
@@ -1271,7 +1271,7 @@ public sealed class MainForm : Form
     {
         
             //Check Form Running
-            if (!FormHelper.FormevIsRunning(this)) return;
+            if (!FormHelper.CloseMdiChildren(this)) return;
             // Clearing the connection does not close open child windows.
             SetConnection(false, String.Empty);
             UpdateMenus(); 
@@ -1282,7 +1282,7 @@ public sealed class MainForm : Form
     {
         
         //Check Form Running
-        if (!FormHelper.FormevIsRunning(this)) return;
+        if (!FormHelper.CloseMdiChildren(this)) return;
         try
         {
             CreateDatabase();
@@ -1306,7 +1306,7 @@ public sealed class MainForm : Form
     {
         
         //Check Form Running
-        if (!FormHelper.FormevIsRunning(this)) return;
+        if (!FormHelper.CloseMdiChildren(this)) return;
         CheckConnection();
     }
 
@@ -1318,7 +1318,7 @@ public sealed class MainForm : Form
     {
         
         //Check Form Running
-        if (!FormHelper.FormevIsRunning(this)) return;
+        if (!FormHelper.CloseMdiChildren(this)) return;
         Close();
     }
 
@@ -1408,7 +1408,7 @@ public sealed class MainForm : Form
     {
         
         //Check Form Running
-        if (!FormHelper.FormevIsRunning(this)) return;
+        if (!FormHelper.CloseMdiChildren(this)) return;
         RecordListForm dialog=new RecordListForm();
             dialog.ShowDialog(this);
             // The status line is refreshed after the modal dialog closes.
@@ -1419,7 +1419,7 @@ public sealed class MainForm : Form
     {
         
         //Check Form Running
-        if (!FormHelper.FormevIsRunning(this)) return;
+        if (!FormHelper.CloseMdiChildren(this)) return;
         ChangePasswords();
     }
 
