@@ -156,7 +156,7 @@ public class DataJobsTests : IDisposable
     /// <summary>
     /// The verifier takes the file from the quoted value of the connection text, so it creates
     /// the chosen file, not one named after a quoted word of the suffix in the working folder;
-    /// every table and row statement is hidden (MainForm.cs:667-771), so the run ends with the
+    /// every table and row statement is hidden (MainForm.cs:662-766), so the run ends with the
     /// failure message.
     /// </summary>
     [Fact]
@@ -245,7 +245,7 @@ public class DataJobsTests : IDisposable
     /// Load stops at its Jet-style list expression (DocumentEditorForm.cs:263). Add still
     /// asks the editor for its insert values: the next controller id query mixes a DataColumn
     /// CONVERT and a hidden fragment into its SQL (DocumentEditorForm.cs:302-303) and fails, the
-    /// null it gets is taken as 0 (DocumentEditorForm.cs:309), so it offers id 1, which the table
+    /// null it gets is taken as 0 (DocumentEditorForm.cs:315), so it offers id 1, which the table
     /// already holds. Delete is refused before the USERROLE count: the navigator has no current
     /// row (DocumentEditorForm.cs:336).
     /// </summary>

@@ -148,8 +148,8 @@ public class DataJobsTests : SolvaZoSession
     }
 
     /// <summary>
-    /// A detail window reads a column list as SQL (PageLayoutForm.vb:77) and matches its hidden
-    /// kind to no report (301).
+    /// A detail window reads a column list as SQL (PageLayoutForm.vb:80) and matches its hidden
+    /// kind to no report (299).
     /// </summary>
     [Fact]
     public void DetailWindowStopsAtItsColumnList()
@@ -166,7 +166,7 @@ public class DataJobsTests : SolvaZoSession
     /// The editor list loads the hidden table 938643942 (SearchDialog.cs:120, failing as the record
     /// editor's does), so its view is empty and Load stops at the hidden column names
     /// (SearchDialog.cs:133): OK saves nothing and reloads the master data; any other close
-    /// rejects the edits on that empty view (SearchDialog.cs:153).
+    /// rejects the edits on that empty view (SearchDialog.cs:152).
     /// </summary>
     [Fact]
     public void EditorListStopsAtTheHiddenTable()

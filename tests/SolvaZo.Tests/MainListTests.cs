@@ -368,7 +368,7 @@ public class MainListTests : SolvaZoSession
     /// <summary>
     /// The face of the search button opens the filtered list, which stops at its hidden SQL
     /// (FilteredListForm.cs:131, then GroupIndex.cs:120 on the missing view); the drop-down's
-    /// detail window stops at its column list (PageLayoutForm.vb:77, then 301).
+    /// detail window stops at its column list (PageLayoutForm.vb:80, then 299).
     /// </summary>
     [Fact]
     public void PreviewAndDetailWindowsStopAtTheirData()
