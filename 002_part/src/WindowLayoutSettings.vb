@@ -68,20 +68,4 @@ Public NotInheritable Class WindowLayoutSettings
         End If
     End Sub
 
-    Public Sub RestoreLocation(ByVal targetForm As System.Windows.Forms.Form)
-        RestoreWindowPosition(targetForm)
-    End Sub
-
-    Public Sub RestoreSize(ByVal targetForm As System.Windows.Forms.Form)
-        RestoreWindowSize(targetForm)
-    End Sub
-
-    Public Sub SaveLocation(ByVal targetForm As System.Windows.Forms.Form)
-        SaveWindowPosition(targetForm)
-    End Sub
-
-    Public Sub SaveSize(ByVal targetForm As System.Windows.Forms.Form)
-        SaveWindowSize(targetForm)
-    End Sub
-
 End Class

@@ -421,8 +421,8 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
         LoadData();
 
         WindowLayoutStore layoutStore = new WindowLayoutStore();
-        layoutStore.RestoreLocation(this);
-        layoutStore.RestoreSize(this);
+        layoutStore.RestoreWindowPosition(this);
+        layoutStore.RestoreWindowSize(this);
 
         // A missing or unparsable saved splitter distance is ignored and the designer value 203
         // stays.
@@ -451,8 +451,8 @@ public sealed class DocumentEditorForm : System.Windows.Forms.Form
 
         // Layout is saved even when the close is cancelled.
         WindowLayoutStore layoutStore = new WindowLayoutStore();
-        layoutStore.SaveLocation(this);
-        layoutStore.SaveSize(this);
+        layoutStore.SaveWindowPosition(this);
+        layoutStore.SaveWindowSize(this);
 
         SettingsStore settings = new SettingsStore();
         // The splitter distance is stored only in Normal state, so a maximized width is not
